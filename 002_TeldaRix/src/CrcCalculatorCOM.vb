@@ -7,7 +7,6 @@ Imports System.Runtime.InteropServices
 ''' VBS ActiveX consumer will want to use this class to CRC check text files
 ''' </remarks>
 <ComVisible(True), _
-ClassInterfaceAttribute(ClassInterfaceType.None), _
 ComClass()> _
 Public Class CrcCalculatorCOM
     Implements ICrcCalculatorCOM

@@ -4,7 +4,6 @@ Option Explicit On
 ''' Sammlung von statischen Methoden bzw. Funktionen für die verschiedenen Bereiche, 
 ''' wie z.B.: die Behandlung/Handhabung/Transformation von Datum/Zeit; 
 ''' </summary>
-<System.Runtime.InteropServices.ClassInterface(System.Runtime.InteropServices.ClassInterfaceType.None)>
 <ComClass()>
 <System.Runtime.InteropServices.ComVisible(True)>
 Public Class clsDateTime

@@ -8,7 +8,6 @@ Imports System.Runtime.InteropServices
 ''' COM-visible class with no generated class interface. COM clients reach it only through the
 ''' interface that ComClass generates.
 ''' </summary>
-<System.Runtime.InteropServices.ClassInterface(System.Runtime.InteropServices.ClassInterfaceType.None)> _
 <Microsoft.VisualBasic.ComClass()> <System.Runtime.InteropServices.ComVisible(True)> _
 Public Class clsDiagnostics
 

@@ -4,7 +4,6 @@ Option Explicit On
 Imports System.Net.Mail
 Imports System.Runtime.InteropServices
 
-<System.Runtime.InteropServices.ClassInterface(System.Runtime.InteropServices.ClassInterfaceType.None)> _
 <Microsoft.VisualBasic.ComClass()> <System.Runtime.InteropServices.ComVisible(True)> _
 Public Class clsEmail
 

@@ -1,7 +1,6 @@
 Imports System.Text
 Imports System.Runtime.InteropServices
 
-<System.Runtime.InteropServices.ClassInterface(System.Runtime.InteropServices.ClassInterfaceType.None)> _
 <Microsoft.VisualBasic.ComClass()> <System.Runtime.InteropServices.ComVisible(True)> _
 Public Class clsEncoding
 

@@ -2,7 +2,6 @@ Imports System.Text
 Imports System.Runtime.InteropServices
 Imports System.Windows.Forms
 
-<System.Runtime.InteropServices.ClassInterface(System.Runtime.InteropServices.ClassInterfaceType.None)> _
 <Microsoft.VisualBasic.ComClass()> <System.Runtime.InteropServices.ComVisible(True)> _
 Public Class clsEnums
 

@@ -11,7 +11,6 @@ Imports System.Runtime.Serialization.Formatters.Binary
 ''' Shared members are not reachable through COM. The members COM clients need therefore have
 ''' instance versions, mostly named with a COM suffix, that forward to the shared ones.
 ''' </summary>
-<ClassInterface(ClassInterfaceType.None)> _
 <ComClass()> _
 <ComVisible(True)> _
 Public Class clsToolsDiv

@@ -7,7 +7,7 @@ Imports System.IO
 Imports System.Globalization
 
 ''' --- CLASS clsXML ---------------------------------------------------------------
-<ClassInterfaceAttribute(ClassInterfaceType.None), ComClass()> _
+<ComClass()> _
 <ComVisible(True)> _
 Public Class clsXML
 

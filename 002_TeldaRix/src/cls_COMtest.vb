@@ -1,6 +1,6 @@
 Imports System.Runtime.InteropServices
 
-<ClassInterfaceAttribute(ClassInterfaceType.None), ComClass()> _
+<ComClass()> _
 <ComVisible(True)> _
 Public Class cls_COMtest
 #Region "Methods"
