@@ -10,10 +10,7 @@ Imports System.Globalization
 Imports System.Xml
 Imports System.Text
 
-Imports TeldaRix.clsDBConnectionTools
-Imports TeldaRix.clsDataTableTools
-
-Imports TeldaRix.clsStrAndFormat_V10
+Imports TeldaRix.clsErrHandler
 
 Partial Public Class clsDataSQLTools
 
@@ -659,6 +656,7 @@ Partial Public Class clsDataSQLTools
         ValueGivenByOne2OneMaster = -4
         NewGuid = 5
         NewString = 6
+        ManualValue = ValueGiven
     End Enum
 
     Public Enum SetDataTableColumDftValModeEnum

@@ -80,6 +80,8 @@ Public Class clsEnums
         ThreeDigits = 3
         FourCharCode = 4
         FiveCharCode = 5
+        None = NoProtection
+        Limited = OneDigit
     End Enum
 
 
@@ -93,6 +95,8 @@ Public Class clsEnums
         CutStringLeft = 1
         CutStringRight = 2
         CutStringBoth = 3
+        cutRight = CutStringRight
+        RightString = CutStringRight
     End Enum
 
     ''' <summary>
