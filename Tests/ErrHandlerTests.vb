@@ -6,18 +6,22 @@ Public Class ErrHandlerTests
     Private ReadOnly _lstSeen As New List(Of frmErrorDisplay)
     Private _strText As String = ""
     Private _blnOKEnabledBeforeCode As Boolean
+    Private _strCodeShown As String = ""
 
     Private Sub AnswerErrorWindow()
         Dim tmr As New Timer With {.Interval = 200}
         AddHandler tmr.Tick, Sub()
                                  Dim frm As frmErrorDisplay = Application.OpenForms.OfType(Of frmErrorDisplay).FirstOrDefault
                                  If frm Is Nothing Then Return
-                                 tmr.Stop()
+                                 ' A window that a wrong code keeps open is closed without it, so the test fails, not hangs.
+                                 If _lstSeen.Contains(frm) Then tmr.Stop() : frm.Dispose() : Return
                                  _lstSeen.Add(frm)
                                  _strText = frm.Controls("txtErrorString").Text
                                  _blnOKEnabledBeforeCode = frm.Controls("btnOK").Enabled
+                                 _strCodeShown = frm.Controls("lblOkProtectionCode").Text
                                  frm.Controls("txtOkProtectionCodeInp").Text = frm.OkProtectionCode
                                  DirectCast(frm.Controls("btnOK"), Button).PerformClick()
+                                 If Not frm.Visible Then tmr.Stop()
                              End Sub
         tmr.Start()
     End Sub
@@ -41,6 +45,7 @@ Public Class ErrHandlerTests
         Assert.Single(_lstSeen)
         Assert.False(_blnOKEnabledBeforeCode)
         Assert.Matches("^[0-9]$", _lstSeen(0).OkProtectionCode)
+        Assert.Equal(_lstSeen(0).OkProtectionCode, _strCodeShown)
 
         AnswerErrorWindow()
         Assert.Equal("1=2", clsDataSQLTools.BuildCritString(objFldNamesAndValuesCrit:={"A"}, blnRethrowException:=False))

@@ -106,7 +106,7 @@ Public Class clsEnums
     <ComVisible(True)>
     Public Enum ProcessWindowStyleEnum
         normal = ProcessWindowStyle.Normal
-        maximized = ProcessWindowStyle.Minimized
+        maximized = ProcessWindowStyle.Maximized
         minimized = ProcessWindowStyle.Minimized
         hidden = ProcessWindowStyle.Hidden
     End Enum
