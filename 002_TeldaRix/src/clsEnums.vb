@@ -80,6 +80,8 @@ Public Class clsEnums
         ThreeDigits = 3
         FourCharCode = 4
         FiveCharCode = 5
+        None = NoProtection
+        Limited = OneDigit
     End Enum
 
 
@@ -93,6 +95,8 @@ Public Class clsEnums
         CutStringLeft = 1
         CutStringRight = 2
         CutStringBoth = 3
+        cutRight = CutStringRight
+        RightString = CutStringRight
     End Enum
 
     ''' <summary>
@@ -102,7 +106,7 @@ Public Class clsEnums
     <ComVisible(True)>
     Public Enum ProcessWindowStyleEnum
         normal = ProcessWindowStyle.Normal
-        maximized = ProcessWindowStyle.Minimized
+        maximized = ProcessWindowStyle.Maximized
         minimized = ProcessWindowStyle.Minimized
         hidden = ProcessWindowStyle.Hidden
     End Enum
