@@ -87,7 +87,7 @@ Partial Public Class clsDataSQLTools
     <System.Runtime.InteropServices.ComVisible(False)>
     Public Shared Function GetRecAsHashTableByReader(ByVal cnn As System.Data.Common.DbConnection, ByVal strTblNameOrSELECT As String,
                                               ByVal strCrit As String) As System.Collections.Hashtable
-        Dim enurDataReader As OleDbDataReader = Nothing
+        Dim enurDataReader As System.Data.Common.DbDataReader = Nothing
 
         Try
             Dim ht As System.Collections.Hashtable
@@ -108,7 +108,7 @@ Partial Public Class clsDataSQLTools
             cmd.CommandText = strTblNameOrSELECT
             enumConnOpenedBefore = clsDataSQLTools.OpenCnn(cnn)
 
-            enurDataReader = CType(cmd.ExecuteReader(), OleDbDataReader)
+            enurDataReader = cmd.ExecuteReader()
 
             ht = New System.Collections.Hashtable(enurDataReader.FieldCount)
 

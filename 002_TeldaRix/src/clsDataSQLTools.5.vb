@@ -224,8 +224,8 @@ Partial Public Class clsDataSQLTools
       Return objRet
     Catch ex
       ' Catch ex without an As clause stores the exception in the ByRef parameter ex, so the
-      ' caller receives it; errors are shown here and Nothing is returned.
-      clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.ShowMsgAndReturnHandled, clsEnums.OkProtectionLevelEnum.Limited, "")
+      ' caller receives it; the error is shown or rethrown as intExDisplModeID says.
+      clsErrHandler.DisplayError(ex, "", intExDisplModeID, clsEnums.OkProtectionLevelEnum.Limited, "")
       Return Nothing
     End Try
   End Function

@@ -297,7 +297,7 @@ Partial Public Class clsDataSQLTools
 
 			Dim intCnnWasOpenedBeforeCallingThisProc As CnnOpenRetEnum = OpenCnn(cnn)
 
-			dt_child = clsDataSQLTools.GetDataTable(cnn, strSQL, , , strChildTblName)
+			dt_child = clsDataSQLTools.GetDataTable(cnn, strSQL, , , strChildTblName, blnGetShemaOnly:=True)
 
 			Try
 				icFieldOrdinal = dt_child.Columns(strChildFldName).Ordinal
