@@ -2,6 +2,10 @@ Imports System.Data.Common
 Imports System.Data.Odbc
 Imports System.IO
 
+' Error windows are found through Application.OpenForms, which all threads share, so the tests run
+' one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' A fresh database file, reached through the Access ODBC stand-in (stubs/access-odbc), in its own
 ''' temp folder: tables Art and Pos with a few rows. Used as an xunit class fixture, so each test
@@ -45,16 +49,19 @@ Public Class TestAccessDb
     ''' <summary>
     ''' Answers each error window (frmErrorDisplay, modal) that opens while the returned timer runs,
     ''' typing its OK-protection code, and keeps its text in lstTexts. A Forms timer on the test
-    ''' thread ticks inside the window's own message loop.
+    ''' thread ticks inside the window's own message loop. A window that stays open is closed without
+    ''' its code, so a test fails rather than hangs.
     ''' </summary>
     Public Shared Function AnswerErrorWindows(lstTexts As List(Of String)) As Timer
+        Dim lstSeen As New List(Of Form)
         Dim tmr As New Timer With {.Interval = 100}
         AddHandler tmr.Tick, Sub()
-                                 For Each frm As frmErrorDisplay In Application.OpenForms.OfType(Of frmErrorDisplay).ToList
+                                 For Each frm As frmErrorDisplay In Application.OpenForms.OfType(Of frmErrorDisplay).Where(Function(f) f.Visible).ToList
+                                     If lstSeen.Contains(frm) Then frm.Dispose() : Continue For
+                                     lstSeen.Add(frm)
                                      lstTexts.Add(frm.Controls("txtErrorString").Text)
                                      frm.Controls("txtOkProtectionCodeInp").Text = frm.OkProtectionCode
                                      DirectCast(frm.Controls("btnOK"), Button).PerformClick()
-                                     If frm.Visible Then frm.Dispose()
                                  Next
                              End Sub
         tmr.Start()

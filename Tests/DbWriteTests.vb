@@ -1,0 +1,112 @@
+Imports System.Data.Common
+
+Public Class DbWriteTests
+    Implements IClassFixture(Of TestAccessDb)
+
+    Private ReadOnly _db As TestAccessDb
+
+    Public Sub New(db As TestAccessDb)
+        _db = db
+    End Sub
+
+    ' T7: inserts with each key mode, then update and delete, as name/value pairs on the Access file.
+    <Fact>
+    Public Sub InsertsWithEachKeyModeUpdatesAndDeletes()
+        Using cnn As DbConnection = _db.Open()
+            Dim objAuto As Object = clsDataSQLTools.InsertRecordToDB(cnn, New Object() {"Name", "Dattel", "Preis", 4.0}, "Art",
+                                                                    clsDataSQLTools.PrimKeyFldValueGenModeEnum.DBAutoVal, "ID")
+            Assert.Equal(clsDataSQLTools.DLookup(cnn, "SELECT ID FROM Art WHERE Name='Dattel'"), objAuto)
+            Assert.Equal(CInt(objAuto), clsDataSQLTools.GetDBLastIdentity(cnn))
+            Dim objMax As Object = clsDataSQLTools.InsertRecordToDB(cnn, New Object() {"Name", "Feige"}, "Art",
+                                                                   clsDataSQLTools.PrimKeyFldValueGenModeEnum.MaxPlusX, "ID")
+            Assert.Equal(CInt(objAuto) + 1, CInt(objMax))
+            Assert.Equal(50, clsDataSQLTools.InsertRecordToDB(cnn, New Object() {"ID", 50, "Name", "Guave"}, "Art",
+                                                              clsDataSQLTools.PrimKeyFldValueGenModeEnum.ValueGiven, "ID"))
+            Assert.Equal(1001, clsToolsDiv.GetNewIDNum(cnn, "ID", "Art", "", 1001))
+            Assert.Equal(51, clsToolsDiv.GetNewIDNum(cnn, "ID", "Art"))
+
+            Assert.Equal(1, clsDataSQLTools.UpdateRecordToDB(cnn, New Object() {"Preis", 6.5, "Menge", DBNull.Value}, "Art", "ID", 50))
+            Assert.Equal({6.5, DBNull.Value}, clsDataSQLTools.GetRecAsDataTableByReader(cnn, "Art", "ID", 50, "Preis, Menge").Rows(0).ItemArray)
+            Assert.Equal(1, clsDataSQLTools.DeleteRecordInDB(cnn, "Art", "ID", objMax))
+            Assert.False(clsDataSQLTools.RecordExists(cnn, "Art", "Name='Feige'"))
+        End Using
+    End Sub
+
+    ' T7: the DataRow forms write a row and take back what the database set.
+    <Fact>
+    Public Sub WritesDataRowsAndSyncsThemBack()
+        Using cnn As DbConnection = _db.Open()
+            Dim dt As DataTable = clsDataSQLTools.GetDataTable(cnn, "Art", "ID <= 3")
+            Dim drNew As DataRow = dt.NewRow
+            drNew("Name") = "Mango"
+            dt.Rows.Add(drNew)
+            Dim objID As Object = clsDataSQLTools.InsertRecordToDB(cnn, drNew, "Art", clsDataSQLTools.PrimKeyFldValueGenModeEnum.DBAutoVal, "ID",
+                                                                  SkipColumnNameList:=New List(Of String) From {"Menge"},
+                                                                  blnSetInsertedIdValue:=True, blnSyncDataRowToDBValuesAfterIns:=True)
+            Assert.Equal(objID, drNew("ID"))
+            Assert.Equal(5, drNew("Menge"))
+            drNew.AcceptChanges()
+
+            drNew("Preis") = 7.25
+            Assert.Equal(1, clsDataSQLTools.UpdateRecordToDB(cnn, drNew, "Art", "ID"))
+            Assert.Equal(7.25, clsDataSQLTools.DLookup(cnn, "Art", "Preis", "ID", objID))
+            clsDataSQLTools.SQLAction(cnn, "UPDATE Art SET Menge = 8 WHERE ID = " & CInt(objID))
+            Assert.Equal(1, clsDataSQLTools.SyncDataRowToDBValues(cnn, drNew, "Art", "ID"))
+            Assert.Equal(8, drNew("Menge"))
+
+            drNew.Delete()
+            Assert.Equal(1, clsDataSQLTools.DeleteRecordInDB(cnn, drNew, "Art", "ID"))
+            Assert.False(clsDataSQLTools.RecordExists(cnn, "Art", "Name='Mango'"))
+        End Using
+    End Sub
+
+    ' T7: SaveDataTableToDB writes what the permission allows and leaves the rest pending.
+    <Fact>
+    Public Sub SaveDataTableToDBRefusesWhatThePermissionLacks()
+        Using cnn As DbConnection = _db.Open()
+            Dim dt As DataTable = clsDataSQLTools.GetDataTable(cnn, "Art", "ID <= 3", blnFillShema:=True)
+            dt.Rows.Find(1)("Preis") = 1.75
+            Dim drBirne As DataRow = dt.Rows.Find(2)
+            drBirne.Delete()
+            Dim drNew As DataRow = dt.NewRow
+            drNew("Name") = "Quitte"
+            dt.Rows.Add(drNew)
+
+            Dim blnError, blnPermMissing As Boolean
+            Dim intDel, intIns, intUpd As Integer
+            clsDataSQLTools.SaveDataTableToDB(cnn, dt, clsEnums.PermValEnum.permVal_EditAdd, "Art", "ID", clsDataSQLTools.PrimKeyFldValueGenModeEnum.DBAutoVal,
+                                              blnError:=blnError, blnPermMissing:=blnPermMissing, blnShowPermMissingMsg:=False,
+                                              intCntDel:=intDel, intCntIns:=intIns, intCntUpd:=intUpd)
+            Assert.False(blnError)
+            Assert.True(blnPermMissing)
+            Assert.Equal({0, 1, 1}, {intDel, intIns, intUpd})
+            Assert.True(clsDataSQLTools.RecordExists(cnn, "Art", "ID", CObj(2)))
+            Assert.Equal(DataRowState.Deleted, drBirne.RowState)
+            Assert.Equal(1.75, clsDataSQLTools.DLookup("Preis", "Art", "ID=1", cnn))
+            Assert.Equal("Quitte", clsDataSQLTools.DLookup(cnn, "Art", "Name", "ID", drNew("ID")))
+        End Using
+    End Sub
+
+    ' Error paths the writing jobs rest on: a failed insert is rethrown without a window when the
+    ' caller asks so (as SaveDataTableToDB does), and handed back through ex; an update or delete
+    ' without any criterion is refused.
+    <Fact>
+    Public Sub FailedOrUnguardedWritesChangeNothing()
+        Dim lstWindows As New List(Of String)
+        Using cnn As DbConnection = _db.Open(), tmr As Timer = TestAccessDb.AnswerErrorWindows(lstWindows)
+            Dim intCount As Integer = clsDataSQLTools.CountRec(cnn, "Art", "")
+            Dim exOut As Exception = Nothing
+            Dim exThrown As Exception = Assert.ThrowsAny(Of Exception)(
+                Sub() clsDataSQLTools.InsertRecordToDB(cnn, New Object() {"Name", DBNull.Value}, "Art", clsDataSQLTools.PrimKeyFldValueGenModeEnum.DBAutoVal, "ID",
+                                                       clsErrHandler.ExHandlingModeEnum.StdExecRaiseOnly, exOut))
+            Assert.Same(exThrown, exOut)
+            Assert.Empty(lstWindows)
+
+            Assert.Equal(-1, clsDataSQLTools.UpdateRecordToDB(cnn, New Object() {"Preis", 0}, "Art"))
+            Assert.Equal(-1, clsDataSQLTools.DeleteRecordInDB(cnn, "Art"))
+            Assert.Equal(2, lstWindows.Count)
+            Assert.Equal(intCount, clsDataSQLTools.CountRec(cnn, "Art", ""))
+            Assert.False(clsDataSQLTools.RecordExists(cnn, "Art", "Preis = 0"))
+        End Using
+    End Sub
+End Class
