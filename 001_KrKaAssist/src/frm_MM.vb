@@ -6,7 +6,8 @@ Imports System.IO
 
 ''' <summary>
 ''' Main form of the assistant; binds the progress label and path box to its own properties through
-''' PropertyChanged.
+''' PropertyChanged and the events DBFullPathChanged and CurIKProgressInfoChanged (Mono's binding
+''' listens only to the latter).
 ''' </summary>
 Public Class frm_MM
     Implements INotifyPropertyChanged
@@ -27,8 +28,10 @@ Public Class frm_MM
             ' The event name must match the property name used in DataBindings.Add, or the bound
             ' text box never updates.
             RaiseEvent PropertyChanged(Me, New PropertyChangedEventArgs("DBFullPath"))
+            RaiseEvent DBFullPathChanged(Me, EventArgs.Empty)
         End Set
     End Property
+    Public Event DBFullPathChanged As EventHandler
 
     Public Event PropertyChanged(sender As Object, e As PropertyChangedEventArgs) Implements INotifyPropertyChanged.PropertyChanged
 
@@ -209,8 +212,10 @@ Public Class frm_MM
             _CurIKProgressInfo = value
             ' Same rule: "CurIKProgressInfo" must match the binding on lblCurIKProgressInfo.
             RaiseEvent PropertyChanged(Me, New PropertyChangedEventArgs("CurIKProgressInfo"))
+            RaiseEvent CurIKProgressInfoChanged(Me, EventArgs.Empty)
         End Set
     End Property
+    Public Event CurIKProgressInfoChanged As EventHandler
 
     Private Sub btnCheckExistIK_Click(sender As Object, e As EventArgs) Handles btnCheckExistIK.Click
         Dim sInvalidList As String = ""
