@@ -3,9 +3,6 @@ Imports System.IO
 Imports System.Reflection
 Imports KrKaAssist
 
-' The tests show forms and answer them through Application.OpenForms, which every thread shares.
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
-
 ''' <summary>
 ''' K1-K6 through frm_MM's own handlers, on a fresh database file made from SBMainDB.sql where the
 ''' setting SBMainDB (Tests/App.config) points. A Forms timer answers each message box (Yes only for
