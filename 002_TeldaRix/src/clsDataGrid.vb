@@ -47,4 +47,17 @@ Public Class clsDataGrid
         dgv.AlternatingRowsDefaultCellStyle.BackColor = Color.FromArgb(240, 245, 255)
     End Sub
 
+    ''' <summary>
+    ''' Sizes every column by intAutoSizeMode once, then keeps each width within intMinWidth and
+    ''' intMaxWidth.
+    ''' </summary>
+    Public Shared Sub AutoResizeColumsOnMinMaxWidth(ByVal dgv As DataGridView,
+                                                    ByVal intAutoSizeMode As DataGridViewAutoSizeColumnMode,
+                                                    ByVal intMinWidth As Integer, ByVal intMaxWidth As Integer)
+        For Each col As DataGridViewColumn In dgv.Columns
+            dgv.AutoResizeColumn(col.Index, intAutoSizeMode)
+            col.Width = Math.Min(Math.Max(col.Width, intMinWidth), intMaxWidth)
+        Next
+    End Sub
+
 End Class

@@ -30,9 +30,9 @@ Public Class clsWebClient
     Private _DownLoadError As Boolean = False
 
     <ComVisible(True)> _
-    Public ReadOnly Property DownloadedString() As Boolean
+    Public ReadOnly Property DownloadedString() As String
         Get
-            Return CBool(_DownloadedString)
+            Return _DownloadedString
         End Get
     End Property
     Private _DownloadedString As String = ""

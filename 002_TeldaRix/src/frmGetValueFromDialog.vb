@@ -629,7 +629,7 @@ Public Class frmGetValueFromDialog
                 End If
             Next
 
-            strBooleanFilter = clsString.CutString(strBooleanFilter, " OR ", clsEnums.CutStringLeftRightEnum.cutRight)
+            strBooleanFilter = clsString.CutString(strBooleanFilter, " OR ", clsEnums.CutStringLeftRightEnum.CutStringLeft)
 
             Return strBooleanFilter
         Catch ex As Exception

@@ -1,0 +1,71 @@
+Imports System.Data.Common
+
+''' <summary>
+''' Data manager of frmDataGridEditorBasic: holds the database table shown in the grid and writes
+''' its new, changed and deleted rows back through clsDataSQLTools.SaveDataTableToDB.
+''' </summary>
+Public Class clsDataMgrUI
+
+    Private _cnn As DbConnection
+    Private _dgv As DataGridView
+    Private _dt As DataTable
+
+    ''' <summary>
+    ''' Reads the table strTblName with its primary key and shows it in dgv. A key that the database
+    ''' fills itself counts down from -1 in new rows until they are saved.
+    ''' </summary>
+    Public Sub LoadTable(ByVal cnn As DbConnection, ByVal dgv As DataGridView, ByVal strTblName As String)
+        _cnn = cnn
+        _dgv = dgv
+        _dt = clsDataSQLTools.GetDataTableByReader(cnn, strTblName)
+        clsDataSQLTools.SetDataTablePrimKey(cnn, _dt, strTblName)
+        Call (New clsDataSQLTools).SetAutoIncrementOnTblPrimKeyFld(_dt, -1, -1)
+        _dgv.DataSource = _dt
+    End Sub
+
+    ''' <summary>
+    ''' Adds a row and makes it the grid's current row, to be filled in the grid.
+    ''' </summary>
+    Public Sub NewRecord()
+        _dgv.BindingContext(_dgv.DataSource).AddNew()
+    End Sub
+
+    ''' <summary>
+    ''' Marks dr deleted; without dr the row of the grid at intRowIdx, or the current row for -1.
+    ''' </summary>
+    Public Sub DeleteRecord(ByVal dr As DataRow, ByVal intRowIdx As Integer)
+        Try
+            If dr Is Nothing Then
+                Dim dgvRow As DataGridViewRow = If(intRowIdx < 0, _dgv.CurrentRow, _dgv.Rows(intRowIdx))
+                dr = CType(dgvRow.DataBoundItem, DataRowView).Row
+            End If
+            dr.Delete()
+        Catch ex As Exception
+            clsErrHandler.DisplayError(ex)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Writes all changes of the table to the database, first ending the edit in the grid when
+    ''' blnEndEditFirst is set. Database keys of new rows come back into the rows.
+    ''' </summary>
+    Public Sub SaveToDB(ByVal blnEndEditFirst As Boolean)
+        If blnEndEditFirst Then
+            _dgv.EndEdit()
+            _dgv.BindingContext(_dgv.DataSource).EndCurrentEdit()
+        End If
+        clsDataSQLTools.SaveDataTableToDB(_cnn, _dt, clsEnums.PermValEnum.permVal_EditAddDelete, _dt.TableName, "",
+                                          If(_dt.PrimaryKey(0).AutoIncrement, clsDataSQLTools.PrimKeyFldValueGenModeEnum.DBAutoVal,
+                                                                              clsDataSQLTools.PrimKeyFldValueGenModeEnum.ValueGiven))
+    End Sub
+
+    ''' <summary>
+    ''' Drops the edit in the grid and every change since the last load or save.
+    ''' </summary>
+    Public Sub RejectAllChanges()
+        _dgv.CancelEdit()
+        _dgv.BindingContext(_dgv.DataSource).CancelCurrentEdit()
+        _dt.RejectChanges()
+    End Sub
+
+End Class

@@ -1,0 +1,103 @@
+Imports System.Net
+Imports System.Net.Sockets
+
+' Forms tests share Application.OpenForms and answer dialogs from timers: one test at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Answers a modal dialog from a WinForms timer on the test thread, once the first open form that
+''' fits is there; one that the answer leaves open is disposed at the next tick, so a failing test
+''' fails and does not hang. The timer gives up after 20 s without such a form.
+''' </summary>
+Public Module FormAnswer
+    Public Sub AnswerForm(Of T As Form)(ByVal answer As Action(Of T))
+        AnswerForm(Function(f) TypeOf f Is T, Sub(f) answer(DirectCast(f, T)))
+    End Sub
+
+    Public Sub AnswerForm(ByVal fits As Func(Of Form, Boolean), ByVal answer As Action(Of Form))
+        Dim frmSeen As Form = Nothing
+        Dim intTicks As Integer = 0
+        Dim tmr As New Timer With {.Interval = 200}
+        AddHandler tmr.Tick, Sub()
+                                 intTicks += 1
+                                 Dim frm As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Visible AndAlso fits(f))
+                                 If frm Is Nothing Then
+                                     If intTicks > 100 Then tmr.Stop()
+                                     Return
+                                 End If
+                                 If frm Is frmSeen Then tmr.Stop() : frm.Dispose() : Return
+                                 frmSeen = frm
+                                 answer(frm)
+                                 If Not frm.Visible OrElse frm.IsDisposed Then tmr.Stop()
+                             End Sub
+        tmr.Start()
+    End Sub
+
+    ''' <summary>
+    ''' The control named strName anywhere on frm.
+    ''' </summary>
+    Public Function Ctl(Of T As Control)(ByVal frm As Control, ByVal strName As String) As T
+        Return DirectCast(frm.Controls.Find(strName, True).Single, T)
+    End Function
+
+    ''' <summary>
+    ''' Lets the message loop run until done() or strTimeout_s seconds pass.
+    ''' </summary>
+    Public Function PumpUntil(ByVal done As Func(Of Boolean), Optional ByVal intTimeout_s As Integer = 20) As Boolean
+        Dim dtmEnd As Date = Now.AddSeconds(intTimeout_s)
+        Do Until done() OrElse Now > dtmEnd
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+        Return done()
+    End Function
+End Module
+
+''' <summary>
+''' A Python server (SMTP receiver, web server) on 127.0.0.1 and a free port, with what it prints.
+''' </summary>
+Public Class LocalServer
+    Implements IDisposable
+    Public ReadOnly Port As Integer
+    Private ReadOnly _prc As Process
+    Private ReadOnly _sbOut As New Text.StringBuilder
+
+    ''' <param name="strArgs">python3 arguments; {0} stands for the port.</param>
+    Public Sub New(ByVal strArgs As String)
+        Dim lsn As New TcpListener(IPAddress.Loopback, 0)
+        lsn.Start() : Port = CType(lsn.LocalEndpoint, IPEndPoint).Port : lsn.Stop()
+        _prc = New Process With {.StartInfo = New ProcessStartInfo("python3", "-u " & String.Format(strArgs, Port)) With {
+            .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}}
+        AddHandler _prc.OutputDataReceived, Sub(s, e)
+                                                 SyncLock _sbOut
+                                                     _sbOut.AppendLine(e.Data)
+                                                 End SyncLock
+                                             End Sub
+        _prc.Start()
+        _prc.BeginOutputReadLine() : _prc.BeginErrorReadLine()
+        Assert.True(PumpUntil(Function() CanConnect(), 10), "server did not start: " & strArgs)
+    End Sub
+
+    Private Function CanConnect() As Boolean
+        Try
+            Using c As New TcpClient("127.0.0.1", Port)
+                Return True
+            End Using
+        Catch ex As SocketException
+            Return False
+        End Try
+    End Function
+
+    Public ReadOnly Property Output As String
+        Get
+            SyncLock _sbOut
+                Return _sbOut.ToString
+            End SyncLock
+        End Get
+    End Property
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If Not _prc.HasExited Then _prc.Kill()
+        _prc.WaitForExit(5000)
+    End Sub
+End Class
