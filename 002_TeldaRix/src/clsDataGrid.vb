@@ -11,7 +11,8 @@ Public Class clsDataGrid
     ''' Index of the first visible column in display order, -1 when none is visible.
     ''' </summary>
     Public Shared Function GetFirstVisibleColumnIdx(ByVal dgv As DataGridView) As Integer
-        Dim col As DataGridViewColumn = dgv.Columns.GetFirstColumn(DataGridViewElementStates.Visible)
+        ' Mono's Columns.GetFirstColumn finds no column, so the visible ones are ordered here.
+        Dim col As DataGridViewColumn = dgv.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).OrderBy(Function(c) c.DisplayIndex).FirstOrDefault
         Return If(col Is Nothing, -1, col.Index)
     End Function
 

@@ -275,7 +275,8 @@ Public Class frmGetValueFromDialog
                 strFilter = Replace(strFilter, "*", "%")
                 strSQL = strSQL & " WHERE " & strFilter
             End If
-            _dt = clsDataSQLTools.GetDataTableByReader(cnn, strSQL)
+            ' Named, since the DataView below takes a new table only when it has a name.
+            _dt = clsDataSQLTools.GetDataTableByReader(cnn, strSQL, strTableName:="A")
         End If
 
         ' The one DataView is kept and only its table is swapped, so the BindingSource stays bound

@@ -1,3 +1,4 @@
+Imports System.Data.Odbc
 Imports System.Net
 Imports System.Net.Sockets
 
@@ -5,30 +6,36 @@ Imports System.Net.Sockets
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' Answers a modal dialog from a WinForms timer on the test thread, once the first open form that
-''' fits is there; one that the answer leaves open is disposed at the next tick, so a failing test
-''' fails and does not hang. The timer gives up after 20 s without such a form.
+''' Answers modal dialogs from a WinForms timer on the test thread: the first open form that fits,
+''' or with blnEvery each one. A form still open at the next tick is disposed, and an exception in
+''' the answer disposes it too, so a failing test fails and does not hang. The timer gives up after
+''' 20 s without a form to answer.
 ''' </summary>
-Public Module FormAnswer
-    Public Sub AnswerForm(Of T As Form)(ByVal answer As Action(Of T))
-        AnswerForm(Function(f) TypeOf f Is T, Sub(f) answer(DirectCast(f, T)))
+Public Module FormsHelpers
+    Public Sub AnswerForm(Of T As Form)(ByVal answer As Action(Of T), Optional ByVal blnEvery As Boolean = False)
+        AnswerForm(Function(f) TypeOf f Is T, Sub(f) answer(DirectCast(f, T)), blnEvery)
     End Sub
 
-    Public Sub AnswerForm(ByVal fits As Func(Of Form, Boolean), ByVal answer As Action(Of Form))
+    Public Sub AnswerForm(ByVal fits As Func(Of Form, Boolean), ByVal answer As Action(Of Form), Optional ByVal blnEvery As Boolean = False)
         Dim frmSeen As Form = Nothing
         Dim intTicks As Integer = 0
         Dim tmr As New Timer With {.Interval = 200}
         AddHandler tmr.Tick, Sub()
                                  intTicks += 1
-                                 Dim frm As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Visible AndAlso fits(f))
+                                 If frmSeen IsNot Nothing AndAlso Not frmSeen.IsDisposed AndAlso frmSeen.Visible Then frmSeen.Dispose()
+                                 If frmSeen IsNot Nothing AndAlso Not blnEvery Then tmr.Stop() : Return
+                                 Dim frm As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Visible AndAlso f IsNot frmSeen AndAlso fits(f))
                                  If frm Is Nothing Then
                                      If intTicks > 100 Then tmr.Stop()
                                      Return
                                  End If
-                                 If frm Is frmSeen Then tmr.Stop() : frm.Dispose() : Return
                                  frmSeen = frm
-                                 answer(frm)
-                                 If Not frm.Visible OrElse frm.IsDisposed Then tmr.Stop()
+                                 intTicks = 0
+                                 Try
+                                     answer(frm)
+                                 Catch ex As Exception
+                                     frm.Dispose()
+                                 End Try
                              End Sub
         tmr.Start()
     End Sub
@@ -50,6 +57,23 @@ Public Module FormAnswer
             Threading.Thread.Sleep(20)
         Loop
         Return done()
+    End Function
+
+    ''' <summary>
+    ''' An open connection to a new database file through the Access ODBC stand-in, with the
+    ''' statements run on it; the file is deleted when the connection is disposed.
+    ''' </summary>
+    Public Function NewAccessDb(ByVal ParamArray strSQL() As String) As OdbcConnection
+        Dim strFile As String = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName() & ".mdb")
+        Dim cnn As New OdbcConnection("Driver={Microsoft Access Driver (*.mdb)};Dbq=" & strFile & ";")
+        AddHandler cnn.Disposed, Sub() IO.File.Delete(strFile)
+        cnn.Open()
+        For Each strStmt As String In strSQL
+            Using cmd As New OdbcCommand(strStmt, cnn)
+                cmd.ExecuteNonQuery()
+            End Using
+        Next
+        Return cnn
     End Function
 End Module
 
