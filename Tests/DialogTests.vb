@@ -3,14 +3,20 @@
 ''' The list dialog's search filters on every visible column of the first visible column's type.
 ''' </summary>
 Public Class DialogTests
+    Implements IDisposable
     Private _strErr As String = ""
     Private _strNamesLeft As String = ""
+    Private ReadOnly _tmrErr As Timer
 
     Public Sub New()
-        AnswerForm(Of frmErrorDisplay)(Sub(frm)
+        _tmrErr = AnswerForm(Of frmErrorDisplay)(Sub(frm)
                                            _strErr &= Ctl(Of TextBox)(frm, "txtErrorString").Text
                                            Ctl(Of Button)(frm, "btnOK").PerformClick()
                                        End Sub, blnEvery:=True)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        _tmrErr.Dispose()
     End Sub
 
     ''' <summary>

@@ -9,14 +9,14 @@ Imports System.Net.Sockets
 ''' Answers modal dialogs from a WinForms timer on the test thread: the first open form that fits,
 ''' or with blnEvery each one. A form still open at the next tick is disposed, and an exception in
 ''' the answer disposes it too, so a failing test fails and does not hang. The timer gives up after
-''' 20 s without a form to answer.
+''' 20 s without a form to answer; dispose it to stop it sooner.
 ''' </summary>
 Public Module FormsHelpers
-    Public Sub AnswerForm(Of T As Form)(ByVal answer As Action(Of T), Optional ByVal blnEvery As Boolean = False)
-        AnswerForm(Function(f) TypeOf f Is T, Sub(f) answer(DirectCast(f, T)), blnEvery)
-    End Sub
+    Public Function AnswerForm(Of T As Form)(ByVal answer As Action(Of T), Optional ByVal blnEvery As Boolean = False) As Timer
+        Return AnswerForm(Function(f) TypeOf f Is T, Sub(f) answer(DirectCast(f, T)), blnEvery)
+    End Function
 
-    Public Sub AnswerForm(ByVal fits As Func(Of Form, Boolean), ByVal answer As Action(Of Form), Optional ByVal blnEvery As Boolean = False)
+    Public Function AnswerForm(ByVal fits As Func(Of Form, Boolean), ByVal answer As Action(Of Form), Optional ByVal blnEvery As Boolean = False) As Timer
         Dim frmSeen As Form = Nothing
         Dim intTicks As Integer = 0
         Dim tmr As New Timer With {.Interval = 200}
@@ -38,7 +38,8 @@ Public Module FormsHelpers
                                  End Try
                              End Sub
         tmr.Start()
-    End Sub
+        Return tmr
+    End Function
 
     ''' <summary>
     ''' The control named strName anywhere on frm.

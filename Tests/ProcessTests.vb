@@ -15,8 +15,10 @@ Public Class ProcessTests
             Assert.Equal(0, clsDiagnostics.StartProcess("/bin/sh", "-c ""echo %T22_WERT% > '" & strFile & "'""", clsDiagnostics.ProcessWindowStyleEnum.windowStyle_Hidden, 0))
             Assert.Equal("aus T22", File.ReadAllText(strFile).Trim)
 
-            Dim intId As Integer = clsDiagnostics.StartProcess("/bin/sleep", "1")
-            Assert.Equal("sleep", Process.GetProcessById(intId).ProcessName)
+            File.Delete(strFile)
+            Dim intId As Integer = clsDiagnostics.StartProcess("/bin/sh", "-c ""echo $$ > '" & strFile & "'""")
+            Assert.True(PumpUntil(Function() File.Exists(strFile) AndAlso File.ReadAllText(strFile).EndsWith(vbLf), 5))
+            Assert.Equal(intId.ToString, File.ReadAllText(strFile).Trim)
 
             Dim strErr As String = ""
             AnswerForm(Of frmErrorDisplay)(Sub(frm)

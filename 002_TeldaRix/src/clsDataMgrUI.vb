@@ -12,22 +12,29 @@ Public Class clsDataMgrUI
 
     ''' <summary>
     ''' Reads the table strTblName with its primary key and shows it in dgv. A key that the database
-    ''' fills itself counts down from -1 in new rows until they are saved.
+    ''' fills itself (AutoIncrement) is left out of the insert and read back on saving.
     ''' </summary>
     Public Sub LoadTable(ByVal cnn As DbConnection, ByVal dgv As DataGridView, ByVal strTblName As String)
         _cnn = cnn
         _dgv = dgv
         _dt = clsDataSQLTools.GetDataTableByReader(cnn, strTblName)
         clsDataSQLTools.SetDataTablePrimKey(cnn, _dt, strTblName)
-        Call (New clsDataSQLTools).SetAutoIncrementOnTblPrimKeyFld(_dt, -1, -1)
         _dgv.DataSource = _dt
     End Sub
 
     ''' <summary>
-    ''' Adds a row and makes it the grid's current row, to be filled in the grid.
+    ''' Adds a row to the table, its key from AutoIncrement, and makes it the grid's current row, to
+    ''' be filled in the grid.
     ''' </summary>
     Public Sub NewRecord()
-        _dgv.BindingContext(_dgv.DataSource).AddNew()
+        Try
+            Dim dr As DataRow = _dt.NewRow
+            _dt.Rows.Add(dr)
+            Dim dgvRow As DataGridViewRow = _dgv.Rows.Cast(Of DataGridViewRow).First(Function(r) TypeOf r.DataBoundItem Is DataRowView AndAlso CType(r.DataBoundItem, DataRowView).Row Is dr)
+            clsDataGrid.SelectSpecificRow(_dgv, dgvRow.Index, dgvRow)
+        Catch ex As Exception
+            clsErrHandler.DisplayError(ex)
+        End Try
     End Sub
 
     ''' <summary>
@@ -39,6 +46,9 @@ Public Class clsDataMgrUI
                 Dim dgvRow As DataGridViewRow = If(intRowIdx < 0, _dgv.CurrentRow, _dgv.Rows(intRowIdx))
                 dr = CType(dgvRow.DataBoundItem, DataRowView).Row
             End If
+            ' Mono's grid would keep a cell of the deleted row as its current cell and fail on the
+            ' next move, so the grid is left without one.
+            _dgv.CurrentCell = Nothing
             dr.Delete()
         Catch ex As Exception
             clsErrHandler.DisplayError(ex)

@@ -1,0 +1,54 @@
+Imports System.Data.Odbc
+
+''' <summary>
+''' T27: the grid editor's buttons, through clsDataMgrUI, write new, changed and deleted rows to the
+''' database; its cancel button restores the grid.
+''' </summary>
+Public Class GridEditorTests
+    Private Function Names(ByVal cnn As OdbcConnection) As String
+        Using cmd As New OdbcCommand("SELECT ID, Name FROM Farbe ORDER BY ID", cnn), rdr = cmd.ExecuteReader
+            Dim lst As New List(Of String)
+            While rdr.Read
+                lst.Add(rdr(0) & "=" & rdr(1))
+            End While
+            Return String.Join(",", lst)
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub NewEditDeleteSaveReachDatabaseAndCancelRestores()
+        Using cnn = NewAccessDb("CREATE TABLE Farbe (ID INTEGER PRIMARY KEY AUTOINCREMENT, Name TEXT(50))",
+                                "INSERT INTO Farbe (Name) VALUES ('Rot'), ('Grün'), ('Blau')")
+            Dim frm As New frmDataGridEditorBasic
+            Dim strErr As String = ""
+            Dim tmrErr As Timer = AnswerForm(Of frmErrorDisplay)(Sub(f)
+                                                                     strErr &= Ctl(Of TextBox)(f, "txtErrorString").Text
+                                                                     f.Dispose()
+                                                                 End Sub, blnEvery:=True)
+            Try
+                frm.DataMgr.LoadTable(cnn, frm.dgvMyGrid, "Farbe")
+                frm.Show()
+                Dim dgv As DataGridView = frm.dgvMyGrid
+                dgv.Rows(0).Cells("Name").Value = "Rosa"
+                dgv.CurrentCell = dgv.Rows(2).Cells("Name")
+                frm.btnDeleteRecord.PerformClick()
+                frm.btnNewRecord.PerformClick()
+                dgv.CurrentRow.Cells("Name").Value = "Gelb"
+                frm.btnSaveToDatabase.PerformClick()
+                Assert.Equal("", strErr)
+                Assert.Equal("1=Rosa,2=Grün,4=Gelb", Names(cnn))
+                Assert.Equal("1=Rosa,2=Grün,4=Gelb", String.Join(",", dgv.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) r.Cells("ID").Value & "=" & r.Cells("Name").Value)))
+
+                dgv.Rows(1).Cells("Name").Value = "Weiß"
+                frm.btnDeleteRecord.PerformClick()
+                frm.btnRejectAllChanges.PerformClick()
+                frm.btnSaveToDatabase.PerformClick()
+                Assert.Equal("1=Rosa,2=Grün,4=Gelb", String.Join(",", dgv.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) r.Cells("ID").Value & "=" & r.Cells("Name").Value)))
+                Assert.Equal("1=Rosa,2=Grün,4=Gelb", Names(cnn))
+            Finally
+                tmrErr.Dispose()
+                frm.Dispose()
+            End Try
+        End Using
+    End Sub
+End Class
