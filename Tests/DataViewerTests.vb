@@ -12,6 +12,12 @@ Public Class DataViewerTests
         Using cnn = NewAccessDb("CREATE TABLE Artikel (ID INTEGER PRIMARY KEY, Name TEXT(200), Preis DOUBLE, Stand DATETIME)",
                                 "INSERT INTO Artikel VALUES (1, 'Schraube; M4', 0.25, '2024-05-01 08:30:00'), (2, '" & strLong & "', 12, NULL)")
             Dim frm As New frmDataViewer With {.Cnn = cnn, .SQLSelect = " select * from Artikel ORDER BY ID" & vbCrLf}
+            Dim intMsgs As Integer = 0
+            Dim tmrMsg As Timer = AnswerForm(Function(f) TypeOf f Is frmErrorDisplay OrElse f.GetType.Name = "MessageBoxForm",
+                                             Sub(f)
+                                                 intMsgs += 1
+                                                 f.Dispose()
+                                             End Sub, blnEvery:=True)
             Try
                 frm.ShowDataGrid()
                 Dim dgv As DataGridView = Ctl(Of DataGridView)(frm, "dgv1")
@@ -29,10 +35,32 @@ Public Class DataViewerTests
                 Assert.Equal("ID;Name;Preis;Stand" & vbCrLf &
                              "1;Schraube  M4;0.25;2024-05-01 08:30:00" & vbCrLf &
                              "2;" & strLong & ";12;" & vbCrLf, File.ReadAllText(strFile))
+                Assert.Equal(0, intMsgs)
             Finally
+                tmrMsg.Dispose()
                 frm.Dispose()
                 File.Delete(strFile)
             End Try
         End Using
+    End Sub
+    <Fact>
+    Public Sub CsvQuotesTextDoublingQualifierAndAppendsWithoutDeletedRows()
+        Dim dt As New DataTable
+        dt.Columns.Add("Text", GetType(String)) : dt.Columns.Add("Betrag", GetType(Decimal)) : dt.Columns.Add("Tag", GetType(Date))
+        dt.Rows.Add("weg", 1D, Now)
+        dt.AcceptChanges()
+        dt.Rows(0).Delete()
+        dt.Rows.Add("sagt ""Hallo""" & vbCrLf & "; zwei", 1234.5D, #5/1/2024#)
+        dt.Rows.Add(DBNull.Value, DBNull.Value, DBNull.Value)
+        Dim strFile As String = Path.GetTempFileName()
+        Try
+            File.WriteAllText(strFile, "alt" & vbCrLf)
+            Assert.Equal(2, clsCSV.DataTableToCSVFile(dt, strFile, ";", ",", """", "dd.MM.yyyy", False, False, "utf-8", True, "NULL"))
+            Assert.Equal("alt" & vbCrLf &
+                         """sagt """"Hallo""""" & vbCrLf & "; zwei"";1234,5;01.05.2024" & vbCrLf &
+                         "NULL;NULL;NULL" & vbCrLf, File.ReadAllText(strFile))
+        Finally
+            File.Delete(strFile)
+        End Try
     End Sub
 End Class

@@ -7,9 +7,9 @@ Imports System.Net.Sockets
 
 ''' <summary>
 ''' Answers modal dialogs from a WinForms timer on the test thread: the first open form that fits,
-''' or with blnEvery each one. A form still open at the next tick is disposed, and an exception in
-''' the answer disposes it too, so a failing test fails and does not hang. The timer gives up after
-''' 20 s without a form to answer; dispose it to stop it sooner.
+''' or with blnEvery each one. While it is still open at a later tick, the last form opened is
+''' closed, one a tick, and an exception in the answer disposes it, so a failing test fails and does
+''' not hang. The timer gives up after 20 s without a form to answer; dispose it to stop it sooner.
 ''' </summary>
 Public Module FormsHelpers
     Public Function AnswerForm(Of T As Form)(ByVal answer As Action(Of T), Optional ByVal blnEvery As Boolean = False) As Timer
@@ -22,7 +22,13 @@ Public Module FormsHelpers
         Dim tmr As New Timer With {.Interval = 200}
         AddHandler tmr.Tick, Sub()
                                  intTicks += 1
-                                 If frmSeen IsNot Nothing AndAlso Not frmSeen.IsDisposed AndAlso frmSeen.Visible Then frmSeen.Dispose()
+                                 If frmSeen IsNot Nothing AndAlso Not frmSeen.IsDisposed AndAlso frmSeen.Visible Then
+                                     ' Left open, or held by a window it opened: the last form opened goes, one a tick.
+                                     Dim frmLast As Form = Application.OpenForms(Application.OpenForms.Count - 1)
+                                     frmLast.Close()
+                                     frmLast.Dispose()
+                                     Return
+                                 End If
                                  If frmSeen IsNot Nothing AndAlso Not blnEvery Then tmr.Stop() : Return
                                  Dim frm As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Visible AndAlso f IsNot frmSeen AndAlso fits(f))
                                  If frm Is Nothing Then
@@ -31,11 +37,15 @@ Public Module FormsHelpers
                                  End If
                                  frmSeen = frm
                                  intTicks = 0
-                                 Try
-                                     answer(frm)
-                                 Catch ex As Exception
-                                     frm.Dispose()
-                                 End Try
+                                 ' Run from the message queue, not in the tick: Mono does not tick a timer whose
+                                 ' handler still runs, as it would behind a window the answer opens.
+                                 frm.BeginInvoke(Sub()
+                                                     Try
+                                                         answer(frm)
+                                                     Catch ex As Exception
+                                                         frm.Dispose()
+                                                     End Try
+                                                 End Sub)
                              End Sub
         tmr.Start()
         Return tmr

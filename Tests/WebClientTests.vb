@@ -59,6 +59,27 @@ Public Class WebClientTests
         Assert.Empty(Application.OpenForms.OfType(Of frmProgressBar))
     End Sub
 
+    <Fact>
+    Public Sub ProxyGivenCarriesRequestAndMissingFileGivesErrorValue()
+        ' Asked as a proxy, http.server serves the full URL as a path below its folder.
+        Directory.CreateDirectory(Path.Combine(_strDir, "http:", "t21.invalid"))
+        File.WriteAllText(Path.Combine(_strDir, "http:", "t21.invalid", "seite.txt"), "über den Proxy")
+        Dim strErr As String = ""
+        Using tmr As Timer = AnswerForm(Of frmErrorDisplay)(Sub(frm)
+                                                                strErr &= Ctl(Of TextBox)(frm, "txtErrorString").Text
+                                                                frm.Dispose()
+                                                            End Sub, blnEvery:=True)
+            Dim wc As New clsWebClient
+            Assert.True(wc.SetWebClientProxyMode(clsWebClient.ProxyModeEnum.useGivenParameters, "127.0.0.1", _srv.Port))
+            Assert.Equal("über den Proxy", wc.DownloadString("http://t21.invalid/seite.txt", "utf-8"))
+            Assert.False(wc.DownLoadError)
+
+            Assert.Equal("$ERROR$", wc.DownloadString("http://t21.invalid/fehlt.txt"))
+            Assert.True(wc.DownLoadError)
+            Assert.Contains("404", strErr)
+        End Using
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         For Each frm In Application.OpenForms.OfType(Of frmProgressBar).ToList
             frm.Dispose()
