@@ -45,14 +45,14 @@ Partial Class frmProgressBar
         '
         'lblValueInfoText1
         '
-        Me.lblValueInfoText1.Location = New System.Drawing.Point(12, 100)
+        Me.lblValueInfoText1.Location = New System.Drawing.Point(12, 106)
         Me.lblValueInfoText1.Name = "lblValueInfoText1"
         Me.lblValueInfoText1.Size = New System.Drawing.Size(270, 23)
         Me.lblValueInfoText1.TabIndex = 2
         '
         'btnCancel
         '
-        Me.btnCancel.Location = New System.Drawing.Point(288, 98)
+        Me.btnCancel.Location = New System.Drawing.Point(288, 102)
         Me.btnCancel.Name = "btnCancel"
         Me.btnCancel.Size = New System.Drawing.Size(120, 28)
         Me.btnCancel.TabIndex = 3
@@ -63,7 +63,7 @@ Partial Class frmProgressBar
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(7.0!, 14.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(420, 135)
+        Me.ClientSize = New System.Drawing.Size(420, 150)
         Me.ControlBox = False
         Me.Controls.Add(Me.btnCancel)
         Me.Controls.Add(Me.lblValueInfoText1)
