@@ -11,7 +11,8 @@ Public Class clsDataGrid
     ''' Index of the first visible column in display order, -1 when none is visible.
     ''' </summary>
     Public Shared Function GetFirstVisibleColumnIdx(ByVal dgv As DataGridView) As Integer
-        Dim col As DataGridViewColumn = dgv.Columns.GetFirstColumn(DataGridViewElementStates.Visible)
+        ' Mono's Columns.GetFirstColumn finds no column, so the visible ones are ordered here.
+        Dim col As DataGridViewColumn = dgv.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).OrderBy(Function(c) c.DisplayIndex).FirstOrDefault
         Return If(col Is Nothing, -1, col.Index)
     End Function
 
@@ -45,6 +46,19 @@ Public Class clsDataGrid
                                                  If(sngFontSize > 0, sngFontSize, dgv.Font.Size))
         End If
         dgv.AlternatingRowsDefaultCellStyle.BackColor = Color.FromArgb(240, 245, 255)
+    End Sub
+
+    ''' <summary>
+    ''' Sizes every column by intAutoSizeMode once, then keeps each width within intMinWidth and
+    ''' intMaxWidth.
+    ''' </summary>
+    Public Shared Sub AutoResizeColumsOnMinMaxWidth(ByVal dgv As DataGridView,
+                                                    ByVal intAutoSizeMode As DataGridViewAutoSizeColumnMode,
+                                                    ByVal intMinWidth As Integer, ByVal intMaxWidth As Integer)
+        For Each col As DataGridViewColumn In dgv.Columns
+            dgv.AutoResizeColumn(col.Index, intAutoSizeMode)
+            col.Width = Math.Min(Math.Max(col.Width, intMinWidth), intMaxWidth)
+        Next
     End Sub
 
 End Class
