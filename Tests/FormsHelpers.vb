@@ -2,9 +2,6 @@ Imports System.Data.Odbc
 Imports System.Net
 Imports System.Net.Sockets
 
-' Forms tests share Application.OpenForms and answer dialogs from timers: one test at a time.
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
-
 ''' <summary>
 ''' Answers modal dialogs from a WinForms timer on the test thread: the first open form that fits,
 ''' or with blnEvery each one. While it is still open at a later tick, the last form opened is
