@@ -1,5 +1,5 @@
 ''' <summary>
-''' The error window is modal: a Forms timer on the test thread reads and closes it, typing its
+''' The error window is modal: FormsHelpers.AnswerForm reads and closes it, typing its
 ''' OK-protection code first.
 ''' </summary>
 Public Class ErrHandlerTests
@@ -9,21 +9,14 @@ Public Class ErrHandlerTests
     Private _strCodeShown As String = ""
 
     Private Sub AnswerErrorWindow()
-        Dim tmr As New Timer With {.Interval = 200}
-        AddHandler tmr.Tick, Sub()
-                                 Dim frm As frmErrorDisplay = Application.OpenForms.OfType(Of frmErrorDisplay).FirstOrDefault
-                                 If frm Is Nothing Then Return
-                                 ' A window that a wrong code keeps open is closed without it, so the test fails, not hangs.
-                                 If _lstSeen.Contains(frm) Then tmr.Stop() : frm.Dispose() : Return
-                                 _lstSeen.Add(frm)
-                                 _strText = frm.Controls("txtErrorString").Text
-                                 _blnOKEnabledBeforeCode = frm.Controls("btnOK").Enabled
-                                 _strCodeShown = frm.Controls("lblOkProtectionCode").Text
-                                 frm.Controls("txtOkProtectionCodeInp").Text = frm.OkProtectionCode
-                                 DirectCast(frm.Controls("btnOK"), Button).PerformClick()
-                                 If Not frm.Visible Then tmr.Stop()
-                             End Sub
-        tmr.Start()
+        AnswerForm(Of frmErrorDisplay)(Sub(frm)
+                                           _lstSeen.Add(frm)
+                                           _strText = Ctl(Of TextBox)(frm, "txtErrorString").Text
+                                           _blnOKEnabledBeforeCode = Ctl(Of Button)(frm, "btnOK").Enabled
+                                           _strCodeShown = Ctl(Of Label)(frm, "lblOkProtectionCode").Text
+                                           Ctl(Of TextBox)(frm, "txtOkProtectionCodeInp").Text = frm.OkProtectionCode
+                                           Ctl(Of Button)(frm, "btnOK").PerformClick()
+                                       End Sub)
     End Sub
 
     <Fact>

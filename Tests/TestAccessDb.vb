@@ -48,24 +48,14 @@ Public Class TestAccessDb
 
     ''' <summary>
     ''' Answers each error window (frmErrorDisplay, modal) that opens while the returned timer runs,
-    ''' typing its OK-protection code, and keeps its text in lstTexts. A Forms timer on the test
-    ''' thread ticks inside the window's own message loop. A window that stays open is closed without
-    ''' its code, so a test fails rather than hangs.
+    ''' typing its OK-protection code, and keeps its text in lstTexts (FormsHelpers.AnswerForm).
     ''' </summary>
     Public Shared Function AnswerErrorWindows(lstTexts As List(Of String)) As Timer
-        Dim lstSeen As New List(Of Form)
-        Dim tmr As New Timer With {.Interval = 100}
-        AddHandler tmr.Tick, Sub()
-                                 For Each frm As frmErrorDisplay In Application.OpenForms.OfType(Of frmErrorDisplay).Where(Function(f) f.Visible).ToList
-                                     If lstSeen.Contains(frm) Then frm.Dispose() : Continue For
-                                     lstSeen.Add(frm)
-                                     lstTexts.Add(frm.Controls("txtErrorString").Text)
-                                     frm.Controls("txtOkProtectionCodeInp").Text = frm.OkProtectionCode
-                                     DirectCast(frm.Controls("btnOK"), Button).PerformClick()
-                                 Next
-                             End Sub
-        tmr.Start()
-        Return tmr
+        Return AnswerForm(Of frmErrorDisplay)(Sub(frm)
+                                                  lstTexts.Add(Ctl(Of TextBox)(frm, "txtErrorString").Text)
+                                                  Ctl(Of TextBox)(frm, "txtOkProtectionCodeInp").Text = frm.OkProtectionCode
+                                                  Ctl(Of Button)(frm, "btnOK").PerformClick()
+                                              End Sub, blnEvery:=True)
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
