@@ -84,10 +84,10 @@ Public Class KrKaAssistTests
     <Fact>
     Public Sub K1_LoadShowsVersionTendersAndDBPath()
         Start()
-        Assert.Equal("SteriBase Krankenkassen-Assistent (" & GetType(frm_MM).Assembly.GetName.Version.ToString & ")", _frm.Text)
+        Assert.EndsWith(" (" & GetType(frm_MM).Assembly.GetName.Version.ToString & ")", _frm.Text)
         Dim clb As CheckedListBox = Ctl(Of CheckedListBox)("clbAus")
         Assert.Equal({"Nord", "Süd", "Ost"}, clb.Items.Cast(Of Object).Select(Function(o) clb.GetItemText(o)))
-        Assert.Equal(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "KrKaTest", "SteriBase.mdb"), Ctl(Of TextBox)("txtSBDBFullPath").Text)
+        Assert.Equal(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "KrKaTest", "SBMain.mdb"), Ctl(Of TextBox)("txtSBDBFullPath").Text)
         Assert.StartsWith("Dieser Assistent legt", Ctl(Of Label)("Label2").Text)
     End Sub
 

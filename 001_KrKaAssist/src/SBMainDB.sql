@@ -1,4 +1,4 @@
--- The main (SteriBase) database's tables that KrKaAssist and SBBaseLib use, in Access DDL (run one
+-- The main database's tables that KrKaAssist and SBBaseLib use, in Access DDL (run one
 -- statement at a time there); start.sh makes the SQLite file behind the Access ODBC stand-in from it.
 CREATE TABLE GP (
     GPID INTEGER CONSTRAINT PK_GP PRIMARY KEY,

@@ -4,7 +4,7 @@ Imports System.Data.Odbc
 Imports System.IO
 
 ''' <summary>
-''' Connections to the main (SteriBase) database, an Access file whose path the running program's
+''' Connections to the main database, an Access file whose path the running program's
 ''' settings give.
 ''' </summary>
 Public Class clsDataConnect
