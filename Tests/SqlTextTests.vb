@@ -20,6 +20,7 @@ Public Class SqlTextTests
         Assert.Equal("A=1", clsDataSQLTools.AppendSQLCrit("A=1", "B=2", blnOnlyIfThisIsTrue:=False))
         Assert.Equal("ID = @PrimKeyFldCritVal AND (Name = @Name_CritVal_1 AND Ort IS NULL)",
                      clsDataSQLTools.BuildCritString("ID", 5, , New Object() {"Name", "Meier", "Ort", DBNull.Value}))
+        Assert.Equal("(Jahre > 50)", clsDataSQLTools.BuildCritString(strMoreCrit:="Jahre > 50"))
 
         Dim cmd As System.Data.Common.DbCommand = clsDataSQLTools.BuildSelectCommand(New SqlConnection, "Kunden", "ID", New Object() {"ID", 7, "Ort", "Bonn"})
         Assert.Equal("SELECT * FROM Kunden WHERE ID = @PrimKeyFldCritVal AND (ID = @ID_CritVal_1 AND Ort = @Ort_CritVal_2)", cmd.CommandText)

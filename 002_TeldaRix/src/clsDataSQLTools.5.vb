@@ -503,7 +503,7 @@ Partial Public Class clsDataSQLTools
         sbWhere.Append(")")
       End If
       If blnRet_UseMoreCrit Then
-        sbWhere.Append(" AND (" & strMoreCrit & ")")
+        sbWhere.Append(If(sbWhere.Length > 0, " AND (", "(") & strMoreCrit & ")")
       End If
 
       Return sbWhere.ToString
