@@ -26,5 +26,13 @@ Public Class SqlTextTests
         Assert.Equal("SELECT * FROM Kunden WHERE ID = @PrimKeyFldCritVal AND (ID = @ID_CritVal_1 AND Ort = @Ort_CritVal_2)", cmd.CommandText)
         Assert.Equal(3, cmd.Parameters.Count)
         Assert.Equal("Bonn", cmd.Parameters("@Ort_CritVal_2").Value)
+
+        ' A name/value/operator triple is read in steps of three, without an error window.
+        Dim lstWindows As New List(Of String)
+        Using tmr As Timer = TestAccessDb.AnswerErrorWindows(lstWindows)
+            cmd = clsDataSQLTools.BuildSelectCommand(New SqlConnection, "Kunden", "", New Object() {"Name", "M%", "LIKE"})
+        End Using
+        Assert.Empty(lstWindows)
+        Assert.Equal("M%", cmd.Parameters("@Name_CritVal_1").Value)
     End Sub
 End Class

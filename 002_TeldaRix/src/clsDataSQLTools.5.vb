@@ -410,7 +410,7 @@ Partial Public Class clsDataSQLTools
       'Parameter generieren:
       Dim blnHasPrimKey As Boolean = (Not String.IsNullOrEmpty(strPrimKeyFldName) AndAlso Not objPrimKeyVal Is Nothing)
       FillCritStringParameters(cmdSelect, intDBSystemID, strPrimKeyFldName, objPrimKeyVal, blnHasPrimKey, _
-                               CInt((objFldNamesAndValuesCritArr.Length / 2)), False, False, _
+                               intRet_FldNamesAndValuesCritCount, blnRet_UseMoreCrit, blnMoreCritOperatorsGiven, _
                                objFldNamesAndValuesCritArr, Nothing, False)
 
       Return cmdSelect
