@@ -35,9 +35,9 @@ Public Class DbReadTests
             Assert.Equal(3.5, clsDataSQLTools.GetRecOnDataRowFldListValues(cnn, "Art", "ID", drKirsche, "Name",
                                                                         clsDataSQLTools.GetRecOnDataRowFldListValuesRetModeEnum.FldValOfFirstFoundRec, "Preis"))
 
-            ' Only the child rows of the parents the criterion selects.
-            Dim dtPos As DataTable = clsDataSQLTools.GetChildTblDataOnParentTblData(cnn, dt, "ID", "Pos", "ArtID", "Name IN ('Apfel', 'Kirsche')")
-            Assert.Equal({1, 2, 4}, dtPos.Rows.Cast(Of DataRow).Select(Function(dr) CInt(dr("PosID"))).OrderBy(Function(i) i).ToArray)
+            ' Only the child rows of the parents the criterion selects, in the order asked for.
+            Dim dtPos As DataTable = clsDataSQLTools.GetChildTblDataOnParentTblData(cnn, dt, "ID", "Pos", "ArtID", "Name IN ('Apfel', 'Kirsche')", , "Anz DESC")
+            Assert.Equal({4, 2, 1}, dtPos.Rows.Cast(Of DataRow).Select(Function(dr) CInt(dr("PosID"))).ToArray)
         End Using
     End Sub
 End Class

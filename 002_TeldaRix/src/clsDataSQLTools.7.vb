@@ -365,6 +365,7 @@ Partial Public Class clsDataSQLTools
 					strSQLWhere = clsDataSQLTools.AppendSQLCrit(strSQLWhere, strChildTblCrit)
 				End If
 				strSQL = strSQLSelect & " WHERE " & strSQLWhere
+				If Not String.IsNullOrEmpty(strChildTblOrderBy) Then strSQL &= " ORDER BY " & strChildTblOrderBy
 
 				clsDataSQLTools.GetDataTableByReader(cnn, strSQL, , , strChildTblName, dt_tempChild)
 				dt_child.Merge(dt_tempChild)
