@@ -18,7 +18,7 @@ Public Class DbColumnPropertiesTests
         Assert.Equal(True, clsDataSQLTools.EvalColumnDefaultVal(clsDataSQLTools.DBSysEnum.MSAccess, "Yes", colBool))
         Assert.Equal(False, clsDataSQLTools.EvalColumnDefaultVal(clsDataSQLTools.DBSysEnum.MSSQLServer, "((0))", colBool))
         Assert.Equal(5, clsDataSQLTools.EvalColumnDefaultVal(clsDataSQLTools.DBSysEnum.MSSQLServer, "((5))", colInt))
-        Assert.Equal("abc", clsDataSQLTools.EvalColumnDefaultVal(clsDataSQLTools.DBSysEnum.MSSQLServer, "(N'abc')", colText))
+        Assert.Equal("it's", clsDataSQLTools.EvalColumnDefaultVal(clsDataSQLTools.DBSysEnum.MSSQLServer, "(N'it''s')", colText))
         Assert.Equal(Date.Today, clsDataSQLTools.EvalColumnDefaultVal(clsDataSQLTools.DBSysEnum.MSAccess, "=Date()", colDate))
         Dim blnFailed As Boolean
         Assert.Same(DBNull.Value, clsDataSQLTools.EvalColumnDefaultVal(clsDataSQLTools.DBSysEnum.MSAccess, "=Now()", colText, blnRetInfo_ParseFailed:=blnFailed))

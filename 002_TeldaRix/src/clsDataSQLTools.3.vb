@@ -370,7 +370,7 @@ Partial Public Class clsDataSQLTools
                                     If objDftValExpr.ToString.StartsWith("'") AndAlso objDftValExpr.ToString.EndsWith("'") Then
                                         objDftValExpr = objDftValExpr.ToString.Substring(1, objDftValExpr.ToString.Length - 2)
                                     End If
-                                    objColDft = objDftValExpr.ToString
+                                    objColDft = objDftValExpr.ToString.Replace("''", "'")
 
                                 Else
                                     blnRetInfo_ParseFailed = True
