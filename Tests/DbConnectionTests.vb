@@ -11,7 +11,7 @@ Public Class DbConnectionTests
     End Sub
 
     ' T4: opened as a caller opens it, through the ODBC provider factory, the Access file is told
-    ' as MSAccess; a connection that was open already stays open.
+    ' as MSAccess, open or closed; a connection that was open already stays open.
     <Fact>
     Public Sub OpensAccessOdbcConnectionAndTellsItsSystem()
         Dim cnn As DbConnection = Nothing
@@ -25,6 +25,7 @@ Public Class DbConnectionTests
         Assert.Equal(ConnectionState.Open, cnn.State)
         Assert.True(clsDataSQLTools.CloseCnnIfOpenedBefore(cnn, clsDataSQLTools.CnnOpenRetEnum.Opened))
         Assert.Equal(ConnectionState.Closed, cnn.State)
+        Assert.Equal(clsDataSQLTools.DBSysEnum.MSAccess, clsDataSQLTools.GetDBSystemIDFromConnectionType(cnn))
 
         ' A SQL Server connection is made from its parts, not opened.
         Dim com As clsCOMcnn = New clsDataSQLTools().CreateCnnCOM(clsDataSQLTools.DBSysEnum.MSSQLServer, "srv", "SBMain", "sa", "pw")

@@ -39,7 +39,7 @@ Public Class TestAccessDb
         End Using
     End Sub
 
-    ''' <summary>An open connection to the file, as callers open it before TeldaRix's writing calls.</summary>
+    ''' <summary>An open connection to the file.</summary>
     Public Function Open() As DbConnection
         Dim cnn As New OdbcConnection(CnnStr)
         cnn.Open()

@@ -257,7 +257,7 @@ Partial Public Class clsDataSQLTools
                     End With
                 Case GetType(OdbcConnection)
                     With DirectCast(cnn, OdbcConnection)
-                        Dim strDriver As String = .Driver.ToUpper()
+                        Dim strDriver As String = If(.State = ConnectionState.Closed, New OdbcConnectionStringBuilder(.ConnectionString).Driver, .Driver).ToUpper()
                         If strDriver.Contains("SQL SERVER") Then
                             Return DBSysEnum.MSSQLServer
                         ElseIf strDriver.Contains("MICROSOFT ACCESS") Then
