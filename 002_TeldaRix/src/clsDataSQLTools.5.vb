@@ -410,7 +410,7 @@ Partial Public Class clsDataSQLTools
       'Parameter generieren:
       Dim blnHasPrimKey As Boolean = (Not String.IsNullOrEmpty(strPrimKeyFldName) AndAlso Not objPrimKeyVal Is Nothing)
       FillCritStringParameters(cmdSelect, intDBSystemID, strPrimKeyFldName, objPrimKeyVal, blnHasPrimKey, _
-                               CInt((objFldNamesAndValuesCritArr.Length / 2)), False, False, _
+                               intRet_FldNamesAndValuesCritCount, blnRet_UseMoreCrit, blnMoreCritOperatorsGiven, _
                                objFldNamesAndValuesCritArr, Nothing, False)
 
       Return cmdSelect
@@ -503,7 +503,7 @@ Partial Public Class clsDataSQLTools
         sbWhere.Append(")")
       End If
       If blnRet_UseMoreCrit Then
-        sbWhere.Append(" AND (" & strMoreCrit & ")")
+        sbWhere.Append(If(sbWhere.Length > 0, " AND (", "(") & strMoreCrit & ")")
       End If
 
       Return sbWhere.ToString
