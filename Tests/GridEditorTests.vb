@@ -41,10 +41,21 @@ Public Class GridEditorTests
 
                 dgv.Rows(1).Cells("Name").Value = "Weiß"
                 frm.btnDeleteRecord.PerformClick()
+                frm.btnNewRecord.PerformClick()
+                dgv.CurrentRow.Cells("Name").Value = "Lila"
                 frm.btnRejectAllChanges.PerformClick()
                 frm.btnSaveToDatabase.PerformClick()
                 Assert.Equal("1=Rosa,2=Grün,4=Gelb", String.Join(",", dgv.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) r.Cells("ID").Value & "=" & r.Cells("Name").Value)))
                 Assert.Equal("1=Rosa,2=Grün,4=Gelb", Names(cnn))
+
+                ' Into the grid's last row (its new row, where it shows one) and out again adds nothing.
+                frm.btnNewRecord.PerformClick()
+                dgv.CurrentRow.Cells("Name").Value = "Pink"
+                dgv.CurrentCell = dgv.Rows(dgv.Rows.Count - 1).Cells("Name")
+                dgv.CurrentCell = dgv.Rows(0).Cells("Name")
+                frm.btnSaveToDatabase.PerformClick()
+                Assert.Equal("", strErr)
+                Assert.Equal("1=Rosa,2=Grün,4=Gelb,5=Pink", Names(cnn))
             Finally
                 tmrErr.Dispose()
                 frm.Dispose()

@@ -19,6 +19,9 @@ Public Class clsDataMgrUI
         _dgv = dgv
         _dt = clsDataSQLTools.GetDataTableByReader(cnn, strTblName)
         clsDataSQLTools.SetDataTablePrimKey(cnn, _dt, strTblName)
+        ' New rows come from NewRecord. Mono's grid puts a row into the table each time its own new
+        ' row is entered and left, and fails when one is typed in there, so it shows none.
+        _dgv.AllowUserToAddRows = False
         _dgv.DataSource = _dt
     End Sub
 
