@@ -32,6 +32,30 @@ Public Class DbWriteTests
         End Using
     End Sub
 
+    ' T7: a Decimal (sent as Currency for Access) and a new GUID key are written and read back as
+    ' they were written; InsertRecordToDB returns the GUID it wrote.
+    <Fact>
+    Public Sub WritesDecimalAndNewGuidKey()
+        Dim intWindows As Integer = 0
+        Using cnn As DbConnection = _db.Open(),
+              tmr As Timer = AnswerForm(Function(f) TypeOf f Is frmErrorDisplay OrElse f.GetType.Name = "MessageBoxForm",
+                                        Sub(f)
+                                            intWindows += 1
+                                            f.Dispose()
+                                        End Sub, blnEvery:=True)
+            Assert.Equal(1, clsDataSQLTools.UpdateRecordToDB(cnn, New Object() {"Preis", 12.34D}, "Art", "ID", 3))
+            Assert.Equal(12.34, clsDataSQLTools.DLookup(cnn, "Art", "Preis", "ID", 3))
+
+            clsDataSQLTools.SQLAction(cnn, "CREATE TABLE Los (LosID GUID PRIMARY KEY, Name TEXT(50))")
+            Dim objGuid As Object = clsDataSQLTools.InsertRecordToDB(cnn, New Object() {"Name", "Charge"}, "Los",
+                                                                    clsDataSQLTools.PrimKeyFldValueGenModeEnum.NewGuid, "LosID")
+            Assert.IsType(Of Guid)(objGuid)
+            Assert.Equal(objGuid.ToString, clsDataSQLTools.DLookup(cnn, "SELECT LosID FROM Los WHERE Name='Charge'"))
+            Assert.Equal("Charge", clsDataSQLTools.DLookup(cnn, "Los", "Name", "LosID", objGuid))
+            Assert.Equal(0, intWindows)
+        End Using
+    End Sub
+
     ' T7: the DataRow forms write a row and take back what the database set.
     <Fact>
     Public Sub WritesDataRowsAndSyncsThemBack()

@@ -149,6 +149,7 @@ Partial Public Class clsDataSQLTools
             ' range.
             objFldValuesArr(objFldValuesArr.GetUpperBound(0)) = Convert.ToInt32(objPrimKeyValToSet)
           ElseIf intInsertRecPrimKeyMode = PrimKeyFldValueGenModeEnum.NewGuid Then
+            intPrimKeyFldPos = objFldValuesArr.GetUpperBound(0)
             objFldValuesArr(objFldValuesArr.GetUpperBound(0)) = Guid.NewGuid
           End If
         End If
@@ -183,7 +184,7 @@ Partial Public Class clsDataSQLTools
               'schon richtig zugewiesen
             Case PrimKeyFldValueGenModeEnum.MaxPlusX, PrimKeyFldValueGenModeEnum.MinMinusX
               objRet = objPrimKeyValToSet
-            Case PrimKeyFldValueGenModeEnum.ValueGiven, PrimKeyFldValueGenModeEnum.ValueGivenByOne2OneMaster
+            Case PrimKeyFldValueGenModeEnum.ValueGiven, PrimKeyFldValueGenModeEnum.ValueGivenByOne2OneMaster, PrimKeyFldValueGenModeEnum.NewGuid
               ' ValueGiven modes require the key field among the passed pairs, because its
               ' position in the list is used here.
               objRet = objFldValuesArr(intPrimKeyFldPos)
@@ -205,7 +206,7 @@ Partial Public Class clsDataSQLTools
               objRet = cmdIdenToFetch.ExecuteScalar
             Case PrimKeyFldValueGenModeEnum.MaxPlusX, PrimKeyFldValueGenModeEnum.MinMinusX
               objRet = objPrimKeyValToSet
-            Case PrimKeyFldValueGenModeEnum.ValueGiven, PrimKeyFldValueGenModeEnum.ValueGivenByOne2OneMaster
+            Case PrimKeyFldValueGenModeEnum.ValueGiven, PrimKeyFldValueGenModeEnum.ValueGivenByOne2OneMaster, PrimKeyFldValueGenModeEnum.NewGuid
               objRet = objFldValuesArr(intPrimKeyFldPos)
             Case Else
               MsgBox("INSERT-PrimKeyReturn / Problem Ungültiger / Unbekannter Wert für PrimKeyFldValueGenModeEnum!")
