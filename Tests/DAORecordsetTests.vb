@@ -34,6 +34,11 @@ Public Class DAORecordsetTests
             rs.Edit()
             rs.Fields("Preis").Value = 2.25
             rs.Update()
+            ' CancelUpdate drops a record from AddNew and goes back to the record before it.
+            rs.AddNew()
+            rs.Fields("Name").Value = "Mispel"
+            rs.CancelUpdate()
+            Assert.Equal("Birne", rs.Fields("Name").Value)
 
             rs.AddNew()
             rs.Fields("Name").Value = "Quitte"

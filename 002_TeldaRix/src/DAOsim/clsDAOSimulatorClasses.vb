@@ -305,7 +305,7 @@ Namespace DAOsim
 
     Public Sub CancelUpdate()
         ' Values set since the last AcceptChanges are thrown away.
-        _CurDataRow.RejectChanges()
+        If _CurDataRow.RowState = DataRowState.Detached Then Me.AbsolutePosition = _AbsolutePosition Else _CurDataRow.RejectChanges()
         _InEdit = False
     End Sub
 
