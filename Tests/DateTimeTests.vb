@@ -9,6 +9,7 @@ Public Class DateTimeTests
         Assert.Equal("10.02.2024 (14:29)", clsDateTime.FormatDateTimeIXLARO(dtm, clsDateTime.GetDateFormatString(clsDateTime.DateTimeFormatEnum.DateWithTimeOnMinuteGerman, True)))
         Assert.Equal("", clsDateTime.FormatDateTimeIXLARO(Nothing))
         Assert.Equal(New Date(2024, 2, 10, 14, 29, 0), clsDateTime.NormalizeDateValue(dtm, clsDateTime.DateTimeNowPrecisionEnum.OnMinute).Value)
+        Assert.Equal(New Date(2024, 2, 10, 14, 0, 0), clsDateTime.NormalizeDateValue(dtm, clsDateTime.DateTimeNowPrecisionEnum.OnHour).Value)
         Assert.Equal(New Date(2024, 2, 29), clsDateTime.GetLastDayOfMonth(2, 2024).Value)
         Assert.Equal(New Date(2023, 12, 1), clsDateTime.GetFirstDayOfMonth(12, 2023).Value)
         Assert.Equal(New Date(2024, 2, 10), clsDateTime.GetDateOnly(dtm).Value)

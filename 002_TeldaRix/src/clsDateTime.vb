@@ -396,9 +396,9 @@ Public Class clsDateTime
                 Case Else : Throw New System.Exception("Die übergebenen Präzisionsangabe für Datum/Zeit wird in dieser Methode nicht unterstützt!")
             End Select
             ' This truncates and never rounds: 12:38:52.888 at OnSecond gives 12:38:52. If
-            ' formatting fails, the text "$ERROR$" reaches Convert.ToDateTime, and the resulting
+            ' formatting fails, the text "$ERROR$" reaches DateTime.ParseExact, and the resulting
             ' exception propagates to the caller.
-            Return Convert.ToDateTime(FormatDateTimeIXLARO(vDate, strDateFormat))
+            Return DateTime.ParseExact(FormatDateTimeIXLARO(vDate, strDateFormat), strDateFormat, Nothing)
         End If
         Return vDate
     End Function
