@@ -70,6 +70,19 @@ Public Class DialogTests
     End Sub
 
     <Fact>
+    Public Sub ListStaysOpenAfterOkWithNoRowMarked()
+        ' OK with no row marked brings a message and must leave the list open: the answerer then
+        ' closes the message, and at its next tick the list, which cancels it.
+        AnswerForm(Of frmGetValueFromDialog)(Sub(frm)
+                                                 frm.dgvValueList.ClearSelection()
+                                                 Ctl(Of Button)(frm, "btnOK").PerformClick()
+                                             End Sub)
+        Dim blnCancelled As Boolean = False
+        Assert.Equal("keiner", clsToolsDiv.GetValueFromDialog({1, "Eins", 2, "Zwei"}, objRetValOnCancel:="keiner", blnRet_DialogCancelled:=blnCancelled))
+        Assert.True(blnCancelled)
+    End Sub
+
+    <Fact>
     Public Sub NumberTypedOrCancelled()
         Dim strMinMax As String = ""
         AnswerForm(Of frmGetNumValueFromDialog)(Sub(frm)
