@@ -60,7 +60,7 @@ Public Class WebClientTests
     End Sub
 
     <Fact>
-    Public Sub ProxyGivenCarriesRequestAndMissingFileGivesErrorValue()
+    Public Sub ProxyAndCodePageGivenAndMissingFileGivesErrorValue()
         ' Asked as a proxy, http.server serves the full URL as a path below its folder.
         Directory.CreateDirectory(Path.Combine(_strDir, "http:", "t21.invalid"))
         File.WriteAllText(Path.Combine(_strDir, "http:", "t21.invalid", "seite.txt"), "über den Proxy")
@@ -72,6 +72,8 @@ Public Class WebClientTests
             Dim wc As New clsWebClient
             Assert.True(wc.SetWebClientProxyMode(clsWebClient.ProxyModeEnum.useGivenParameters, "127.0.0.1", _srv.Port))
             Assert.Equal("über den Proxy", wc.DownloadString("http://t21.invalid/seite.txt", "utf-8"))
+            ' An encoding given by its code page number: the UTF-8 bytes read as Latin-1.
+            Assert.Equal("Ã¼ber den Proxy", wc.DownloadString("http://t21.invalid/seite.txt", "28591"))
             Assert.False(wc.DownLoadError)
 
             Assert.Equal("$ERROR$", wc.DownloadString("http://t21.invalid/fehlt.txt"))

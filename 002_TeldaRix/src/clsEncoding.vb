@@ -12,7 +12,7 @@ Public Class clsEncoding
     Public Const conEncodingName_ASCII = "US-ASCII"
     ''' <summary>
     ''' GetEncodingFromEncodingNoOrName maps this empty name to Encoding.Default. ChangeEncoding
-    ''' does not.
+    ''' calls it and so does the same.
     ''' </summary>
     Public Const conEncodingName_Default_ANSI = "" 'default Encoding der Sprache in Windows Settings
 
@@ -37,8 +37,8 @@ Public Class clsEncoding
 
         Try
 
-            Dim iso_8859_2 As Encoding = Encoding.GetEncoding(strEncodingNoOrNameIN)
-            Dim utf_7 As Encoding = Encoding.GetEncoding(strEncodingNoOrNameOUT)
+            Dim iso_8859_2 As Encoding = GetEncodingFromEncodingNoOrName(strEncodingNoOrNameIN)
+            Dim utf_7 As Encoding = GetEncodingFromEncodingNoOrName(strEncodingNoOrNameOUT)
 
             Dim iso_8859_2Bytes As Byte() = iso_8859_2.GetBytes(strTextIN)
             Dim utf_7Bytes As Byte() = [Encoding].Convert(iso_8859_2, utf_7, iso_8859_2Bytes)

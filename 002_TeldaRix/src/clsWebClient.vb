@@ -237,7 +237,7 @@ Public Class clsWebClient
             If (strEncodingNoOrName.Length > 0) Then
                 ' An unknown name throws, which leaves the previous encoding in place and returns
                 ' False.
-                Dim enc As Text.Encoding = Text.Encoding.GetEncoding(strEncodingNoOrName)
+                Dim enc As Text.Encoding = clsEncoding.GetEncodingFromEncodingNoOrName(strEncodingNoOrName)
                 _wc.Encoding = enc
             End If
 
