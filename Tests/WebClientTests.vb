@@ -60,7 +60,7 @@ Public Class WebClientTests
     End Sub
 
     <Fact>
-    Public Sub ProxyAndCodePageGivenAndMissingFileGivesErrorValue()
+    Public Sub ProxyAndCodePageGivenAndMissingFilesGiveErrors()
         ' Asked as a proxy, http.server serves the full URL as a path below its folder.
         Directory.CreateDirectory(Path.Combine(_strDir, "http:", "t21.invalid"))
         File.WriteAllText(Path.Combine(_strDir, "http:", "t21.invalid", "seite.txt"), "über den Proxy")
@@ -78,6 +78,17 @@ Public Class WebClientTests
 
             Assert.Equal("$ERROR$", wc.DownloadString("http://t21.invalid/fehlt.txt"))
             Assert.True(wc.DownLoadError)
+            Assert.Contains("404", strErr)
+
+            ' Async, a missing file is an error as at once: DownLoadError and the error window.
+            strErr = ""
+            Dim wcFile As New clsWebClient, wcString As New clsWebClient
+            wcFile.DownloadFileAsync(Url("fehlt.bin"), Path.Combine(_strDir, "leer.bin"))
+            Assert.True(PumpUntil(Function() wcFile.DownloadCompleted))
+            wcString.DownloadStringAsync(Url("fehlt.txt"))
+            Assert.True(PumpUntil(Function() wcString.DownloadCompleted))
+            Assert.True(wcFile.DownLoadError)
+            Assert.True(wcString.DownLoadError)
             Assert.Contains("404", strErr)
         End Using
     End Sub

@@ -316,6 +316,10 @@ Public Class clsWebClient
         ' cancelled download apart.
         _DownloadCancelled = e.Cancelled
 
+        If Not e.Cancelled AndAlso Not (e.Error Is Nothing) Then
+            _DownLoadError = True
+            clsErrHandler.DisplayError(e.Error, "", clsErrHandler.ExHandlingModeEnum.ShowMsgOnly, clsEnums.OkProtectionLevelEnum.noProtection, "")
+        End If
 
         RaiseEvent AsyncDownloadFileCompleted(e.Cancelled)
 
@@ -330,6 +334,9 @@ Public Class clsWebClient
         ' finish; otherwise the result stays empty.
         If Not e.Cancelled AndAlso e.Error Is Nothing Then
             strResult = e.Result
+        ElseIf Not e.Cancelled Then
+            _DownLoadError = True
+            clsErrHandler.DisplayError(e.Error, "", clsErrHandler.ExHandlingModeEnum.ShowMsgOnly, clsEnums.OkProtectionLevelEnum.noProtection, "")
         End If
 
         _DownloadedString = strResult
