@@ -138,6 +138,7 @@ Public Class clsWebClient
                 ' The download below blocks this thread, so the form must be painted now or it
                 ' stays blank until the download ends.
                 ProgressBarForm.Refresh()
+                Application.DoEvents()
             End If
 
             _wc.DownloadFile(strURL, strLocalFileName)
@@ -183,6 +184,7 @@ Public Class clsWebClient
                 ProgressBarForm = New frmProgressBar()
                 ProgressBarForm.Init1(0, 100, 1, "Download", "Download läuft..." & vbNewLine & "Es muss gewartet werden, bis der Download beendet ist! Da der Download synchron ausgeführt wird, ist keine Fortschrittsanzeige möglich.", False, clsEnums.ShowFormMode.show)
                 ProgressBarForm.Refresh()
+                Application.DoEvents()
             End If
 
             ' Must be set before the download, since the text is decoded with it. An empty name
