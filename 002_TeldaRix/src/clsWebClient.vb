@@ -138,6 +138,7 @@ Public Class clsWebClient
                 ' The download below blocks this thread, so the form must be painted now or it
                 ' stays blank until the download ends.
                 ProgressBarForm.Refresh()
+                Application.DoEvents()
             End If
 
             _wc.DownloadFile(strURL, strLocalFileName)
@@ -183,6 +184,7 @@ Public Class clsWebClient
                 ProgressBarForm = New frmProgressBar()
                 ProgressBarForm.Init1(0, 100, 1, "Download", "Download läuft..." & vbNewLine & "Es muss gewartet werden, bis der Download beendet ist! Da der Download synchron ausgeführt wird, ist keine Fortschrittsanzeige möglich.", False, clsEnums.ShowFormMode.show)
                 ProgressBarForm.Refresh()
+                Application.DoEvents()
             End If
 
             ' Must be set before the download, since the text is decoded with it. An empty name
@@ -237,7 +239,7 @@ Public Class clsWebClient
             If (strEncodingNoOrName.Length > 0) Then
                 ' An unknown name throws, which leaves the previous encoding in place and returns
                 ' False.
-                Dim enc As Text.Encoding = Text.Encoding.GetEncoding(strEncodingNoOrName)
+                Dim enc As Text.Encoding = clsEncoding.GetEncodingFromEncodingNoOrName(strEncodingNoOrName)
                 _wc.Encoding = enc
             End If
 
@@ -316,6 +318,10 @@ Public Class clsWebClient
         ' cancelled download apart.
         _DownloadCancelled = e.Cancelled
 
+        If Not e.Cancelled AndAlso Not (e.Error Is Nothing) Then
+            _DownLoadError = True
+            clsErrHandler.DisplayError(e.Error, "", clsErrHandler.ExHandlingModeEnum.ShowMsgOnly, clsEnums.OkProtectionLevelEnum.noProtection, "")
+        End If
 
         RaiseEvent AsyncDownloadFileCompleted(e.Cancelled)
 
@@ -330,6 +336,9 @@ Public Class clsWebClient
         ' finish; otherwise the result stays empty.
         If Not e.Cancelled AndAlso e.Error Is Nothing Then
             strResult = e.Result
+        ElseIf Not e.Cancelled Then
+            _DownLoadError = True
+            clsErrHandler.DisplayError(e.Error, "", clsErrHandler.ExHandlingModeEnum.ShowMsgOnly, clsEnums.OkProtectionLevelEnum.noProtection, "")
         End If
 
         _DownloadedString = strResult
