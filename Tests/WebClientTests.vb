@@ -76,7 +76,10 @@ Public Class WebClientTests
             Assert.Equal("Ã¼ber den Proxy", wc.DownloadString("http://t21.invalid/seite.txt", "28591"))
             Assert.False(wc.DownLoadError)
 
-            Assert.Equal("$ERROR$", wc.DownloadString("http://t21.invalid/fehlt.txt"))
+            ' At once with the progress form: the form is closed when the download fails.
+            Assert.Equal("$ERROR$", wc.DownloadString("http://t21.invalid/fehlt.txt", "", "$ERROR$", True))
+            Assert.False(New clsWebClient().DownloadFile(Url("fehlt.bin"), Path.Combine(_strDir, "nichts.bin"), True))
+            Assert.Empty(Application.OpenForms.OfType(Of frmProgressBar))
             Assert.True(wc.DownLoadError)
             Assert.Contains("404", strErr)
 

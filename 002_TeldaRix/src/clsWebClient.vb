@@ -150,6 +150,9 @@ Public Class clsWebClient
             Return True
         Catch ex As Exception
             _DownLoadError = True
+            If Not (ProgressBarForm Is Nothing) Then
+                ProgressBarForm.CloseForm()
+            End If
             clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.ShowMsgOnly, clsEnums.OkProtectionLevelEnum.noProtection, "")
             Return False
         End Try
@@ -202,6 +205,9 @@ Public Class clsWebClient
             Return _DownloadedString
         Catch ex As Exception
             _DownLoadError = True
+            If Not (ProgressBarForm Is Nothing) Then
+                ProgressBarForm.CloseForm()
+            End If
             clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.ShowMsgOnly, clsEnums.OkProtectionLevelEnum.noProtection, "")
             ' The default "$ERROR$" lets callers tell a failure apart from a page that is really
             ' empty.
