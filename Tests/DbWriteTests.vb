@@ -111,6 +111,36 @@ Public Class DbWriteTests
         End Using
     End Sub
 
+    ' A delete the database refuses (here a trigger) puts the row back, marked, and the next
+    ' deleted row is still deleted.
+    <Fact>
+    Public Sub SaveDataTableToDBKeepsARowWhoseDeleteFails()
+        Dim lstWindows As New List(Of String)
+        Using cnn As DbConnection = _db.Open(), tmr As Timer = TestAccessDb.AnswerErrorWindows(lstWindows)
+            For Each strSQL As String In {"CREATE TABLE Sperre (ID INTEGER PRIMARY KEY, Name TEXT(50))",
+                                          "INSERT INTO Sperre (ID, Name) VALUES (1, 'fest'), (2, 'frei')",
+                                          "CREATE TRIGGER SperreFest BEFORE DELETE ON Sperre WHEN OLD.ID = 1 BEGIN SELECT RAISE(ABORT, 'gesperrt'); END"}
+                Dim cmd As DbCommand = cnn.CreateCommand
+                cmd.CommandText = strSQL
+                cmd.ExecuteNonQuery()
+            Next
+            Dim dt As DataTable = clsDataSQLTools.GetDataTable(cnn, "Sperre", "", blnFillShema:=True)
+            Dim drFest As DataRow = dt.Rows.Find(1)
+            drFest.Delete()
+            dt.Rows.Find(2).Delete()
+
+            Dim blnError As Boolean
+            Dim intDel As Integer
+            clsDataSQLTools.SaveDataTableToDB(cnn, dt, clsEnums.PermValEnum.permVal_EditAddDelete, blnError:=blnError, intCntDel:=intDel)
+            Assert.True(blnError)
+            Assert.Equal(1, intDel)
+            Assert.Equal(DataRowState.Unchanged, drFest.RowState)
+            Assert.Equal("Delete to Database failed!", drFest.RowError)
+            Assert.Equal(1, clsDataSQLTools.CountRec(cnn, "Sperre", ""))
+            Assert.Single(lstWindows)
+        End Using
+    End Sub
+
     ' Error paths the writing jobs rest on: a failed insert is rethrown without a window when the
     ' caller asks so (as SaveDataTableToDB does), and handed back through ex; an update or delete
     ' without any criterion is refused.

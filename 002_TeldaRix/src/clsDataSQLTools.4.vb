@@ -366,7 +366,7 @@ Partial Public Class clsDataSQLTools
                                     drDeleteRow.AcceptChanges()
                                 Else
                                     blnError = True
-                                    lstSaveDeleteErrorPrimKeyVals.Add(drDeleteRow.Item(strPrimKeyFldName))
+                                    lstSaveDeleteErrorPrimKeyVals.Add(drDeleteRow.Item(strPrimKeyFldName, DataRowVersion.Original))
                                     drDeleteRow.RowError = "Delete to Database failed!"
                                     drDeleteRow.RejectChanges()
                                 End If
