@@ -116,14 +116,10 @@ Public Class DbWriteTests
     <Fact>
     Public Sub SaveDataTableToDBKeepsARowWhoseDeleteFails()
         Dim lstWindows As New List(Of String)
-        Using cnn As DbConnection = _db.Open(), tmr As Timer = TestAccessDb.AnswerErrorWindows(lstWindows)
-            For Each strSQL As String In {"CREATE TABLE Sperre (ID INTEGER PRIMARY KEY, Name TEXT(50))",
-                                          "INSERT INTO Sperre (ID, Name) VALUES (1, 'fest'), (2, 'frei')",
-                                          "CREATE TRIGGER SperreFest BEFORE DELETE ON Sperre WHEN OLD.ID = 1 BEGIN SELECT RAISE(ABORT, 'gesperrt'); END"}
-                Dim cmd As DbCommand = cnn.CreateCommand
-                cmd.CommandText = strSQL
-                cmd.ExecuteNonQuery()
-            Next
+        Using cnn As DbConnection = NewAccessDb("CREATE TABLE Sperre (ID INTEGER PRIMARY KEY, Name TEXT(50))",
+                                                "INSERT INTO Sperre (ID, Name) VALUES (1, 'fest'), (2, 'frei')",
+                                                "CREATE TRIGGER SperreFest BEFORE DELETE ON Sperre WHEN OLD.ID = 1 BEGIN SELECT RAISE(ABORT, 'gesperrt'); END"),
+              tmr As Timer = TestAccessDb.AnswerErrorWindows(lstWindows)
             Dim dt As DataTable = clsDataSQLTools.GetDataTable(cnn, "Sperre", "", blnFillShema:=True)
             Dim drFest As DataRow = dt.Rows.Find(1)
             drFest.Delete()
