@@ -5,8 +5,8 @@ Imports System.Data.Odbc
 ''' database; its cancel button restores the grid.
 ''' </summary>
 Public Class GridEditorTests
-    Private Function Names(ByVal cnn As OdbcConnection) As String
-        Using cmd As New OdbcCommand("SELECT ID, Name FROM Farbe ORDER BY ID", cnn), rdr = cmd.ExecuteReader
+    Private Function Names(ByVal cnn As OdbcConnection, Optional ByVal strTbl As String = "Farbe", Optional ByVal strKey As String = "ID") As String
+        Using cmd As New OdbcCommand("SELECT " & strKey & ", Name FROM " & strTbl & " ORDER BY " & strKey, cnn), rdr = cmd.ExecuteReader
             Dim lst As New List(Of String)
             While rdr.Read
                 lst.Add(rdr(0) & "=" & rdr(1))
@@ -56,6 +56,38 @@ Public Class GridEditorTests
                 frm.btnSaveToDatabase.PerformClick()
                 Assert.Equal("", strErr)
                 Assert.Equal("1=Rosa,2=Grün,4=Gelb,5=Pink", Names(cnn))
+            Finally
+                tmrErr.Dispose()
+                frm.Dispose()
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub NewRowOfATableWithTypedKeyIsSavedWithTheKeyTypedIn()
+        Using cnn = NewAccessDb("CREATE TABLE Laender (Code VARCHAR(5) NOT NULL PRIMARY KEY, Name VARCHAR(50))",
+                                "INSERT INTO Laender VALUES ('DE', 'Deutschland'), ('AT', 'Österreich')")
+            Dim frm As New frmDataGridEditorBasic
+            Dim intErr As Integer = 0
+            Dim tmrErr As Timer = AnswerForm(Of frmErrorDisplay)(Sub(f)
+                                                                     intErr += 1
+                                                                     Ctl(Of Button)(f, "btnOK").PerformClick()
+                                                                 End Sub, blnEvery:=True)
+            Try
+                frm.DataMgr.LoadTable(cnn, frm.dgvMyGrid, "Laender")
+                frm.Show()
+                Dim dgv As DataGridView = frm.dgvMyGrid
+                frm.btnNewRecord.PerformClick()
+                dgv.CurrentRow.Cells("Name").Value = "Schweiz"
+                ' Saved with the key left empty: an error window, nothing written, the row kept to be mended.
+                frm.btnSaveToDatabase.PerformClick()
+                Assert.Equal(1, intErr)
+                Assert.Equal("AT=Österreich,DE=Deutschland", Names(cnn, "Laender", "Code"))
+                dgv.CurrentRow.Cells("Code").Value = "CH"
+                frm.btnSaveToDatabase.PerformClick()
+                Assert.Equal("AT=Österreich,CH=Schweiz,DE=Deutschland", Names(cnn, "Laender", "Code"))
+                Assert.Equal("DE,AT,CH", String.Join(",", dgv.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells("Code").Value)))
+                Assert.Equal(1, intErr)
             Finally
                 tmrErr.Dispose()
                 frm.Dispose()

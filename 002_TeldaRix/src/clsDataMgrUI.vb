@@ -9,16 +9,25 @@ Public Class clsDataMgrUI
     Private _cnn As DbConnection
     Private _dgv As DataGridView
     Private _dt As DataTable
+    Private _colKey As DataColumn
 
     ''' <summary>
     ''' Reads the table strTblName with its primary key and shows it in dgv. A key that the database
-    ''' fills itself (AutoIncrement) is left out of the insert and read back on saving.
+    ''' fills itself (AutoIncrement) is left out of the insert and read back on saving; any other key
+    ''' is typed in the grid and written as given.
     ''' </summary>
     Public Sub LoadTable(ByVal cnn As DbConnection, ByVal dgv As DataGridView, ByVal strTblName As String)
         _cnn = cnn
         _dgv = dgv
         _dt = clsDataSQLTools.GetDataTableByReader(cnn, strTblName)
         clsDataSQLTools.SetDataTablePrimKey(cnn, _dt, strTblName)
+        _colKey = _dt.PrimaryKey(0)
+        If Not _colKey.AutoIncrement Then
+            ' A new row's key stays empty until it is typed in, so the table does not hold the key as its
+            ' own; the database checks it on saving.
+            _dt.PrimaryKey = Nothing
+            _colKey.AllowDBNull = True
+        End If
         ' New rows come from NewRecord. Mono's grid puts a row into the table each time its own new
         ' row is entered and left, and fails when one is typed in there, so it shows none.
         _dgv.AllowUserToAddRows = False
@@ -26,8 +35,8 @@ Public Class clsDataMgrUI
     End Sub
 
     ''' <summary>
-    ''' Adds a row to the table, its key from AutoIncrement, and makes it the grid's current row, to
-    ''' be filled in the grid.
+    ''' Adds a row to the table, its key from AutoIncrement or left empty to be typed in, and makes it
+    ''' the grid's current row, to be filled in the grid.
     ''' </summary>
     Public Sub NewRecord()
         Try
@@ -67,8 +76,8 @@ Public Class clsDataMgrUI
             _dgv.EndEdit()
             _dgv.BindingContext(_dgv.DataSource).EndCurrentEdit()
         End If
-        clsDataSQLTools.SaveDataTableToDB(_cnn, _dt, clsEnums.PermValEnum.permVal_EditAddDelete, _dt.TableName, "",
-                                          If(_dt.PrimaryKey(0).AutoIncrement, clsDataSQLTools.PrimKeyFldValueGenModeEnum.DBAutoVal,
+        clsDataSQLTools.SaveDataTableToDB(_cnn, _dt, clsEnums.PermValEnum.permVal_EditAddDelete, _dt.TableName, _colKey.ColumnName,
+                                          If(_colKey.AutoIncrement, clsDataSQLTools.PrimKeyFldValueGenModeEnum.DBAutoVal,
                                                                               clsDataSQLTools.PrimKeyFldValueGenModeEnum.ValueGiven))
     End Sub
 
