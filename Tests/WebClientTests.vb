@@ -83,6 +83,16 @@ Public Class WebClientTests
             Assert.True(wc.DownLoadError)
             Assert.Contains("404", strErr)
 
+            ' No proxy means a direct connection, even where the system names one (Mono reads
+            ' http_proxy): t21.invalid is not found.
+            Dim strProxyEnv As String = Environment.GetEnvironmentVariable("http_proxy")
+            Try
+                Environment.SetEnvironmentVariable("http_proxy", "http://127.0.0.1:" & _srv.Port)
+                Assert.Equal("$ERROR$", New clsWebClient().DownloadString("http://t21.invalid/seite.txt"))
+            Finally
+                Environment.SetEnvironmentVariable("http_proxy", strProxyEnv)
+            End Try
+
             ' Async, a missing file is an error as at once: DownLoadError and the error window.
             strErr = ""
             Dim wcFile As New clsWebClient, wcString As New clsWebClient

@@ -93,7 +93,7 @@ Public Class clsWebClient
         Try
             Select Case intProxyMode
                 Case ProxyModeEnum.noProxy
-                    _Proxy = WebRequest.GetSystemWebProxy()
+                    _Proxy = Nothing
                 Case ProxyModeEnum.useSettingsFromIE
                     _Proxy = WebRequest.GetSystemWebProxy()
                 Case ProxyModeEnum.useGivenParameters
