@@ -82,6 +82,9 @@ Public Class WebClientTests
             Assert.Empty(Application.OpenForms.OfType(Of frmProgressBar))
             Assert.True(wc.DownLoadError)
             Assert.Contains("404", strErr)
+            ' A later download that works clears the error.
+            Assert.Equal("über den Proxy", wc.DownloadString("http://t21.invalid/seite.txt", "utf-8"))
+            Assert.False(wc.DownLoadError)
 
             ' No proxy means a direct connection, even where the system names one (Mono reads
             ' http_proxy): t21.invalid is not found.
@@ -103,6 +106,13 @@ Public Class WebClientTests
             Assert.True(wcFile.DownLoadError)
             Assert.True(wcString.DownLoadError)
             Assert.Contains("404", strErr)
+
+            ' A second async download on the same client starts with fresh flags.
+            wcFile.DownloadFileAsync(Url("gross.bin"), Path.Combine(_strDir, "leer.bin"))
+            Assert.False(wcFile.DownloadCompleted)
+            Assert.True(PumpUntil(Function() wcFile.DownloadCompleted))
+            Assert.False(wcFile.DownLoadError)
+            Assert.Equal(_bytBig, File.ReadAllBytes(Path.Combine(_strDir, "leer.bin")))
         End Using
     End Sub
 

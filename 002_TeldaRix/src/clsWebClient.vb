@@ -132,6 +132,7 @@ Public Class clsWebClient
         Dim ProgressBarForm As frmProgressBar = Nothing
 
         Try
+            _DownLoadError = False
             If (blnShowProgressBarAnim) Then
                 ProgressBarForm = New frmProgressBar()
                 ProgressBarForm.Init1(0, 100, 1, "Download", "Download läuft..." & vbNewLine & "Es muss gewartet werden, bis der Download beendet ist! Da der Download synchron ausgeführt wird, ist keine Fortschrittsanzeige möglich.", False, clsEnums.ShowFormMode.show)
@@ -162,6 +163,9 @@ Public Class clsWebClient
     Public Sub DownloadFileAsync(ByVal strURL As String, ByVal strLocalFileName As String, Optional ByVal blnShowProgressBar As Boolean = False)
         Dim strURI As Uri
         Try
+            _DownLoadError = False
+            _DownloadCompleted = False
+            _DownloadCancelled = False
             strURI = New Uri(strURL)
 
             If (blnShowProgressBar = True) Then
@@ -183,6 +187,7 @@ Public Class clsWebClient
         Dim ProgressBarForm As frmProgressBar = Nothing
 
         Try
+            _DownLoadError = False
             If (blnShowProgressBarAnim) Then
                 ProgressBarForm = New frmProgressBar()
                 ProgressBarForm.Init1(0, 100, 1, "Download", "Download läuft..." & vbNewLine & "Es muss gewartet werden, bis der Download beendet ist! Da der Download synchron ausgeführt wird, ist keine Fortschrittsanzeige möglich.", False, clsEnums.ShowFormMode.show)
@@ -219,6 +224,9 @@ Public Class clsWebClient
     Public Sub DownloadStringAsync(ByVal strURL As String, Optional ByVal strEncodingNoOrName As String = "", Optional ByVal blnShowProgressBar As Boolean = False)
         Dim strURI As Uri
         Try
+            _DownLoadError = False
+            _DownloadCompleted = False
+            _DownloadCancelled = False
             SetWebClientEncoding(strEncodingNoOrName)
 
             If (blnShowProgressBar = True) Then
