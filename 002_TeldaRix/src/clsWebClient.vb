@@ -40,7 +40,7 @@ Public Class clsWebClient
     <ComVisible(True)> _
     Public ReadOnly Property TotalBytesToReceive() As Integer
         Get
-            Return CInt(_TotalBytesToReceive)
+            Return CInt(Math.Min(_TotalBytesToReceive, Integer.MaxValue))
         End Get
     End Property
     Private _TotalBytesToReceive As Double = 0
@@ -48,7 +48,7 @@ Public Class clsWebClient
     <ComVisible(True)> _
     Public ReadOnly Property BytesReceived() As Integer
         Get
-            Return CInt(_BytesReceived)
+            Return CInt(Math.Min(_BytesReceived, Integer.MaxValue))
         End Get
     End Property
     Private _BytesReceived As Double = 0
@@ -310,9 +310,9 @@ Public Class clsWebClient
         _BytesReceived = e.BytesReceived
         _ProgressPercentage = e.ProgressPercentage
 
-        ' When the server sends no length, TotalBytesToReceive is -1. CInt throws for counts above
-        ' Integer.MaxValue, about 2 GB.
-        RaiseEvent DownloadProgressChanged(e.ProgressPercentage, CInt(e.BytesReceived), CInt(e.TotalBytesToReceive))
+        ' When the server sends no length, TotalBytesToReceive is -1. Counts above Integer.MaxValue,
+        ' about 2 GB, are passed as Integer.MaxValue; the percentage stays right.
+        RaiseEvent DownloadProgressChanged(e.ProgressPercentage, CInt(Math.Min(e.BytesReceived, Integer.MaxValue)), CInt(Math.Min(e.TotalBytesToReceive, Integer.MaxValue)))
 
         If (_ShowProgressBar = True) Then
             _ProgressBarForm.pgb1.Value = e.ProgressPercentage
