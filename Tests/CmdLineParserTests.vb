@@ -8,5 +8,9 @@ Public Class CmdLineParserTests
         Assert.Equal("admin", p.GetParamValueByName("USER"))
         Assert.Equal("true", p.GetParamValueByName("verbose"))
         Assert.Equal("none", p.GetParamValueByName("missing", "none"))
+        ' A value in its own token may hold ":" or "=", as a drive path does.
+        p.ParseArguments("-db C:\x.mdb /user admin")
+        Assert.Equal(2, p.ParamCount)
+        Assert.Equal("C:\x.mdb", p.GetParamValueByName("db"))
     End Sub
 End Class

@@ -44,6 +44,9 @@ Public Class clsCmdLineParser
         Try
             For Each Txt As String In cmdLineArgsArr
                 Parts = regSplitParam.Split(Txt, 3)
+                ' A token that does not start with -, -- or / is a bare value, even when it holds
+                ' ":" or "=", e.g. C:\x.mdb.
+                If Parts(0).Length > 0 Then Parts = New String() {Txt}
 
                 Select Case Parts.Length
                     Case 1
