@@ -4,17 +4,19 @@ Imports System.Runtime.InteropServices
 <ComClass(), ComVisible(True)>
 Public Class clsRandom
 
+  ' One generator for all calls: a new Random seeded from the clock in every call gives the same
+  ' numbers to calls within one clock tick.
+  Private Shared ReadOnly m_hyRnd As New Random
+
   <ComVisible(False)>
   Public Shared Function GetRandomNo(ByVal intLowerBoundInc As Integer,
               ByVal intUpperBoundIncl As Integer) As Integer
 
-    ' A new Random is seeded from the clock, so calls in quick succession can return the same
-    ' number.
-    Dim HyRND As New Random
-
     ' Random.Next excludes its upper bound, so the +1 makes it inclusive. For example, (1, 6)
-    ' calls Next(1, 7) and returns 1 to 6.
-    Return HyRND.Next(intLowerBoundInc, intUpperBoundIncl + 1)
+    ' calls Next(1, 7) and returns 1 to 6. Random is not thread-safe, hence the lock.
+    SyncLock m_hyRnd
+      Return m_hyRnd.Next(intLowerBoundInc, intUpperBoundIncl + 1)
+    End SyncLock
 
   End Function
 
@@ -41,16 +43,15 @@ Public Class clsRandom
     Dim astrChars() As String = Split(strCharList, ",")
     Dim intUp As Integer = astrChars.GetUpperBound(0)
     Dim strSelChar As String = ""
-    Dim hyRnd As New Random
 
     Try
       For intRun As Integer = 1 To intBlocks
         For intJ As Integer = 1 To intLenBlock
-          strSelChar = astrChars(hyRnd.Next(0, intUp + 1))
+          strSelChar = astrChars(GetRandomNo(0, intUp))
 
           If blnDoRandomUCASElcase Then
-            ' Next(1, 3) returns 1 or 2, so each character is uppercased about half the time.
-            If hyRnd.Next(1, 3) Mod 2 = 0 Then
+            ' GetRandomNo(1, 2) returns 1 or 2, so each character is uppercased about half the time.
+            If GetRandomNo(1, 2) Mod 2 = 0 Then
               strSelChar = strSelChar.ToUpper
 
             Else
