@@ -17,6 +17,12 @@ Public Class XmlTests
         Assert.True(blnMissing)
         Assert.Equal("Order_Date_", clsXML.TrimFldNameToValidXMLElementName("Order Date#"))
 
+        ' A comment before the root: the added declaration still comes first.
+        Dim tmrErr As Timer = AnswerForm(Of frmErrorDisplay)(Sub(frm) frm.Dispose())
+        Dim docC As XmlDocument = clsXML.LoadXmlStrAsXmlDocWithXmlDecl("<!-- Kunde --><a/>")
+        tmrErr.Dispose()
+        Assert.Equal("<?xml version=""1.0"" encoding=""utf-8""?><!-- Kunde --><a />", docC?.OuterXml)
+
         Dim strIn As String = IO.Path.GetTempFileName, strOut As String = IO.Path.GetTempFileName
         IO.File.WriteAllText(strIn, "<?xml version=""1.0"" encoding=""iso-8859-1""?>" & vbLf & "<a>" & vbLf & "  <b>Müller</b>" & vbLf & "</a>", Text.Encoding.GetEncoding("iso-8859-1"))
         Assert.True(clsXML.UnformatXmlFile(strIn, strOut))

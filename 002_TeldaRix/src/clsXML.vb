@@ -357,8 +357,9 @@ Public Class clsXML
                 ' CreateXmlDeclaration throws for a version other than "1.0", or for a standalone
                 ' other than "yes", "no", empty or Nothing. The Catch then returns Nothing.
                 DeclParent = xmlDoc.CreateXmlDeclaration(strDeclVersion, strDeclEncoding, strStandAlone)
-                ' The new declaration is placed immediately before the document element.
-                xmlDoc.InsertBefore(DeclParent, xmlDoc.DocumentElement)
+                ' The new declaration is placed as the first node, before any comment or
+                ' whitespace that precedes the document element.
+                xmlDoc.PrependChild(DeclParent)
             End If
 
             Ret_RootNode = xmlDoc.DocumentElement
