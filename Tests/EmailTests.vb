@@ -9,15 +9,24 @@ Public Class EmailTests
 
     <Fact>
     Public Sub SentAtOnceReachesServer()
+        Dim strAtt As String = IO.Path.GetTempFileName()
         Using srv As New LocalServer(conSmtpd)
             Assert.True((New clsEmail).SendEmail("an@example.org; cc2@example.org", "Betreff T20", "Hallo Welt", "127.0.0.1", "", "", srv.Port,
-                                                 strAdrCC:="cc@example.org", strFromAdress:="ich@example.org", strFromName:="Ich"))
+                                                 strAdrCC:="cc@example.org", strFromAdress:="ich@example.org", strFromName:="Ich",
+                                                 strAttachmentFileFullPath:=strAtt))
             Assert.True(PumpUntil(Function() srv.Output.Contains("Hallo Welt")), srv.Output)
             Assert.Contains("Subject: Betreff T20", srv.Output)
             Assert.Contains("To: an@example.org, cc2@example.org", srv.Output)
             Assert.Contains("Cc: cc@example.org", srv.Output)
             Assert.Contains("From: ""Ich"" <ich@example.org>", srv.Output)
         End Using
+        ' Once sent, and once failed (no server now), the attachment is closed again: Mono
+        ' refuses a second open without sharing while a stream on the file is still open.
+        IO.File.Open(strAtt, IO.FileMode.Open, IO.FileAccess.ReadWrite, IO.FileShare.None).Dispose()
+        Assert.False((New clsEmail).SendEmail("an@example.org", "T20", "x", "127.0.0.1", "", "", 1, strFromAdress:="ich@example.org",
+                                              strAttachmentFileFullPath:=strAtt, blnShowSendExceptions:=False))
+        IO.File.Open(strAtt, IO.FileMode.Open, IO.FileAccess.ReadWrite, IO.FileShare.None).Dispose()
+        IO.File.Delete(strAtt)
     End Sub
 
     <Fact>

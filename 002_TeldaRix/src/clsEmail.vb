@@ -52,9 +52,10 @@ Public Class clsEmail
                 Optional ByVal blnShowSendExceptions As Boolean = True) _
      As Boolean
 
-        Try
+        ' Declared before the Try, so that the Finally below can close its attachment files.
+        Dim objEmail As New MailMessage
 
-            Dim objEmail As New MailMessage
+        Try
 
             Select Case intSendMode
 
@@ -151,6 +152,8 @@ Public Class clsEmail
                     Catch exSend As Exception
                         If blnShowSendExceptions Then ClsErrHandler.DisplayError(exSend)
                         Return False
+                    Finally
+                        If objMailClient IsNot Nothing Then objMailClient.Dispose()
                     End Try
 
                 ' The raw, unsplit strings go to the form, which does its own parsing.
@@ -195,6 +198,12 @@ Public Class clsEmail
 
             ClsErrHandler.DisplayError(ex)
             Return False
+
+        Finally
+            ' Closes the attachment files, also when a send or a later attachment fails. Mono's
+            ' MailMessage.Dispose leaves them open, so the attachments are disposed first.
+            objEmail.Attachments.Dispose()
+            objEmail.Dispose()
 
         End Try
 
