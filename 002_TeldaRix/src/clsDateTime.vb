@@ -217,7 +217,10 @@ Public Class clsDateTime
                 Dim dtmRet As Date = dtmIn.Value
                 ' Read before truncation, because the truncated value always has minute 0.
                 Dim intMinutes As Integer = dtmRet.Minute
-                dtmRet = Convert.ToDateTime(dtmRet.ToString("yyyy-MM-ddTHH:00"))
+                ' Written and read back in the invariant culture, here and in the three methods
+                ' below: the current one may count years in another calendar (th-TH) or write
+                ' another time separator.
+                dtmRet = Convert.ToDateTime(dtmRet.ToString("yyyy-MM-ddTHH:00", Globalization.CultureInfo.InvariantCulture), Globalization.CultureInfo.InvariantCulture)
                 ' Half an hour rounds up: 14:30 gives 15:00 and 14:29:59 gives 14:00. 23:45 moves
                 ' to 00:00 of the next day.
                 If blnRoundHourValOnMinutes AndAlso Not intMinutes < 30 Then dtmRet = dtmRet.AddHours(1)
@@ -245,7 +248,7 @@ Public Class clsDateTime
             If dtmIn.HasValue Then
                 Dim dtmRet As Date = dtmIn.Value
                 Dim intSeconds As Integer = dtmRet.Second
-                dtmRet = Convert.ToDateTime(dtmRet.ToString("yyyy-MM-ddTHH:mm"))
+                dtmRet = Convert.ToDateTime(dtmRet.ToString("yyyy-MM-ddTHH:mm", Globalization.CultureInfo.InvariantCulture), Globalization.CultureInfo.InvariantCulture)
                 ' 15:00:30 gives 15:01 and 15:00:29 gives 15:00. Rounding up can carry into the
                 ' next hour or day.
                 If blnRoundMinValOnSeconds AndAlso Not intSeconds < 30 Then dtmRet = dtmRet.AddMinutes(1)
@@ -270,7 +273,7 @@ Public Class clsDateTime
             If dtmIn.HasValue Then
                 Dim dtmRet As Date = dtmIn.Value
                 Dim intMillis As Integer = dtmRet.Millisecond
-                dtmRet = Convert.ToDateTime(dtmRet.ToString("yyyy-MM-ddTHH:mm:ss"))
+                dtmRet = Convert.ToDateTime(dtmRet.ToString("yyyy-MM-ddTHH:mm:ss", Globalization.CultureInfo.InvariantCulture), Globalization.CultureInfo.InvariantCulture)
                 ' 12:38:52.500 gives 12:38:53 and 12:38:52.499 gives 12:38:52.
                 If blnRoundSecValOnMilliseconds AndAlso Not intMillis < 500 Then dtmRet = dtmRet.AddSeconds(1)
                 Return dtmRet
@@ -301,7 +304,7 @@ Public Class clsDateTime
                 If blnRoundMilliSecValOnMicroseconds Then intMicroSeconds = Integer.Parse(dtmRet.ToString("ffffff").Substring(3, 3))
                 ' Formatting and parsing back drops everything below the millisecond, so the
                 ' microseconds have to be taken out before this line.
-                dtmRet = Convert.ToDateTime(dtmRet.ToString("yyyy-MM-ddTHH:mm:ss.fff"))
+                dtmRet = Convert.ToDateTime(dtmRet.ToString("yyyy-MM-ddTHH:mm:ss.fff", Globalization.CultureInfo.InvariantCulture), Globalization.CultureInfo.InvariantCulture)
                 If blnRoundMilliSecValOnMicroseconds Then
                     ' This uses strictly greater than 500, unlike the second, minute and hour
                     ' rounding, which round up at the half. So .123500 stays .123 and .123501
