@@ -72,6 +72,10 @@ Public Class clsDiagnostics
             ClsErrHandler.DisplayError(ex)
             Return -1
 
+        Finally
+            ' Frees the process handle; the started process runs on.
+            prcs.Dispose()
+
         End Try
 
     End Function

@@ -49,7 +49,11 @@ Public Class clsNotifyIcon
 
       End If
 
+      ' An icon loaded from a file by an earlier call is freed once it is replaced; the
+      ' shared system icon is not.
+      Dim icoOld As Icon = _ni.Icon
       _ni.Icon = ico
+      If icoOld IsNot Nothing AndAlso icoOld IsNot ico AndAlso icoOld IsNot SystemIcons.Information Then icoOld.Dispose()
       _ni.BalloonTipTitle = strTitle
       _ni.BalloonTipText = strText
       _ni.BalloonTipIcon = CType(intBalloonTipIcon, ToolTipIcon)
