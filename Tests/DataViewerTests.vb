@@ -26,15 +26,30 @@ Public Class DataViewerTests
                 Assert.Equal(50, dgv.Columns("ID").Width)
                 Assert.Equal(300, dgv.Columns("Name").Width)
 
-                AnswerForm(Function(f) f.Text = "CSV-Datei speichern unter....",
-                           Sub(f)
-                               f.Controls.OfType(Of ComboBox).Single(Function(c) c.Text.StartsWith("Export-")).Text = strFile
-                               DirectCast(f.AcceptButton, Button).PerformClick()
-                           End Sub)
+                Dim answerSave As Action = Sub() AnswerForm(Function(f) f.Text = "CSV-Datei speichern unter....",
+                                                            Sub(f)
+                                                                f.Controls.OfType(Of ComboBox).Single(Function(c) c.Text.StartsWith("Export-")).Text = strFile
+                                                                DirectCast(f.AcceptButton, Button).PerformClick()
+                                                            End Sub)
+                answerSave()
                 Ctl(Of Button)(frm, "btnExportAsCSV").PerformClick()
                 Assert.Equal("ID;Name;Preis;Stand" & vbCrLf &
                              "1;Schraube  M4;0.25;2024-05-01 08:30:00" & vbCrLf &
                              "2;" & strLong & ";12;" & vbCrLf, File.ReadAllText(strFile))
+                Assert.Equal(0, intMsgs)
+
+                ' A second table, here a typed one, replaces the first in the grid, its count and
+                ' the export; Copy with no cell marked copies nothing.
+                Dim dt2 As New NrTabelle
+                dt2.Columns.Add("Nr", GetType(Integer)) : dt2.Rows.Add(7)
+                frm.SetDataGridDataSource(dt2, clsEnums.ShowFormMode.show)
+                Assert.Equal("1", Ctl(Of Label)(frm, "lblRecCountShow").Text)
+                answerSave()
+                File.Delete(strFile)
+                Ctl(Of Button)(frm, "btnExportAsCSV").PerformClick()
+                Assert.Equal("Nr" & vbCrLf & "7" & vbCrLf, File.ReadAllText(strFile))
+                dgv.ClearSelection()
+                dgv.ContextMenuStrip.Items("Copy").PerformClick()
                 Assert.Equal(0, intMsgs)
             Finally
                 tmrMsg.Dispose()
@@ -43,6 +58,8 @@ Public Class DataViewerTests
             End Try
         End Using
     End Sub
+    Private Class NrTabelle : Inherits DataTable : End Class
+
     <Fact>
     Public Sub CsvQuotesTextDoublingQualifierAndAppendsWithoutDeletedRows()
         Dim dt As New DataTable

@@ -61,15 +61,15 @@ Public Class frmDataViewer
     <ComVisible(False)> _
     Public Sub SetDataGridDataSource(ByVal objDataSource As Object, Optional ByVal intShowForm As clsEnums.ShowFormMode = clsEnums.ShowFormMode.dontShow)
         Try
-            ' Only the first call fills _dt. Later calls rebind the grid only, so the XML and CSV
-            ' exports keep writing the first table.
-            If (_dt Is Nothing) Then
+            ' Every new source also replaces _dt, so the XML and CSV exports write what the grid
+            ' shows. ShowDataGrid passes _dt itself, which is kept.
+            If (_dt Is Nothing) OrElse (objDataSource IsNot _dt) Then
 
                 _dt = New DataTable
 
-                ' Types must match exactly. Any other source, such as a DataTable subclass, leaves
+                ' A DataTable, also a typed subclass, or a DataView's table. Any other source leaves
                 ' _dt as an empty new table.
-                If objDataSource.GetType Is _dt.GetType Then
+                If TypeOf objDataSource Is DataTable Then
                     _dt = CType(objDataSource, DataTable)
                 ElseIf objDataSource.GetType Is New DataView().GetType Then
                     Dim dv As DataView = CType(objDataSource, DataView)
@@ -81,6 +81,8 @@ Public Class frmDataViewer
 
             ' The grid binds the object passed in, not _dt.
             dgv1.DataSource = objDataSource
+            ' RowCount meldet keine Änderung, daher liest die Bindung die Satzanzahl hier neu.
+            lblRecCountShow.DataBindings("Text").ReadValue()
             clsToolsDiv.ShowForm(Me, intShowForm)
 
 
@@ -183,6 +185,8 @@ Public Class frmDataViewer
     Private Sub Copy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Copy.Click
         ' Set again here so copies always include the header text.
         dgv1.ClipboardCopyMode = DataGridViewClipboardCopyMode.EnableAlwaysIncludeHeaderText
-        Clipboard.SetDataObject(dgv1.GetClipboardContent())
+        ' Ohne markierte Zellen liefert das Grid Nothing, dann wird nichts kopiert.
+        Dim objContent As DataObject = dgv1.GetClipboardContent()
+        If objContent IsNot Nothing Then Clipboard.SetDataObject(objContent)
     End Sub
 End Class
