@@ -20,15 +20,17 @@ Public Class DialogTests
     End Sub
 
     ''' <summary>
-    ''' Types strSearch into the search box and leaves it, which filters, notes the names left in
-    ''' _strNamesLeft, then picks row intPick and presses OK.
+    ''' Types each "|"-separated part of strSearch into the search box and leaves it, which filters,
+    ''' notes the names left in _strNamesLeft, then picks row intPick and presses OK.
     ''' </summary>
     Private Sub SearchAndPick(ByVal strSearch As String, ByVal intPick As Integer)
         AnswerForm(Of frmGetValueFromDialog)(Sub(frm)
                                                  Dim txt As TextBox = Ctl(Of TextBox)(frm, "txtSearchEntry_1")
-                                                 txt.Focus()
-                                                 txt.Text = strSearch
-                                                 frm.dgvValueList.Focus()
+                                                 For Each strPart As String In strSearch.Split("|"c)
+                                                     txt.Focus()
+                                                     txt.Text = strPart
+                                                     frm.dgvValueList.Focus()
+                                                 Next
                                                  _strNamesLeft = String.Join(",", frm.dgvValueList.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells("Name").Value))
                                                  frm.dgvValueList.ClearSelection()
                                                  frm.dgvValueList.Rows(intPick).Selected = True
@@ -56,8 +58,21 @@ Public Class DialogTests
             SearchAndPick("Mü", 0)
             Assert.Equal(2, clsToolsDiv.GetValueFromDialog(cnn, "SELECT ID, Name, Ort FROM Kunde", strDftSort:="Name",
                                                            intCreateValueListMode:=frmGetValueFromDialog.GetValueFromDialogCreateValueListModeEnum.FromSqlOnSearchInput))
+            Assert.Equal("Müller,Schulz", _strNamesLeft)
+
+            ' Rows loaded at start: a search, then an empty one, shows all rows again.
+            SearchAndPick("Mü|", 2)
+            Using dlg As New frmGetValueFromDialog With {.cnn = cnn, .SQLSelect = "SELECT ID, Name, Ort FROM Kunde", .RetValColIdxOrName = "ID", .InvisibleColList = "0",
+                                                          .CreateValueListMode = frmGetValueFromDialog.GetValueFromDialogCreateValueListModeEnum.FromSqlOnFormLoad, .ShowFormMode = clsEnums.ShowFormMode.showDialog}
+                dlg.ShowForm()
+                Assert.Equal("Meier,Müller,Schulz", _strNamesLeft)
+                Assert.Equal(3, CInt(dlg.RetVal))
+            End Using
+
+            ' A cancelled multiple choice for COM gives the cancel value.
+            AnswerForm(Of frmGetValueFromDialog)(Sub(frm) Ctl(Of Button)(frm, "btnCancel").PerformClick())
+            Assert.Equal("", (New clsToolsDiv).GetValueFromDialogCOM(cnn, "SELECT ID, Name FROM Kunde", blnMultiSelect:=True, objRetValOnCancel:=""))
         End Using
-        Assert.Equal("Müller,Schulz", _strNamesLeft)
         Assert.Equal("", _strErr)
     End Sub
 

@@ -302,10 +302,11 @@ Public Class clsToolsDiv
             ' Rückgabe ist bereits eingetragen. nur return muss mit erledigt werden:
             Return objRetChk
         Else
-            Dim lstRet As List(Of Object) = CType(objRetChk, List(Of Object))
+            ' Only a confirmed choice is a list. The cancel value, the Nothing of an error and the
+            ' window handle of a modeless dialog are returned as given, not converted to a string.
+            Dim lstRet As List(Of Object) = TryCast(objRetChk, List(Of Object))
             Dim strRet As String = ""
-            ' On cancel the cancel value is returned as given, not converted to a string.
-            If blnRet_DialogCancelled = False Then
+            If blnRet_DialogCancelled = False AndAlso lstRet IsNot Nothing Then
                 For Each objItem As Object In lstRet
                     Dim objIt As Object = objItem
                     ' Example: values 3, 7 and 12 give "3;7;12;" before CutString trims the right
@@ -315,7 +316,7 @@ Public Class clsToolsDiv
                 strRet = clsString.CutString(strRet, ";", clsEnums.CutStringLeftRightEnum.cutRight, True)
                 Return strRet
             Else
-                Return objRetValOnCancel
+                Return objRetChk
             End If
         End If
     End Function

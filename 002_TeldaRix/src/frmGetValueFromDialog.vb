@@ -551,7 +551,12 @@ Public Class frmGetValueFromDialog
                     _bs.Filter = strSQLWhere
 
                 Case GetValueFromDialogCreateValueListModeEnum.FromSqlOnFormLoad
-                    ' Filters only the rows loaded at start, without a new query.
+                    ' Filters only the rows loaded at start, without a new query. "$RESET$" clears
+                    ' the filter, as for a given table.
+                    If strSQLWhere.ToUpper() = "$RESET$" Then
+                        strSQLWhere = ""
+                    End If
+
                     _bs.Filter = strSQLWhere
 
                 Case GetValueFromDialogCreateValueListModeEnum.FromSqlOnSearchInput
