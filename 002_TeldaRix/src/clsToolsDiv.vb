@@ -64,8 +64,10 @@ Public Class clsToolsDiv
                 GetPwdFromDialog = ""
             End If
 
-            ' Aufräumen vor Verlassen und allozierten Speicherplatz freigeben
+            ' Aufräumen vor Verlassen und allozierten Speicherplatz freigeben; ein per ShowDialog
+            ' angezeigtes Formular gibt erst Dispose frei.
             frm.Close()
+            frm.Dispose()
             frm = Nothing
 
         Catch ex As Exception
@@ -1314,7 +1316,8 @@ Public Class clsToolsDiv
                 ' Schlüssel wieder freigeben
                 objSubKey.Close()
             Catch ex As Exception
-                ' Fehler: 
+                ' Fehler: geöffneten Schlüssel trotzdem freigeben
+                If objSubKey IsNot Nothing Then objSubKey.Close()
                 Return False
             End Try
 
@@ -1330,7 +1333,8 @@ Public Class clsToolsDiv
                 ' Schlüssel wieder freigeben
                 objSubKey.Close()
             Catch ex As Exception
-                ' Fehler:
+                ' Fehler: geöffneten Schlüssel trotzdem freigeben
+                If objSubKey IsNot Nothing Then objSubKey.Close()
                 Return False
             End Try
 

@@ -514,9 +514,10 @@ Public Class frmGetValueFromDialog
                     ' row, not a single value.
                     Dim retValList As New List(Of Object)
                     Dim dgvr As DataGridViewRow
+                    ' The row list holds this confirmation's rows only.
+                    _RetDataGridViewRowList.Clear()
                     For Each dgvr In dgvValueList.SelectedRows
                         retValList.Add(dgvr.Cells(colIdx).Value)
-                        ' Rows are appended without clearing the list first.
                         _RetDataGridViewRowList.Add(dgvr)
                     Next
                     RetVal = retValList
