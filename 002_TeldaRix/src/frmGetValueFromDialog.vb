@@ -514,9 +514,10 @@ Public Class frmGetValueFromDialog
                     ' row, not a single value.
                     Dim retValList As New List(Of Object)
                     Dim dgvr As DataGridViewRow
+                    ' The row list holds this confirmation's rows only.
+                    _RetDataGridViewRowList.Clear()
                     For Each dgvr In dgvValueList.SelectedRows
                         retValList.Add(dgvr.Cells(colIdx).Value)
-                        ' Rows are appended without clearing the list first.
                         _RetDataGridViewRowList.Add(dgvr)
                     Next
                     RetVal = retValList
@@ -551,7 +552,12 @@ Public Class frmGetValueFromDialog
                     _bs.Filter = strSQLWhere
 
                 Case GetValueFromDialogCreateValueListModeEnum.FromSqlOnFormLoad
-                    ' Filters only the rows loaded at start, without a new query.
+                    ' Filters only the rows loaded at start, without a new query. "$RESET$" clears
+                    ' the filter, as for a given table.
+                    If strSQLWhere.ToUpper() = "$RESET$" Then
+                        strSQLWhere = ""
+                    End If
+
                     _bs.Filter = strSQLWhere
 
                 Case GetValueFromDialogCreateValueListModeEnum.FromSqlOnSearchInput
