@@ -52,7 +52,40 @@ Public Class DAORecordsetTests
             Assert.Equal("Birne", rs.Fields("Name").Value)
             rs.FindFirst("Name = 'Pflaume'")
             Assert.True(rs.NoMatch)
+            ' A dynaset opened from this one writes its changes to the database too.
+            rs.Filter = "Name = 'Kirsche'"
+            Dim rsKirsche As DAORecordset = rs.OpenRecordset(DAORecordset.OpenDaoRecordsetTypeEnum.dbOpenDynaset)
+            rsKirsche.Edit()
+            rsKirsche.Fields("Menge").Value = 7
+            rsKirsche.Update()
             Assert.Single(lstWindows)
+
+            ' Deleting and then moving, adding or closing: the deleted record leaves the table.
+            Dim rsPos As New DAORecordset
+            rsPos.SetCnn(cnn)
+            rsPos.LoadDataTable("Pos", DAORecordset.OpenDaoRecordsetTypeEnum.dbOpenDynaset, "Pos", "PosID")
+            rsPos.Delete()
+            rsPos.MoveFirst()
+            Assert.Equal(20, rsPos.Fields("Anz").Value)
+            rsPos.MoveNext()
+            rsPos.Delete()
+            rsPos.MovePrevious()
+            rsPos.MoveLast()
+            Assert.Equal(40, rsPos.Fields("Anz").Value)
+            rsPos.MoveNext()
+            Assert.True(rsPos.EOF)
+            rsPos.MoveFirst()
+            rsPos.Delete()
+            rsPos.AddNew()
+            rsPos.Fields("Anz").Value = 50
+            rsPos.Update()
+            Assert.Equal(50, rsPos.Fields("Anz").Value)
+            rsPos.MoveFirst()
+            Assert.Equal(40, rsPos.Fields("Anz").Value)
+            Assert.Equal(2, rsPos.RecordCount)
+            rsPos.Delete()
+            rsPos.Close()
+            Assert.Equal(2, lstWindows.Count)
         End Using
 
         Using cnn As DbConnection = _db.Open()
@@ -67,6 +100,10 @@ Public Class DAORecordsetTests
             rs.FindByPrimKeyValue(1)
             Assert.True(rs.NoMatch)
             Assert.Throws(Of Exception)(Sub() rs.Edit())
+            rs.FindFirst("Name = 'Kirsche'")
+            Assert.Equal(7, rs.Fields("Menge").Value)
+            rs.LoadDataTable("SELECT Anz FROM Pos", DAORecordset.OpenDaoRecordsetTypeEnum.dbOpenSnapshot)
+            Assert.Equal(New Object() {50}, rs.DataTable.Rows.Cast(Of DataRow).Single.ItemArray)
         End Using
     End Sub
 End Class

@@ -481,13 +481,16 @@ Namespace DAOsim
 
         rs.cnn = _cnn
         ' The child recordset is built from this table with the current Filter and Sort. ToTable
-        ' copies the rows, so changes made through the child do not reach this table.
+        ' copies the rows, so changes made through the child do not reach this table. The copies
+        ' come as added rows; accepted, they keep the key in their original version, which Update
+        ' and Delete read.
         _dvOpenRS = New DataView(_dt)
 
         _dvOpenRS.RowFilter = _Filter
         _dvOpenRS.Sort = _Sort
 
         dt = _dvOpenRS.ToTable(_strTblName)
+        dt.AcceptChanges()
 
         rs.SetDataTable(dt, intOpenType, _strTblName, _strPrimKeyFldNames)
 
