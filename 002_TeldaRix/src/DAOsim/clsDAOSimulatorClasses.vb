@@ -92,14 +92,15 @@ Namespace DAOsim
         Set(ByVal Value As Int32)
 
             ' Removal of a deleted row is put off until the next position change, because Delete
-            ' only marks it. Rows after it shift down by one, so a target at or past the old
-            ' position is lowered by one. Deleting at 3 and then calling MoveNext asks for 4 and
-            ' lands on 3, the row that followed.
+            ' only marks it. Rows after it shift down by one, so a target past the old position,
+            ' or past the new last row, is lowered by one. Deleting at 3 and then calling MoveNext
+            ' asks for 4 and lands on 3, the row that followed; MoveFirst after deleting at 0
+            ' lands on the new first row.
             If _RowDeleted = True Then
                 _dt.Rows.Remove(_CurDataRow)
-                If Value >= _AbsolutePosition Then
+                _MaxRowIdx -= 1
+                If Value > _AbsolutePosition OrElse Value > _MaxRowIdx Then
                     Value -= 1
-                    _MaxRowIdx -= 1
                 End If
                 _RowDeleted = False
             End If
