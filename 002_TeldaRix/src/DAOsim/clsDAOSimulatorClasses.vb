@@ -332,8 +332,10 @@ Namespace DAOsim
         _Fields = Nothing
         _CurDataRow = Nothing
         _dt = Nothing
-        ' With the maximum index at -1, the reset below sets both EOF and BOF.
+        ' With the maximum index at -1, the reset below sets both EOF and BOF. A pending deletion
+        ' goes with the table.
         _MaxRowIdx = -1
+        _RowDeleted = False
         Me.AbsolutePosition = -1
 
     End Sub
