@@ -255,7 +255,9 @@ Namespace DAOsim
     Public Sub AddNew()
         If _Updatable = False Then Throw New Exception("This recordset was not opened as Dynaset -> Updating to database is not possible!")
         ' The new row is detached and not yet in the table. AbsolutePosition still points at the
-        ' previous row until Update appends it.
+        ' previous row until Update appends it. A row deleted just before is taken out first, as
+        ' its removal needs it as the current row; the previous row is then the one after it.
+        If _RowDeleted = True Then Me.AbsolutePosition = _AbsolutePosition
         Dim dr As DataRow = _dt.NewRow
         _CurDataRow = dr
         SetFieldsValues()
