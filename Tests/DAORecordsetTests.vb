@@ -76,7 +76,9 @@ Public Class DAORecordsetTests
             Assert.True(rsPos.EOF)
             rsPos.MoveFirst()
             rsPos.Delete()
+            rsPos.InsertRecPrimKeyMode = clsDataSQLTools.PrimKeyFldValueGenModeEnum.ValueGiven
             rsPos.AddNew()
+            rsPos.Fields("PosID").Value = 9
             rsPos.Fields("Anz").Value = 50
             rsPos.Update()
             Assert.Equal(50, rsPos.Fields("Anz").Value)
@@ -102,8 +104,8 @@ Public Class DAORecordsetTests
             Assert.Throws(Of Exception)(Sub() rs.Edit())
             rs.FindFirst("Name = 'Kirsche'")
             Assert.Equal(7, rs.Fields("Menge").Value)
-            rs.LoadDataTable("SELECT Anz FROM Pos", DAORecordset.OpenDaoRecordsetTypeEnum.dbOpenSnapshot)
-            Assert.Equal(New Object() {50}, rs.DataTable.Rows.Cast(Of DataRow).Single.ItemArray)
+            rs.LoadDataTable("SELECT PosID, Anz FROM Pos", DAORecordset.OpenDaoRecordsetTypeEnum.dbOpenSnapshot)
+            Assert.Equal(New Object() {9, 50}, rs.DataTable.Rows.Cast(Of DataRow).Single.ItemArray)
         End Using
     End Sub
 End Class
