@@ -86,8 +86,11 @@ Public Class DAORecordsetTests
             Assert.Equal(40, rsPos.Fields("Anz").Value)
             Assert.Equal(2, rsPos.RecordCount)
             rsPos.Delete()
+            rsPos.LoadDataTable("Pos", DAORecordset.OpenDaoRecordsetTypeEnum.dbOpenDynaset, "Pos", "PosID")
+            Assert.Equal(New Object() {9, DBNull.Value, 50}, rsPos.DataTable.Rows.Cast(Of DataRow).Single.ItemArray)
+            rsPos.Delete()
             rsPos.Close()
-            Assert.Equal(2, lstWindows.Count)
+            Assert.Equal(3, lstWindows.Count)
         End Using
 
         Using cnn As DbConnection = _db.Open()
@@ -104,8 +107,6 @@ Public Class DAORecordsetTests
             Assert.Throws(Of Exception)(Sub() rs.Edit())
             rs.FindFirst("Name = 'Kirsche'")
             Assert.Equal(7, rs.Fields("Menge").Value)
-            rs.LoadDataTable("SELECT PosID, Anz FROM Pos", DAORecordset.OpenDaoRecordsetTypeEnum.dbOpenSnapshot)
-            Assert.Equal(New Object() {9, 50}, rs.DataTable.Rows.Cast(Of DataRow).Single.ItemArray)
         End Using
     End Sub
 End Class

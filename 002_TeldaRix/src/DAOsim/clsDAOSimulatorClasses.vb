@@ -202,6 +202,8 @@ Namespace DAOsim
         _strPrimKeyFldNames = strPrimKeyFldNames
         _dt = dt
         _MaxRowIdx = _dt.Rows.Count - 1
+        ' A deletion still pending belongs to the table before.
+        _RowDeleted = False
 
         CreateFieldsCollection()
         ' A loaded recordset starts on the first row, or with EOF and BOF both set when it is
@@ -218,6 +220,8 @@ Namespace DAOsim
         Dim dc As DataColumn
         Dim f As DAOField
 
+        ' A recordset loaded again, or after Close, starts a new collection.
+        _Fields = New Collection
         For Each dc In _dt.Columns
             f = New DAOField
             f.Name = dc.ColumnName
