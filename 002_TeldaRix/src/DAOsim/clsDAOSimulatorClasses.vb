@@ -293,6 +293,9 @@ Namespace DAOsim
             _MaxRowIdx = _dt.Rows.Count - 1
             Me.AbsolutePosition = _MaxRowIdx
             If clsDataSQLTools.InsertRecordToDB(_cnn, _CurDataRow, _strTblName, _InsertRecPrimKeyMode, _strPrimKeyFldNames, False, strColsNotToSet, True, True, False, CType(2, clsErrHandler.ExHandlingModeEnum), Nothing, Nothing) Is Nothing Then
+                ' The row never reached the database, so it leaves the table again.
+                _dt.Rows.Remove(_CurDataRow)
+                _MaxRowIdx -= 1
                 Throw New Exception("Insert failed!")
             Else
                 ' Changes are accepted only after the database reports success, so the row state
