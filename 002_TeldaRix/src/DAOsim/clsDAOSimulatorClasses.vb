@@ -325,7 +325,7 @@ Namespace DAOsim
         If _CurDataRow Is Nothing OrElse _AbsolutePosition < 0 Then Throw New Exception("No current record -> Deleting is not possible!")
 
         ' The database row is removed first. The in-memory row is only marked, so RecordCount
-        ' still counts it until the next move.
+        ' still counts it until the next move or AddNew.
         If clsDataSQLTools.DeleteRecordInDB(_cnn, _CurDataRow, _strTblName, _strPrimKeyFldNames, Nothing) > 0 Then
             _CurDataRow.Delete()
             _RowDeleted = True
