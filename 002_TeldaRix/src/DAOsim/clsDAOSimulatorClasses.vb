@@ -92,14 +92,15 @@ Namespace DAOsim
         Set(ByVal Value As Int32)
 
             ' Removal of a deleted row is put off until the next position change, because Delete
-            ' only marks it. Rows after it shift down by one, so a target at or past the old
-            ' position is lowered by one. Deleting at 3 and then calling MoveNext asks for 4 and
-            ' lands on 3, the row that followed.
+            ' only marks it. Rows after it shift down by one, so a target past the old position,
+            ' or past the new last row, is lowered by one. Deleting at 3 and then calling MoveNext
+            ' asks for 4 and lands on 3, the row that followed; MoveFirst after deleting at 0
+            ' lands on the new first row.
             If _RowDeleted = True Then
                 _dt.Rows.Remove(_CurDataRow)
-                If Value >= _AbsolutePosition Then
+                _MaxRowIdx -= 1
+                If Value > _AbsolutePosition OrElse Value > _MaxRowIdx Then
                     Value -= 1
-                    _MaxRowIdx -= 1
                 End If
                 _RowDeleted = False
             End If
@@ -201,6 +202,8 @@ Namespace DAOsim
         _strPrimKeyFldNames = strPrimKeyFldNames
         _dt = dt
         _MaxRowIdx = _dt.Rows.Count - 1
+        ' A deletion still pending belongs to the table before.
+        _RowDeleted = False
 
         CreateFieldsCollection()
         ' A loaded recordset starts on the first row, or with EOF and BOF both set when it is
@@ -217,6 +220,8 @@ Namespace DAOsim
         Dim dc As DataColumn
         Dim f As DAOField
 
+        ' A recordset loaded again, or after Close, starts a new collection.
+        _Fields = New Collection
         For Each dc In _dt.Columns
             f = New DAOField
             f.Name = dc.ColumnName
@@ -254,7 +259,9 @@ Namespace DAOsim
     Public Sub AddNew()
         If _Updatable = False Then Throw New Exception("This recordset was not opened as Dynaset -> Updating to database is not possible!")
         ' The new row is detached and not yet in the table. AbsolutePosition still points at the
-        ' previous row until Update appends it.
+        ' previous row until Update appends it. A row deleted just before is taken out first, as
+        ' its removal needs it as the current row; the previous row is then the one after it.
+        If _RowDeleted = True Then Me.AbsolutePosition = _AbsolutePosition
         Dim dr As DataRow = _dt.NewRow
         _CurDataRow = dr
         SetFieldsValues()
@@ -286,6 +293,9 @@ Namespace DAOsim
             _MaxRowIdx = _dt.Rows.Count - 1
             Me.AbsolutePosition = _MaxRowIdx
             If clsDataSQLTools.InsertRecordToDB(_cnn, _CurDataRow, _strTblName, _InsertRecPrimKeyMode, _strPrimKeyFldNames, False, strColsNotToSet, True, True, False, CType(2, clsErrHandler.ExHandlingModeEnum), Nothing, Nothing) Is Nothing Then
+                ' The row never reached the database, so it leaves the table again.
+                _dt.Rows.Remove(_CurDataRow)
+                _MaxRowIdx -= 1
                 Throw New Exception("Insert failed!")
             Else
                 ' Changes are accepted only after the database reports success, so the row state
@@ -315,7 +325,7 @@ Namespace DAOsim
         If _CurDataRow Is Nothing OrElse _AbsolutePosition < 0 Then Throw New Exception("No current record -> Deleting is not possible!")
 
         ' The database row is removed first. The in-memory row is only marked, so RecordCount
-        ' still counts it until the next move.
+        ' still counts it until the next move or AddNew.
         If clsDataSQLTools.DeleteRecordInDB(_cnn, _CurDataRow, _strTblName, _strPrimKeyFldNames, Nothing) > 0 Then
             _CurDataRow.Delete()
             _RowDeleted = True
@@ -331,8 +341,10 @@ Namespace DAOsim
         _Fields = Nothing
         _CurDataRow = Nothing
         _dt = Nothing
-        ' With the maximum index at -1, the reset below sets both EOF and BOF.
+        ' With the maximum index at -1, the reset below sets both EOF and BOF. A pending deletion
+        ' goes with the table.
         _MaxRowIdx = -1
+        _RowDeleted = False
         Me.AbsolutePosition = -1
 
     End Sub
@@ -481,13 +493,16 @@ Namespace DAOsim
 
         rs.cnn = _cnn
         ' The child recordset is built from this table with the current Filter and Sort. ToTable
-        ' copies the rows, so changes made through the child do not reach this table.
+        ' copies the rows, so changes made through the child do not reach this table. The copies
+        ' come as added rows; accepted, they keep the key in their original version, which Update
+        ' and Delete read.
         _dvOpenRS = New DataView(_dt)
 
         _dvOpenRS.RowFilter = _Filter
         _dvOpenRS.Sort = _Sort
 
         dt = _dvOpenRS.ToTable(_strTblName)
+        dt.AcceptChanges()
 
         rs.SetDataTable(dt, intOpenType, _strTblName, _strPrimKeyFldNames)
 
