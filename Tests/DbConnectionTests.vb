@@ -31,5 +31,8 @@ Public Class DbConnectionTests
         Dim com As clsCOMcnn = New clsDataSQLTools().CreateCnnCOM(clsDataSQLTools.DBSysEnum.MSSQLServer, "srv", "SBMain", "sa", "pw")
         Assert.Equal("Server=srv;Database=SBMain;Uid=sa;Pwd=pw;", com.Cnn.ConnectionString)
         Assert.Equal(clsDataSQLTools.DBSysEnum.MSSQLServer, clsDataSQLTools.GetDBSystemIDFromConnectionType(com.Cnn))
+        ' A port goes into the server part, where the client library reads it.
+        com = New clsDataSQLTools().CreateCnnCOM(clsDataSQLTools.DBSysEnum.MSSQLServer, "srv", "SBMain", "sa", "pw", intPort:=1433)
+        Assert.Equal("Server=srv,1433;Database=SBMain;Uid=sa;Pwd=pw;", com.Cnn.ConnectionString)
     End Sub
 End Class

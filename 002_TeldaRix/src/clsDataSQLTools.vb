@@ -356,6 +356,11 @@ Partial Public Class clsDataSQLTools
                         strRet = "Provider=" & strProviderName & ";"
                     End If
 
+                    'der Port gehört in den Server-Teil ("Server=name,port"), ein Schlüsselwort Port kennt SQL Server nicht:
+                    If intPort > 0 Then
+                        strServerName = strServerName & "," & intPort.ToString
+                    End If
+
                     strRet = strRet & "Server=" & strServerName & ";" & _
                                 "Database=" & strDBNameOrPath
 
@@ -363,11 +368,6 @@ Partial Public Class clsDataSQLTools
                         strRet = strRet & ";Uid=" & strUsrName & ";Pwd=" & strUsrPwd & ";"
                     Else
                         strRet = strRet & ";Trusted_Connection=True;"
-                    End If
-
-
-                    If intPort > 0 Then
-                        strRet = strRet & "Port=" & intPort.ToString & ";"
                     End If
 
                     Return strRet
