@@ -522,11 +522,11 @@ Partial Public Class clsDataSQLTools
                     strSQL = strSQL & " WHERE " & strCrit
                 End If
             Else
-                strSQL = "SELECT COUNT(*) FROM (" & strTblNameOrSELECT
+                'abgeleitete Tabelle mit Alias (SQL Server verlangt ihn), Kriterien außerhalb, da das SELECT schon ein WHERE haben kann:
+                strSQL = "SELECT COUNT(*) FROM (" & strTblNameOrSELECT & ") AS qryCountRec"
                 If strCrit.Length > 0 Then
                     strSQL = strSQL & " WHERE " & strCrit
                 End If
-                strSQL = strSQL & ")"
             End If
 
             Dim cmd As DbCommand
