@@ -27,6 +27,13 @@ Public Class DbLookupTests
             Assert.Equal(1, clsDataSQLTools.SQLAction(cnn, "UPDATE Art SET Preis = @Preis WHERE Name = @Name", 9.5, "Kirsche"))
             Assert.Equal(9.5, clsDataSQLTools.DLookup("Preis", "Art", "Name='Kirsche'", cnn))
             Assert.Equal(0, clsDataSQLTools.SQLAction(cnn, "DELETE FROM Art WHERE ID=99"))
+
+            ' Criteria on a SELECT with its own WHERE, and one number as the statement's parameter;
+            ' a window that opens on a failure is closed, so the test fails and does not hang.
+            Using tmr As Timer = AnswerForm(Function(f) TypeOf f Is frmErrorDisplay OrElse f.GetType.Name = "MessageBoxForm", Sub(f) f.Close(), blnEvery:=True)
+                Assert.Equal(1, clsDataSQLTools.CountRec(cnn, "SELECT * FROM Art WHERE ID > 1", "Preis >= 3"))
+                Assert.Equal(1, clsDataSQLTools.SQLAction(cnn, "UPDATE Art SET Menge = 7 WHERE ID = @ID", 2))
+            End Using
         End Using
     End Sub
 End Class

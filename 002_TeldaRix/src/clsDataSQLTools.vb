@@ -670,7 +670,7 @@ Partial Public Class clsDataSQLTools
 
 
     <ComVisible(False)>
-    Public Shared Function SQLAction(cnn As DbConnection, strSQL As String, Optional intRetOnError As Integer = -1) As Integer
+    Public Shared Function SQLAction(cnn As DbConnection, strSQL As String) As Integer
         Try
             Dim cmd As DbCommand
             Dim IsOpen As CnnOpenRetEnum
@@ -687,7 +687,7 @@ Partial Public Class clsDataSQLTools
 
         Catch ex As Exception
             clsErrHandler.DisplayError(ex, "", 1)
-            SQLAction = intRetOnError
+            SQLAction = -1
         End Try
 
     End Function
