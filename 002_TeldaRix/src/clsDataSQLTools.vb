@@ -321,7 +321,8 @@ Partial Public Class clsDataSQLTools
 
         Try
             If String.IsNullOrEmpty(strServerName) Then
-                strServerName = "localhost"
+                'ohne Server bleibt ein relativer Access-Pfad lokal, statt Freigabe auf \\localhost:
+                strServerName = If(dbSystem = DBSysEnum.MSAccess, "", "localhost")
             End If
 
             Select Case dbSystem
