@@ -412,8 +412,11 @@ Partial Public Class clsDataSQLTools
         Dim IsOpen As CnnOpenRetEnum
 
         IsOpen = clsDataSQLTools.OpenCnn(SelectCmd.Connection)
-        DLookup = SelectCmd.ExecuteScalar
-        clsDataSQLTools.CloseCnnIfOpenedBefore(SelectCmd.Connection, IsOpen)
+        Try
+            DLookup = SelectCmd.ExecuteScalar
+        Finally
+            clsDataSQLTools.CloseCnnIfOpenedBefore(SelectCmd.Connection, IsOpen)
+        End Try
 
         If DLookup Is Nothing Then
             DLookup = objRetIfRecNotExists
@@ -422,9 +425,9 @@ Partial Public Class clsDataSQLTools
 
     <ComVisible(False), DebuggerStepThrough()>
     Public Shared Function DLookup(cnn As DbConnection, strSQL As String, Optional ByRef objRetIfRecNotExists As Object = Nothing) As Object
+        Dim IsOpen As CnnOpenRetEnum
         Try
             Dim Cmd As DbCommand
-            Dim IsOpen As CnnOpenRetEnum
             Dim objRetVal As Object = Nothing
 
             Cmd = cnn.CreateCommand
@@ -440,6 +443,7 @@ Partial Public Class clsDataSQLTools
 
             Return objRetVal
         Catch ex As System.Exception
+            clsDataSQLTools.CloseCnnIfOpenedBefore(cnn, IsOpen)
             MsgBox(ex.Message & vbNewLine & ex.Source)
             Return Nothing
         End Try
@@ -506,6 +510,7 @@ Partial Public Class clsDataSQLTools
             Return objRetVal
 
         Catch ex As System.Exception
+            clsDataSQLTools.CloseCnnIfOpenedBefore(cnn, IsOpen)
             MsgBox(ex.Message & vbNewLine & ex.Source)
             Return Nothing
         End Try
@@ -514,6 +519,7 @@ Partial Public Class clsDataSQLTools
 
     <ComVisible(False), DebuggerStepThrough()>
     Public Shared Function CountRec(cnn As DbConnection, strTblNameOrSELECT As String, strCrit As String) As Integer
+        Dim IsOpen As CnnOpenRetEnum
 
         Try
             Dim strSQL As String = ""
@@ -531,7 +537,6 @@ Partial Public Class clsDataSQLTools
             End If
 
             Dim cmd As DbCommand
-            Dim IsOpen As CnnOpenRetEnum
             Dim intRet As Integer
 
             cmd = cnn.CreateCommand
@@ -545,6 +550,7 @@ Partial Public Class clsDataSQLTools
             Return intRet
 
         Catch ex As System.Exception
+            clsDataSQLTools.CloseCnnIfOpenedBefore(cnn, IsOpen)
             MsgBox(ex.Message & vbNewLine & ex.Source)
             Return -1
         End Try
@@ -577,7 +583,7 @@ Partial Public Class clsDataSQLTools
         Dim ret As New List(Of Object)
         Dim cmd As DbCommand = cnn.CreateCommand
         Dim strSQL As String
-        Dim rdr As DbDataReader
+        Dim rdr As DbDataReader = Nothing
         Dim IsOpen As CnnOpenRetEnum
 
         strSQL = "SELECT " & strFldName & " FROM " & strTblName
@@ -587,17 +593,18 @@ Partial Public Class clsDataSQLTools
         cmd.CommandText = strSQL
 
         IsOpen = clsDataSQLTools.OpenCnn(cnn)
+        Try
+            rdr = cmd.ExecuteReader
 
-        rdr = cmd.ExecuteReader
-
-        If rdr.HasRows Then
-            Do While rdr.Read
-                ret.Add(rdr(0))
-            Loop
-        End If
-        rdr.Close()
-
-        clsDataSQLTools.CloseCnnIfOpenedBefore(cnn, IsOpen)
+            If rdr.HasRows Then
+                Do While rdr.Read
+                    ret.Add(rdr(0))
+                Loop
+            End If
+        Finally
+            If rdr IsNot Nothing Then rdr.Close()
+            clsDataSQLTools.CloseCnnIfOpenedBefore(cnn, IsOpen)
+        End Try
 
         Return ret
 
@@ -611,7 +618,7 @@ Partial Public Class clsDataSQLTools
         Dim ret As New List(Of Integer)
         Dim cmd As DbCommand = cnn.CreateCommand
         Dim strSQL As String
-        Dim rdr As DbDataReader
+        Dim rdr As DbDataReader = Nothing
         Dim IsOpen As CnnOpenRetEnum
 
         strSQL = "SELECT " & strFldName & " FROM " & strTblName
@@ -621,17 +628,18 @@ Partial Public Class clsDataSQLTools
         cmd.CommandText = strSQL
 
         IsOpen = clsDataSQLTools.OpenCnn(cnn)
+        Try
+            rdr = cmd.ExecuteReader
 
-        rdr = cmd.ExecuteReader
-
-        If rdr.HasRows Then
-            Do While rdr.Read
-                ret.Add(CInt(rdr(0)))
-            Loop
-        End If
-        rdr.Close()
-
-        clsDataSQLTools.CloseCnnIfOpenedBefore(cnn, IsOpen)
+            If rdr.HasRows Then
+                Do While rdr.Read
+                    ret.Add(CInt(rdr(0)))
+                Loop
+            End If
+        Finally
+            If rdr IsNot Nothing Then rdr.Close()
+            clsDataSQLTools.CloseCnnIfOpenedBefore(cnn, IsOpen)
+        End Try
 
         Return ret
         
@@ -644,7 +652,7 @@ Partial Public Class clsDataSQLTools
         Dim ret As New List(Of String)
         Dim cmd As DbCommand = cnn.CreateCommand
         Dim strSQL As String
-        Dim rdr As DbDataReader
+        Dim rdr As DbDataReader = Nothing
         Dim IsOpen As CnnOpenRetEnum
 
         strSQL = "SELECT " & strFldName & " FROM " & strTblName
@@ -654,17 +662,18 @@ Partial Public Class clsDataSQLTools
         cmd.CommandText = strSQL
 
         IsOpen = clsDataSQLTools.OpenCnn(cnn)
+        Try
+            rdr = cmd.ExecuteReader
 
-        rdr = cmd.ExecuteReader
-
-        If rdr.HasRows Then
-            Do While rdr.Read
-                ret.Add(CStr(rdr(0)))
-            Loop
-        End If
-        rdr.Close()
-
-        clsDataSQLTools.CloseCnnIfOpenedBefore(cnn, IsOpen)
+            If rdr.HasRows Then
+                Do While rdr.Read
+                    ret.Add(CStr(rdr(0)))
+                Loop
+            End If
+        Finally
+            If rdr IsNot Nothing Then rdr.Close()
+            clsDataSQLTools.CloseCnnIfOpenedBefore(cnn, IsOpen)
+        End Try
 
         Return ret
     End Function
@@ -672,9 +681,9 @@ Partial Public Class clsDataSQLTools
 
     <ComVisible(False)>
     Public Shared Function SQLAction(cnn As DbConnection, strSQL As String) As Integer
+        Dim IsOpen As CnnOpenRetEnum
         Try
             Dim cmd As DbCommand
-            Dim IsOpen As CnnOpenRetEnum
             Dim intRecss As Integer
 
             cmd = cnn.CreateCommand
@@ -687,6 +696,7 @@ Partial Public Class clsDataSQLTools
             SQLAction = intRecss
 
         Catch ex As Exception
+            clsDataSQLTools.CloseCnnIfOpenedBefore(cnn, IsOpen)
             clsErrHandler.DisplayError(ex, "", 1)
             SQLAction = -1
         End Try
@@ -695,9 +705,9 @@ Partial Public Class clsDataSQLTools
 
     <ComVisible(False)>
     Public Shared Function SQLAction(cnn As DbConnection, strSQL As String, ParamArray objParams() As Object) As Integer
+        Dim IsOpen As CnnOpenRetEnum
         Try
             Dim cmd As DbCommand
-            Dim IsOpen As CnnOpenRetEnum
             Dim intRecss As Integer
             Dim prm As DbParameter
 
@@ -720,6 +730,7 @@ Partial Public Class clsDataSQLTools
             SQLAction = intRecss
 
         Catch ex As Exception
+            clsDataSQLTools.CloseCnnIfOpenedBefore(cnn, IsOpen)
             clsErrHandler.DisplayError(ex, "", 1)
             SQLAction = -1
         End Try
