@@ -124,7 +124,7 @@ Partial Public Class clsDataSQLTools
             strFormatTime = ""
          End If
 
-         Return strEscapeChar & dtmDateIn.ToString(strFormatDate & strDelimDateTime & strFormatTime) & strEscapeChar
+         Return strEscapeChar & dtmDateIn.ToString(strFormatDate & strDelimDateTime & strFormatTime, CultureInfo.InvariantCulture) & strEscapeChar
       Catch ex As Exception
          MsgBox(ex.Message & vbCrLf & ex.StackTrace)
          Return ""
