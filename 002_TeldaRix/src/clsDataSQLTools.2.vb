@@ -514,7 +514,7 @@ Partial Public Class clsDataSQLTools
          Else
             ' A passed command is rebound to cnn and gets the new text, so the caller's command is
             ' changed.
-            If Not cmdSelect_ret.Connection.Equals(cnn) Then cmdSelect_ret.Connection = cnn
+            If cmdSelect_ret.Connection IsNot cnn Then cmdSelect_ret.Connection = cnn
             cmdSelect_ret.CommandText = strTblNameOrSELECT
          End If
 
