@@ -398,6 +398,7 @@ Partial Public Class clsDataSQLTools
          Return ret
 
       Catch ex As Exception
+         If cmd IsNot Nothing Then CloseCnnIfOpenedBefore(cmd.Connection, CnnWasOpened, False)
          clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.DisplayMsg, clsEnums.OkProtectionLevelEnum.None, "")
          Return Nothing
       End Try
@@ -594,6 +595,7 @@ Partial Public Class clsDataSQLTools
          End If
 
       Catch ex As Exception
+         CloseCnnIfOpenedBefore(cnn, dbOrgCnnState, False)
          MsgBox(ex.Message & vbCrLf & ex.Source)
          tblRet = Nothing
       End Try
@@ -742,6 +744,8 @@ Partial Public Class clsDataSQLTools
          Return dt
 
       Catch ex As Exception
+         If objDataReader IsNot Nothing Then objDataReader.Close()
+         CloseCnnIfOpenedBefore(cnn, dbOrgCnnState, False)
          clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.DisplayMsg, clsEnums.OkProtectionLevelEnum.None, "")
          Return Nothing
       End Try
