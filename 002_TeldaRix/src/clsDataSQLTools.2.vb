@@ -124,7 +124,7 @@ Partial Public Class clsDataSQLTools
             strFormatTime = ""
          End If
 
-         Return strEscapeChar & dtmDateIn.ToString(strFormatDate & strDelimDateTime & strFormatTime) & strEscapeChar
+         Return strEscapeChar & dtmDateIn.ToString(strFormatDate & strDelimDateTime & strFormatTime, CultureInfo.InvariantCulture) & strEscapeChar
       Catch ex As Exception
          MsgBox(ex.Message & vbCrLf & ex.StackTrace)
          Return ""
@@ -398,6 +398,7 @@ Partial Public Class clsDataSQLTools
          Return ret
 
       Catch ex As Exception
+         If cmd IsNot Nothing Then CloseCnnIfOpenedBefore(cmd.Connection, CnnWasOpened, False)
          clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.DisplayMsg, clsEnums.OkProtectionLevelEnum.None, "")
          Return Nothing
       End Try
@@ -514,7 +515,7 @@ Partial Public Class clsDataSQLTools
          Else
             ' A passed command is rebound to cnn and gets the new text, so the caller's command is
             ' changed.
-            If Not cmdSelect_ret.Connection.Equals(cnn) Then cmdSelect_ret.Connection = cnn
+            If cmdSelect_ret.Connection IsNot cnn Then cmdSelect_ret.Connection = cnn
             cmdSelect_ret.CommandText = strTblNameOrSELECT
          End If
 
@@ -594,6 +595,7 @@ Partial Public Class clsDataSQLTools
          End If
 
       Catch ex As Exception
+         CloseCnnIfOpenedBefore(cnn, dbOrgCnnState, False)
          MsgBox(ex.Message & vbCrLf & ex.Source)
          tblRet = Nothing
       End Try
@@ -742,6 +744,8 @@ Partial Public Class clsDataSQLTools
          Return dt
 
       Catch ex As Exception
+         If objDataReader IsNot Nothing Then objDataReader.Close()
+         CloseCnnIfOpenedBefore(cnn, dbOrgCnnState, False)
          clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.DisplayMsg, clsEnums.OkProtectionLevelEnum.None, "")
          Return Nothing
       End Try

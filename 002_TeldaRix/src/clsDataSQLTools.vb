@@ -321,7 +321,8 @@ Partial Public Class clsDataSQLTools
 
         Try
             If String.IsNullOrEmpty(strServerName) Then
-                strServerName = "localhost"
+                'ohne Server bleibt ein relativer Access-Pfad lokal, statt Freigabe auf \\localhost:
+                strServerName = If(dbSystem = DBSysEnum.MSAccess, "", "localhost")
             End If
 
             Select Case dbSystem
@@ -356,6 +357,11 @@ Partial Public Class clsDataSQLTools
                         strRet = "Provider=" & strProviderName & ";"
                     End If
 
+                    'der Port gehört in den Server-Teil ("Server=name,port"), ein Schlüsselwort Port kennt SQL Server nicht:
+                    If intPort > 0 Then
+                        strServerName = strServerName & "," & intPort.ToString
+                    End If
+
                     strRet = strRet & "Server=" & strServerName & ";" & _
                                 "Database=" & strDBNameOrPath
 
@@ -363,11 +369,6 @@ Partial Public Class clsDataSQLTools
                         strRet = strRet & ";Uid=" & strUsrName & ";Pwd=" & strUsrPwd & ";"
                     Else
                         strRet = strRet & ";Trusted_Connection=True;"
-                    End If
-
-
-                    If intPort > 0 Then
-                        strRet = strRet & "Port=" & intPort.ToString & ";"
                     End If
 
                     Return strRet
@@ -411,8 +412,11 @@ Partial Public Class clsDataSQLTools
         Dim IsOpen As CnnOpenRetEnum
 
         IsOpen = clsDataSQLTools.OpenCnn(SelectCmd.Connection)
-        DLookup = SelectCmd.ExecuteScalar
-        clsDataSQLTools.CloseCnnIfOpenedBefore(SelectCmd.Connection, IsOpen)
+        Try
+            DLookup = SelectCmd.ExecuteScalar
+        Finally
+            clsDataSQLTools.CloseCnnIfOpenedBefore(SelectCmd.Connection, IsOpen)
+        End Try
 
         If DLookup Is Nothing Then
             DLookup = objRetIfRecNotExists
@@ -421,9 +425,9 @@ Partial Public Class clsDataSQLTools
 
     <ComVisible(False), DebuggerStepThrough()>
     Public Shared Function DLookup(cnn As DbConnection, strSQL As String, Optional ByRef objRetIfRecNotExists As Object = Nothing) As Object
+        Dim IsOpen As CnnOpenRetEnum
         Try
             Dim Cmd As DbCommand
-            Dim IsOpen As CnnOpenRetEnum
             Dim objRetVal As Object = Nothing
 
             Cmd = cnn.CreateCommand
@@ -439,6 +443,7 @@ Partial Public Class clsDataSQLTools
 
             Return objRetVal
         Catch ex As System.Exception
+            clsDataSQLTools.CloseCnnIfOpenedBefore(cnn, IsOpen)
             MsgBox(ex.Message & vbNewLine & ex.Source)
             Return Nothing
         End Try
@@ -505,6 +510,7 @@ Partial Public Class clsDataSQLTools
             Return objRetVal
 
         Catch ex As System.Exception
+            clsDataSQLTools.CloseCnnIfOpenedBefore(cnn, IsOpen)
             MsgBox(ex.Message & vbNewLine & ex.Source)
             Return Nothing
         End Try
@@ -513,6 +519,7 @@ Partial Public Class clsDataSQLTools
 
     <ComVisible(False), DebuggerStepThrough()>
     Public Shared Function CountRec(cnn As DbConnection, strTblNameOrSELECT As String, strCrit As String) As Integer
+        Dim IsOpen As CnnOpenRetEnum
 
         Try
             Dim strSQL As String = ""
@@ -522,15 +529,14 @@ Partial Public Class clsDataSQLTools
                     strSQL = strSQL & " WHERE " & strCrit
                 End If
             Else
-                strSQL = "SELECT COUNT(*) FROM (" & strTblNameOrSELECT
+                'abgeleitete Tabelle mit Alias (SQL Server verlangt ihn), Kriterien außerhalb, da das SELECT schon ein WHERE haben kann:
+                strSQL = "SELECT COUNT(*) FROM (" & strTblNameOrSELECT & ") AS qryCountRec"
                 If strCrit.Length > 0 Then
                     strSQL = strSQL & " WHERE " & strCrit
                 End If
-                strSQL = strSQL & ")"
             End If
 
             Dim cmd As DbCommand
-            Dim IsOpen As CnnOpenRetEnum
             Dim intRet As Integer
 
             cmd = cnn.CreateCommand
@@ -544,6 +550,7 @@ Partial Public Class clsDataSQLTools
             Return intRet
 
         Catch ex As System.Exception
+            clsDataSQLTools.CloseCnnIfOpenedBefore(cnn, IsOpen)
             MsgBox(ex.Message & vbNewLine & ex.Source)
             Return -1
         End Try
@@ -576,7 +583,7 @@ Partial Public Class clsDataSQLTools
         Dim ret As New List(Of Object)
         Dim cmd As DbCommand = cnn.CreateCommand
         Dim strSQL As String
-        Dim rdr As DbDataReader
+        Dim rdr As DbDataReader = Nothing
         Dim IsOpen As CnnOpenRetEnum
 
         strSQL = "SELECT " & strFldName & " FROM " & strTblName
@@ -586,17 +593,18 @@ Partial Public Class clsDataSQLTools
         cmd.CommandText = strSQL
 
         IsOpen = clsDataSQLTools.OpenCnn(cnn)
+        Try
+            rdr = cmd.ExecuteReader
 
-        rdr = cmd.ExecuteReader
-
-        If rdr.HasRows Then
-            Do While rdr.Read
-                ret.Add(rdr(0))
-            Loop
-        End If
-        rdr.Close()
-
-        clsDataSQLTools.CloseCnnIfOpenedBefore(cnn, IsOpen)
+            If rdr.HasRows Then
+                Do While rdr.Read
+                    ret.Add(rdr(0))
+                Loop
+            End If
+        Finally
+            If rdr IsNot Nothing Then rdr.Close()
+            clsDataSQLTools.CloseCnnIfOpenedBefore(cnn, IsOpen)
+        End Try
 
         Return ret
 
@@ -610,7 +618,7 @@ Partial Public Class clsDataSQLTools
         Dim ret As New List(Of Integer)
         Dim cmd As DbCommand = cnn.CreateCommand
         Dim strSQL As String
-        Dim rdr As DbDataReader
+        Dim rdr As DbDataReader = Nothing
         Dim IsOpen As CnnOpenRetEnum
 
         strSQL = "SELECT " & strFldName & " FROM " & strTblName
@@ -620,17 +628,18 @@ Partial Public Class clsDataSQLTools
         cmd.CommandText = strSQL
 
         IsOpen = clsDataSQLTools.OpenCnn(cnn)
+        Try
+            rdr = cmd.ExecuteReader
 
-        rdr = cmd.ExecuteReader
-
-        If rdr.HasRows Then
-            Do While rdr.Read
-                ret.Add(CInt(rdr(0)))
-            Loop
-        End If
-        rdr.Close()
-
-        clsDataSQLTools.CloseCnnIfOpenedBefore(cnn, IsOpen)
+            If rdr.HasRows Then
+                Do While rdr.Read
+                    ret.Add(CInt(rdr(0)))
+                Loop
+            End If
+        Finally
+            If rdr IsNot Nothing Then rdr.Close()
+            clsDataSQLTools.CloseCnnIfOpenedBefore(cnn, IsOpen)
+        End Try
 
         Return ret
         
@@ -643,7 +652,7 @@ Partial Public Class clsDataSQLTools
         Dim ret As New List(Of String)
         Dim cmd As DbCommand = cnn.CreateCommand
         Dim strSQL As String
-        Dim rdr As DbDataReader
+        Dim rdr As DbDataReader = Nothing
         Dim IsOpen As CnnOpenRetEnum
 
         strSQL = "SELECT " & strFldName & " FROM " & strTblName
@@ -653,27 +662,28 @@ Partial Public Class clsDataSQLTools
         cmd.CommandText = strSQL
 
         IsOpen = clsDataSQLTools.OpenCnn(cnn)
+        Try
+            rdr = cmd.ExecuteReader
 
-        rdr = cmd.ExecuteReader
-
-        If rdr.HasRows Then
-            Do While rdr.Read
-                ret.Add(CStr(rdr(0)))
-            Loop
-        End If
-        rdr.Close()
-
-        clsDataSQLTools.CloseCnnIfOpenedBefore(cnn, IsOpen)
+            If rdr.HasRows Then
+                Do While rdr.Read
+                    ret.Add(CStr(rdr(0)))
+                Loop
+            End If
+        Finally
+            If rdr IsNot Nothing Then rdr.Close()
+            clsDataSQLTools.CloseCnnIfOpenedBefore(cnn, IsOpen)
+        End Try
 
         Return ret
     End Function
 
 
     <ComVisible(False)>
-    Public Shared Function SQLAction(cnn As DbConnection, strSQL As String, Optional intRetOnError As Integer = -1) As Integer
+    Public Shared Function SQLAction(cnn As DbConnection, strSQL As String) As Integer
+        Dim IsOpen As CnnOpenRetEnum
         Try
             Dim cmd As DbCommand
-            Dim IsOpen As CnnOpenRetEnum
             Dim intRecss As Integer
 
             cmd = cnn.CreateCommand
@@ -686,17 +696,18 @@ Partial Public Class clsDataSQLTools
             SQLAction = intRecss
 
         Catch ex As Exception
+            clsDataSQLTools.CloseCnnIfOpenedBefore(cnn, IsOpen)
             clsErrHandler.DisplayError(ex, "", 1)
-            SQLAction = intRetOnError
+            SQLAction = -1
         End Try
 
     End Function
 
     <ComVisible(False)>
     Public Shared Function SQLAction(cnn As DbConnection, strSQL As String, ParamArray objParams() As Object) As Integer
+        Dim IsOpen As CnnOpenRetEnum
         Try
             Dim cmd As DbCommand
-            Dim IsOpen As CnnOpenRetEnum
             Dim intRecss As Integer
             Dim prm As DbParameter
 
@@ -719,6 +730,7 @@ Partial Public Class clsDataSQLTools
             SQLAction = intRecss
 
         Catch ex As Exception
+            clsDataSQLTools.CloseCnnIfOpenedBefore(cnn, IsOpen)
             clsErrHandler.DisplayError(ex, "", 1)
             SQLAction = -1
         End Try
