@@ -151,6 +151,12 @@ Public Class DbWriteTests
                                                        clsErrHandler.ExHandlingModeEnum.StdExecRaiseOnly, exOut))
             Assert.Same(exThrown, exOut)
             Assert.Empty(lstWindows)
+            ' A connection opened by the failing insert is closed again.
+            cnn.Close()
+            Assert.ThrowsAny(Of Exception)(Sub() clsDataSQLTools.InsertRecordToDB(cnn, New Object() {"Name", DBNull.Value}, "Art", clsDataSQLTools.PrimKeyFldValueGenModeEnum.DBAutoVal, "ID",
+                                                                               clsErrHandler.ExHandlingModeEnum.StdExecRaiseOnly))
+            Assert.Equal(ConnectionState.Closed, cnn.State)
+            cnn.Open()
 
             Assert.Equal(-1, clsDataSQLTools.UpdateRecordToDB(cnn, New Object() {"Preis", 0}, "Art"))
             Assert.Equal(-1, clsDataSQLTools.DeleteRecordInDB(cnn, "Art"))

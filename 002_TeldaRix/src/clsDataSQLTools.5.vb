@@ -219,15 +219,15 @@ Partial Public Class clsDataSQLTools
         ' Any other database system ends in the catch below.
         Throw New Exception("Das DB-System " & intDBSystemID.ToString & " ist nicht implementiert!")
       End If
-      'Wieder zurücksetzen!
-      CloseCnnIfOpenedBefore(cnn, enmCnnOpenRet, False)
-
       Return objRet
     Catch ex
       ' Catch ex without an As clause stores the exception in the ByRef parameter ex, so the
       ' caller receives it; the error is shown or rethrown as intExDisplModeID says.
       clsErrHandler.DisplayError(ex, "", intExDisplModeID, clsEnums.OkProtectionLevelEnum.Limited, "")
       Return Nothing
+    Finally
+      'Wieder zurücksetzen, auch nach einem Fehler!
+      CloseCnnIfOpenedBefore(cnn, enmCnnOpenRet, False)
     End Try
   End Function
 
