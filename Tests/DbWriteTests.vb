@@ -70,6 +70,14 @@ Public Class DbWriteTests
             Assert.Equal(objID, drNew("ID"))
             Assert.Equal(5, drNew("Menge"))
             drNew.AcceptChanges()
+            ' A row of a table without PrimaryKey and no key name given is written, and AcceptChanges
+            ' asked for makes it Unchanged though no key value was set.
+            Dim dtNoKey As New DataTable("Art")
+            dtNoKey.Columns.Add("Name")
+            Dim drNoKey As DataRow = dtNoKey.Rows.Add("Papaya")
+            Assert.NotNull(clsDataSQLTools.InsertRecordToDB(cnn, drNoKey, blnDoAcceptChanges:=True, intExDisplModeID:=clsErrHandler.ExHandlingModeEnum.StdExecRaiseOnly))
+            Assert.Equal(DataRowState.Unchanged, drNoKey.RowState)
+            Assert.True(clsDataSQLTools.RecordExists(cnn, "Art", "Name='Papaya'"))
 
             drNew("Preis") = 7.25
             Assert.Equal(1, clsDataSQLTools.UpdateRecordToDB(cnn, drNew, "Art", "ID"))

@@ -264,9 +264,8 @@ Partial Public Class clsDataSQLTools
         For Each curPrimKeyCol In CurDt.PrimaryKey
           strPrimKeyFldName &= curPrimKeyCol.ColumnName & ","
         Next
-        ' Composite keys become "A,B"; an empty PrimaryKey leaves an empty string, and Substring
-        ' with length -1 then throws.
-        strPrimKeyFldName = strPrimKeyFldName.Substring(0, strPrimKeyFldName.Length - 1)
+        ' Composite keys become "A,B"; an empty PrimaryKey leaves an empty string, which stays so.
+        If strPrimKeyFldName.Length > 0 Then strPrimKeyFldName = strPrimKeyFldName.Substring(0, strPrimKeyFldName.Length - 1)
       End If
 
       'Pflicht-Parameter, also ggf. einen suchen, gemäß der aktellen Priorität (Reihenfolge) im DataRow-Objekt
@@ -337,7 +336,7 @@ Partial Public Class clsDataSQLTools
         End If
         If blnDoAcceptChanges Then
           'Nicht acceptchanges für detached objects aufrufen. Geht nicht!
-          If blnResDtRowHasChanged AndAlso Not dr.RowState = DataRowState.Detached Then dr.AcceptChanges()
+          If Not dr.RowState = DataRowState.Detached Then dr.AcceptChanges()
         End If
       Else
         'Wird im Sub erledigt.
