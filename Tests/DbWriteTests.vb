@@ -52,6 +52,18 @@ Public Class DbWriteTests
             Assert.IsType(Of Guid)(objGuid)
             Assert.Equal(objGuid.ToString, clsDataSQLTools.DLookup(cnn, "SELECT LosID FROM Los WHERE Name='Charge'"))
             Assert.Equal("Charge", clsDataSQLTools.DLookup(cnn, "Los", "Name", "LosID", objGuid))
+
+            ' SaveDataTableToDB in its default key mode writes a new row whose key is typed in.
+            Dim dtLos As DataTable = clsDataSQLTools.GetDataTable(cnn, "Los", "", blnFillShema:=True)
+            Dim drLos As DataRow = dtLos.NewRow
+            drLos("LosID") = Guid.NewGuid.ToString
+            drLos("Name") = "Probe"
+            dtLos.Rows.Add(drLos)
+            Dim intIns As Integer
+            clsDataSQLTools.SaveDataTableToDB(cnn, dtLos, clsEnums.PermValEnum.permVal_EditAddDelete, intCntIns:=intIns)
+            Assert.Equal(1, intIns)
+            Assert.Equal(DataRowState.Unchanged, drLos.RowState)
+            Assert.Equal("Probe", clsDataSQLTools.DLookup(cnn, "Los", "Name", "LosID", drLos("LosID")))
             Assert.Equal(0, intWindows)
         End Using
     End Sub

@@ -273,12 +273,14 @@ Partial Public Class clsDataSQLTools
         For Each curPrimKeyCol In CurDt.Columns
           If curPrimKeyCol.AutoIncrement Then
             ' DBAutoVal is chosen only when the first primary-key column is AutoIncrement.
-            If curPrimKeyCol Is CurDt.PrimaryKey(0) Then
+            If CurDt.PrimaryKey.Length > 0 AndAlso curPrimKeyCol Is CurDt.PrimaryKey(0) Then
               intInsertRecPrimKeyMode = PrimKeyFldValueGenModeEnum.DBAutoVal
               Exit For
             End If
           End If
         Next
+        'Ohne Autowert steht der Schlüsselwert selbst in der DataRow:
+        If intInsertRecPrimKeyMode = PrimKeyFldValueGenModeEnum.NotDefined Then intInsertRecPrimKeyMode = PrimKeyFldValueGenModeEnum.ValueGiven
       End If
 
       'Wertelisten aufbereiten:
