@@ -17,6 +17,8 @@ Public Class DbWriteTests
                                                                     clsDataSQLTools.PrimKeyFldValueGenModeEnum.DBAutoVal, "ID")
             Assert.Equal(clsDataSQLTools.DLookup(cnn, "SELECT ID FROM Art WHERE Name='Dattel'"), objAuto)
             Assert.Equal(CInt(objAuto), clsDataSQLTools.GetDBLastIdentity(cnn))
+            ' Two criteria as name/value/operator triples (six elements) are read as triples.
+            Assert.Equal(objAuto, clsDataSQLTools.BuildSelectCommand(cnn, "SELECT ID FROM Art", "", New Object() {"Name", "Dattel", "=", "Preis", 3, ">"}).ExecuteScalar)
             Dim objMax As Object = clsDataSQLTools.InsertRecordToDB(cnn, New Object() {"Name", "Feige"}, "Art",
                                                                    clsDataSQLTools.PrimKeyFldValueGenModeEnum.MaxPlusX, "ID")
             Assert.Equal(CInt(objAuto) + 1, CInt(objMax))

@@ -473,6 +473,10 @@ Partial Public Class clsDataSQLTools
         'Die Parameter werden in der Regel so heißen, wie der gesuchte Feldname, mit zusätzlichem, angehängtem _CritVal_ und einer fortlaufenden Nr. von 1 aufwärts
         'Gesamtgröße ist durch 2 teilbar (immer Paare) oder ohne, aber dafür durch 3 (immer Triple-Paar mit Operator)
         blnMoreCritOperatorsGiven = objFldNamesAndValuesCrit.Length Mod 2 <> 0
+        'Eine Anzahl wie 6 passt zu Paaren und Triple-Paaren: Triple-Paare haben an dritter Stelle einen Operator statt eines Feldnamens.
+        If Not blnMoreCritOperatorsGiven AndAlso objFldNamesAndValuesCrit.Length Mod 3 = 0 Then
+          blnMoreCritOperatorsGiven = {"=", "<>", "!=", "<", ">", "<=", ">=", "LIKE", "NOT LIKE"}.Contains(Convert.ToString(objFldNamesAndValuesCrit(2)).Trim.ToUpper)
+        End If
         'Falls Operatoren mit angegeben wurden, dann Steps von 3 beachten:
         Dim intPerRowStep As Integer = CInt(IIf(blnMoreCritOperatorsGiven, 3, 2))
         'Falls bereits ein vorangehender Bedingungsteil konkateniert wurde, dann die notwendige Verknüpfung ergänzen:
