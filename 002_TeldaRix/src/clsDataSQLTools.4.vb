@@ -88,13 +88,13 @@ Partial Public Class clsDataSQLTools
     Public Shared Function GetRecAsHashTableByReader(ByVal cnn As System.Data.Common.DbConnection, ByVal strTblNameOrSELECT As String,
                                               ByVal strCrit As String) As System.Collections.Hashtable
         Dim enurDataReader As System.Data.Common.DbDataReader = Nothing
+        Dim enumConnOpenedBefore As clsDataSQLTools.CnnOpenRetEnum
 
         Try
             Dim ht As System.Collections.Hashtable
 
             Dim intFldIndex As Integer
             Dim cmd As System.Data.Common.DbCommand
-            Dim enumConnOpenedBefore As clsDataSQLTools.CnnOpenRetEnum
 
             If Not clsDataSQLTools.IsSelectStatement(strTblNameOrSELECT, 8, False) Then
                 strTblNameOrSELECT = "SELECT * FROM " & strTblNameOrSELECT
@@ -124,7 +124,6 @@ Partial Public Class clsDataSQLTools
             End If
 
             enurDataReader.Close()
-            clsDataSQLTools.CloseCnnIfOpenedBefore(cnn, enumConnOpenedBefore, False)
             GetRecAsHashTableByReader = ht
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & ex.Source)
@@ -132,6 +131,7 @@ Partial Public Class clsDataSQLTools
 
         Finally
             If enurDataReader IsNot Nothing AndAlso enurDataReader.IsClosed = False Then enurDataReader.Close()
+            clsDataSQLTools.CloseCnnIfOpenedBefore(cnn, enumConnOpenedBefore, False)
         End Try
     End Function
 
@@ -153,7 +153,7 @@ Partial Public Class clsDataSQLTools
 
         Dim enumConnOpenedBefore As clsDataSQLTools.CnnOpenRetEnum
         Dim cmd As System.Data.Common.DbCommand
-        Dim enurDataReader As System.Data.Common.DbDataReader
+        Dim enurDataReader As System.Data.Common.DbDataReader = Nothing
         Dim dt As New System.Data.DataTable(strTblName)
         Dim strSQL As String = ""
 
@@ -186,6 +186,7 @@ Partial Public Class clsDataSQLTools
             clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.StdExecDisplayOnly, clsEnums.OkProtectionLevelEnum.None, "")
             GetRecAsDataTableByReader = Nothing
         Finally
+            If enurDataReader IsNot Nothing AndAlso enurDataReader.IsClosed = False Then enurDataReader.Close()
             CloseCnnIfOpenedBefore(cnn, enumConnOpenedBefore, False)
         End Try
     End Function
