@@ -17,6 +17,8 @@ Public Class DbWriteTests
                                                                     clsDataSQLTools.PrimKeyFldValueGenModeEnum.DBAutoVal, "ID")
             Assert.Equal(clsDataSQLTools.DLookup(cnn, "SELECT ID FROM Art WHERE Name='Dattel'"), objAuto)
             Assert.Equal(CInt(objAuto), clsDataSQLTools.GetDBLastIdentity(cnn))
+            ' Two criteria as name/value/operator triples (six elements) are read as triples.
+            Assert.Equal(objAuto, clsDataSQLTools.BuildSelectCommand(cnn, "SELECT ID FROM Art", "", New Object() {"Name", "Dattel", "=", "Preis", 3, ">"}).ExecuteScalar)
             Dim objMax As Object = clsDataSQLTools.InsertRecordToDB(cnn, New Object() {"Name", "Feige"}, "Art",
                                                                    clsDataSQLTools.PrimKeyFldValueGenModeEnum.MaxPlusX, "ID")
             Assert.Equal(CInt(objAuto) + 1, CInt(objMax))
@@ -52,6 +54,18 @@ Public Class DbWriteTests
             Assert.IsType(Of Guid)(objGuid)
             Assert.Equal(objGuid.ToString, clsDataSQLTools.DLookup(cnn, "SELECT LosID FROM Los WHERE Name='Charge'"))
             Assert.Equal("Charge", clsDataSQLTools.DLookup(cnn, "Los", "Name", "LosID", objGuid))
+
+            ' SaveDataTableToDB in its default key mode writes a new row whose key is typed in.
+            Dim dtLos As DataTable = clsDataSQLTools.GetDataTable(cnn, "Los", "", blnFillShema:=True)
+            Dim drLos As DataRow = dtLos.NewRow
+            drLos("LosID") = Guid.NewGuid.ToString
+            drLos("Name") = "Probe"
+            dtLos.Rows.Add(drLos)
+            Dim intIns As Integer
+            clsDataSQLTools.SaveDataTableToDB(cnn, dtLos, clsEnums.PermValEnum.permVal_EditAddDelete, intCntIns:=intIns)
+            Assert.Equal(1, intIns)
+            Assert.Equal(DataRowState.Unchanged, drLos.RowState)
+            Assert.Equal("Probe", clsDataSQLTools.DLookup(cnn, "Los", "Name", "LosID", drLos("LosID")))
             Assert.Equal(0, intWindows)
         End Using
     End Sub
@@ -70,6 +84,14 @@ Public Class DbWriteTests
             Assert.Equal(objID, drNew("ID"))
             Assert.Equal(5, drNew("Menge"))
             drNew.AcceptChanges()
+            ' A row of a table without PrimaryKey and no key name given is written, and AcceptChanges
+            ' asked for makes it Unchanged though no key value was set.
+            Dim dtNoKey As New DataTable("Art")
+            dtNoKey.Columns.Add("Name")
+            Dim drNoKey As DataRow = dtNoKey.Rows.Add("Papaya")
+            Assert.NotNull(clsDataSQLTools.InsertRecordToDB(cnn, drNoKey, blnDoAcceptChanges:=True, intExDisplModeID:=clsErrHandler.ExHandlingModeEnum.StdExecRaiseOnly))
+            Assert.Equal(DataRowState.Unchanged, drNoKey.RowState)
+            Assert.True(clsDataSQLTools.RecordExists(cnn, "Art", "Name='Papaya'"))
 
             drNew("Preis") = 7.25
             Assert.Equal(1, clsDataSQLTools.UpdateRecordToDB(cnn, drNew, "Art", "ID"))
@@ -151,6 +173,12 @@ Public Class DbWriteTests
                                                        clsErrHandler.ExHandlingModeEnum.StdExecRaiseOnly, exOut))
             Assert.Same(exThrown, exOut)
             Assert.Empty(lstWindows)
+            ' A connection opened by the failing insert is closed again.
+            cnn.Close()
+            Assert.ThrowsAny(Of Exception)(Sub() clsDataSQLTools.InsertRecordToDB(cnn, New Object() {"Name", DBNull.Value}, "Art", clsDataSQLTools.PrimKeyFldValueGenModeEnum.DBAutoVal, "ID",
+                                                                               clsErrHandler.ExHandlingModeEnum.StdExecRaiseOnly))
+            Assert.Equal(ConnectionState.Closed, cnn.State)
+            cnn.Open()
 
             Assert.Equal(-1, clsDataSQLTools.UpdateRecordToDB(cnn, New Object() {"Preis", 0}, "Art"))
             Assert.Equal(-1, clsDataSQLTools.DeleteRecordInDB(cnn, "Art"))

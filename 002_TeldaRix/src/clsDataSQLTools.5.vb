@@ -219,15 +219,15 @@ Partial Public Class clsDataSQLTools
         ' Any other database system ends in the catch below.
         Throw New Exception("Das DB-System " & intDBSystemID.ToString & " ist nicht implementiert!")
       End If
-      'Wieder zurücksetzen!
-      CloseCnnIfOpenedBefore(cnn, enmCnnOpenRet, False)
-
       Return objRet
     Catch ex
       ' Catch ex without an As clause stores the exception in the ByRef parameter ex, so the
       ' caller receives it; the error is shown or rethrown as intExDisplModeID says.
       clsErrHandler.DisplayError(ex, "", intExDisplModeID, clsEnums.OkProtectionLevelEnum.Limited, "")
       Return Nothing
+    Finally
+      'Wieder zurücksetzen, auch nach einem Fehler!
+      CloseCnnIfOpenedBefore(cnn, enmCnnOpenRet, False)
     End Try
   End Function
 
@@ -264,9 +264,8 @@ Partial Public Class clsDataSQLTools
         For Each curPrimKeyCol In CurDt.PrimaryKey
           strPrimKeyFldName &= curPrimKeyCol.ColumnName & ","
         Next
-        ' Composite keys become "A,B"; an empty PrimaryKey leaves an empty string, and Substring
-        ' with length -1 then throws.
-        strPrimKeyFldName = strPrimKeyFldName.Substring(0, strPrimKeyFldName.Length - 1)
+        ' Composite keys become "A,B"; an empty PrimaryKey leaves an empty string, which stays so.
+        If strPrimKeyFldName.Length > 0 Then strPrimKeyFldName = strPrimKeyFldName.Substring(0, strPrimKeyFldName.Length - 1)
       End If
 
       'Pflicht-Parameter, also ggf. einen suchen, gemäß der aktellen Priorität (Reihenfolge) im DataRow-Objekt
@@ -274,12 +273,14 @@ Partial Public Class clsDataSQLTools
         For Each curPrimKeyCol In CurDt.Columns
           If curPrimKeyCol.AutoIncrement Then
             ' DBAutoVal is chosen only when the first primary-key column is AutoIncrement.
-            If curPrimKeyCol Is CurDt.PrimaryKey(0) Then
+            If CurDt.PrimaryKey.Length > 0 AndAlso curPrimKeyCol Is CurDt.PrimaryKey(0) Then
               intInsertRecPrimKeyMode = PrimKeyFldValueGenModeEnum.DBAutoVal
               Exit For
             End If
           End If
         Next
+        'Ohne Autowert steht der Schlüsselwert selbst in der DataRow:
+        If intInsertRecPrimKeyMode = PrimKeyFldValueGenModeEnum.NotDefined Then intInsertRecPrimKeyMode = PrimKeyFldValueGenModeEnum.ValueGiven
       End If
 
       'Wertelisten aufbereiten:
@@ -337,7 +338,7 @@ Partial Public Class clsDataSQLTools
         End If
         If blnDoAcceptChanges Then
           'Nicht acceptchanges für detached objects aufrufen. Geht nicht!
-          If blnResDtRowHasChanged AndAlso Not dr.RowState = DataRowState.Detached Then dr.AcceptChanges()
+          If Not dr.RowState = DataRowState.Detached Then dr.AcceptChanges()
         End If
       Else
         'Wird im Sub erledigt.
@@ -472,6 +473,10 @@ Partial Public Class clsDataSQLTools
         'Die Parameter werden in der Regel so heißen, wie der gesuchte Feldname, mit zusätzlichem, angehängtem _CritVal_ und einer fortlaufenden Nr. von 1 aufwärts
         'Gesamtgröße ist durch 2 teilbar (immer Paare) oder ohne, aber dafür durch 3 (immer Triple-Paar mit Operator)
         blnMoreCritOperatorsGiven = objFldNamesAndValuesCrit.Length Mod 2 <> 0
+        'Eine Anzahl wie 6 passt zu Paaren und Triple-Paaren: Triple-Paare haben an dritter Stelle einen Operator statt eines Feldnamens.
+        If Not blnMoreCritOperatorsGiven AndAlso objFldNamesAndValuesCrit.Length Mod 3 = 0 Then
+          blnMoreCritOperatorsGiven = {"=", "<>", "!=", "<", ">", "<=", ">=", "LIKE", "NOT LIKE"}.Contains(Convert.ToString(objFldNamesAndValuesCrit(2)).Trim.ToUpper)
+        End If
         'Falls Operatoren mit angegeben wurden, dann Steps von 3 beachten:
         Dim intPerRowStep As Integer = CInt(IIf(blnMoreCritOperatorsGiven, 3, 2))
         'Falls bereits ein vorangehender Bedingungsteil konkateniert wurde, dann die notwendige Verknüpfung ergänzen:
