@@ -468,7 +468,8 @@ Partial Public Class clsDataSQLTools
         Dim strFldNamesAndValuesToSetList As New List(Of Object)
         Dim dc As DataColumn = Nothing
         Dim dt As DataTable = Nothing
-        Dim objPrimKeyVal As Object
+        Dim objPrimKeyVal As Object = Nothing
+        Dim lstKeyCrit As New List(Of Object)
         Dim intRecsUpdated As Integer
 
         Try
@@ -486,18 +487,21 @@ Partial Public Class clsDataSQLTools
 
             ' Key columns are joined with commas, for example "OrderID,LineNo". With no
             ' primary key and no name passed, Substring gets length -1 and raises, so the call
-            ' returns -1.
+            ' returns -1. A key of two or more columns is passed as name/value crits instead,
+            ' for example {"OrderID", 5, "LineNo", 2}, and the joined name is dropped.
             If String.IsNullOrEmpty(strPrimKeyFldName) Then
                 '== try to use the tables PRIMARY-KEY to get the key fields.
                 For Each dc In dt.PrimaryKey
                     strPrimKeyFldName &= dc.ColumnName & ","
+                    If dt.PrimaryKey.Length > 1 Then lstKeyCrit.AddRange({dc.ColumnName, dr.Item(dc, DataRowVersion.Original)})
                 Next
                 strPrimKeyFldName = strPrimKeyFldName.Substring(0, strPrimKeyFldName.Length - 1) '== remove the last , from the string.
+                If lstKeyCrit.Count > 0 Then strPrimKeyFldName = ""
             End If
             ' The key value comes from the Original version, so a row whose key was edited in
             ' memory still finds its database record. A row in Added state has no Original
             ' version, and this line raises.
-            objPrimKeyVal = dr.Item(strPrimKeyFldName, DataRowVersion.Original)
+            If lstKeyCrit.Count = 0 Then objPrimKeyVal = dr.Item(strPrimKeyFldName, DataRowVersion.Original)
 
             '== get the current values and fill them to the params for the update
             strFldNamesAndValuesToSetList = GetDataRowChangedColumNamesAndValues(dr, DataRowChangedColumnValuesRetModeEnum.ColNameCurrentValue, SkipColumnNameList)
@@ -507,10 +511,10 @@ Partial Public Class clsDataSQLTools
             objFldNamesAndValuesToSet = strFldNamesAndValuesToSetList.ToArray
 
 
-            ' Only the key crit is passed. If no column changed, the array is empty and the
-            ' overload returns 0 without touching the database.
+            ' Only the key crit, or the key columns' crits, is passed. If no column changed, the
+            ' array is empty and the overload returns 0 without touching the database.
             intRecsUpdated = UpdateRecordToDB(cnn, objFldNamesAndValuesToSet, strTblName, strPrimKeyFldName, objPrimKeyVal,
-                                              ta:=ta)
+                                              lstKeyCrit.ToArray, ta:=ta)
 
             ' The sync reads the key from the Current version, so after a key change it finds
             ' the row under its new key.
@@ -693,7 +697,8 @@ Partial Public Class clsDataSQLTools
                                             Optional ByVal strTblName As String = "",
                                             Optional ByVal strPrimKeyFldName As String = "",
                                             Optional ByVal ta As System.Data.Common.DbTransaction = Nothing) As Integer
-        Dim objPrimKeyVal As Object
+        Dim objPrimKeyVal As Object = Nothing
+        Dim lstKeyCrit As New List(Of Object)
         Dim intRetVal As Integer
         Dim dt As DataTable = Nothing       '== the datatable from the dataRow, if data have to be determined.
         Try
@@ -709,19 +714,23 @@ Partial Public Class clsDataSQLTools
                 strTblName = dt.TableName
             End If
 
+            ' A key of two or more columns is passed as name/value crits, each column with its
+            ' original value, and the joined name is dropped.
             If String.IsNullOrEmpty(strPrimKeyFldName) Then
                 If dt Is Nothing Then dt = dr.Table
                 For Each dcPrimKey As DataColumn In dt.PrimaryKey
                     strPrimKeyFldName &= dcPrimKey.ColumnName & ","
+                    If dt.PrimaryKey.Length > 1 Then lstKeyCrit.AddRange({dcPrimKey.ColumnName, dr.Item(dcPrimKey, DataRowVersion.Original)})
                 Next
                 strPrimKeyFldName = strPrimKeyFldName.Substring(0, strPrimKeyFldName.Length - 1) '== remove the last , from the string.
+                If lstKeyCrit.Count > 0 Then strPrimKeyFldName = ""
             End If
             ' A row marked Deleted only exposes its Original version, so reading the key from
             ' Original lets this work for deleted rows. An Added row has no Original version,
             ' and this line raises.
-            objPrimKeyVal = dr.Item(strPrimKeyFldName, DataRowVersion.Original)
+            If lstKeyCrit.Count = 0 Then objPrimKeyVal = dr.Item(strPrimKeyFldName, DataRowVersion.Original)
 
-            intRetVal = DeleteRecordInDB(cnn, strTblName, strPrimKeyFldName, objPrimKeyVal, ta:=ta)
+            intRetVal = DeleteRecordInDB(cnn, strTblName, strPrimKeyFldName, objPrimKeyVal, lstKeyCrit.ToArray, ta:=ta)
 
             Return intRetVal
         Catch ex As Exception
@@ -769,7 +778,7 @@ Partial Public Class clsDataSQLTools
                                                 Optional ByVal blnDoAcceptChanges As Boolean = False,
                                                 Optional ByVal intDataRowVersionToUseForPrimKeyVal As DataRowVersion = DataRowVersion.Current) As Integer
 
-        Dim datReader As System.Data.Common.DbDataReader
+        Dim datReader As System.Data.Common.DbDataReader = Nothing
         Dim cmd As DbCommand
         Dim objCnnOpenRet As CnnOpenRetEnum
         Dim objAddP As DbParameter
@@ -851,8 +860,11 @@ Partial Public Class clsDataSQLTools
 
             Return intValuesUpdated
         Catch ex As Exception
-            ' Values written before the error stay in the row even though -1 is returned.
+            ' Values written before the error stay in the row even though -1 is returned. The
+            ' reader and the connection this call opened are closed here as well.
             intValuesUpdated = -1
+            If Not datReader Is Nothing Then datReader.Close()
+            CloseCnnIfOpenedBefore(cnn, objCnnOpenRet, False)
             clsErrHandler.DisplayError(ex)
             Return intValuesUpdated
         End Try
