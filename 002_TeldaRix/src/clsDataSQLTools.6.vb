@@ -409,6 +409,7 @@ Partial Public Class clsDataSQLTools
 
             Return intRecsUpdated
         Catch ex As Exception
+            CloseCnnIfOpenedBefore(cnn, objCnnOpenRet, False)
             clsErrHandler.DisplayError(ex)
             ' -1 is returned for every failure. The error has already been shown, so callers
             ' only need to test the value.
@@ -672,6 +673,7 @@ Partial Public Class clsDataSQLTools
 
             Return intRecsDeleted
         Catch ex As Exception
+            CloseCnnIfOpenedBefore(cnn, objCnnOpenRet, False)
             clsErrHandler.DisplayError(ex)
             Return -1
         End Try
@@ -905,10 +907,10 @@ Partial Public Class clsDataSQLTools
                         ' value.
                         strIdentitySelect = "SELECT @@IDENTITY"
                     Case DBSysEnum.MSSQLServer
-                        ' SCOPE_IDENTITY returns the last identity made in the current scope,
-                        ' so identities created by triggers on the target table are not
-                        ' returned.
-                        strIdentitySelect = "SELECT SCOPE_IDENTITY()"
+                        ' This select runs as a batch of its own, where SCOPE_IDENTITY is NULL;
+                        ' @@IDENTITY holds the session's last identity, which after a trigger
+                        ' that inserts is the trigger's.
+                        strIdentitySelect = "SELECT @@IDENTITY"
                     Case Else
                         strIdentitySelect = ""
                         Throw New Exception("Bitte übergeben Sie für die Function 'GetDBLastIdentity' den Identity-Select." & vbNewLine &
@@ -970,10 +972,11 @@ Partial Public Class clsDataSQLTools
     Public Shared Function RemoveTableFromDataSet(ByVal ds As System.Data.DataSet, ByVal strTableName As String) As Boolean
         Try
             ' The collection raises ArgumentException for a name it does not hold, which
-            ' counts as success here.
+            ' counts as success here. It raises the same for a table it holds but may not
+            ' remove, one in a relation or constraint; that table stays and False is returned.
             ds.Tables.Remove(strTableName)
             Return True
-        Catch argEx As ArgumentException
+        Catch argEx As ArgumentException When Not ds.Tables.Contains(strTableName)
             '== tablename was not in dataset ==
             Return True
         Catch ex As Exception
