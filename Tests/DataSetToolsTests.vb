@@ -19,6 +19,13 @@ Public Class DataSetToolsTests
         Assert.Equal("Art_ID__Pos_ArtID", rel.RelationName)
         Assert.Same(rel, clsDataSQLTools.FindDataSetRelation(ds, "ART", "id", "Pos", "artid"))
         Assert.Null(clsDataSQLTools.FindDataSetRelation(ds, "Art", "ID", "Pos", "PosID"))
+        ' A table held by a relation stays, and the refusal is shown and answered False.
+        Dim lstWindows As New List(Of String)
+        Using tmr As Timer = TestAccessDb.AnswerErrorWindows(lstWindows)
+            Assert.False(clsDataSQLTools.RemoveTableFromDataSet(ds, "Pos"))
+        End Using
+        Assert.True(clsDataSQLTools.TableExistsInDataSet(ds, "Pos"))
+        Assert.Single(lstWindows)
         Assert.Equal(2, clsDataSQLTools.RemoveTableRelationsAndFKConstraintsFromDataSet(dtPos))
         Assert.Equal({"Art", "Pos"}, clsDataSQLTools.GetDataSetTableLNameList(ds).ToArray)
         Assert.True(clsDataSQLTools.RemoveTableFromDataSet(dtPos))
@@ -47,6 +54,8 @@ Public Class DataSetToolsTests
         Assert.Equal({50, 11, -1}, {clsDataSQLTools.GetDataColumnDataTypeMaxStringLength(dtArt.Columns("Name")),
                                     clsDataSQLTools.GetDataColumnDataTypeMaxStringLength(dtArt.Columns("ID")),
                                     clsDataSQLTools.GetDataColumnDataTypeMaxStringLength(New DataColumn("X", GetType(Object)))})
+        Assert.Equal({3, 4, 5, 10, 20}, {GetType(Byte), GetType(SByte), GetType(UInt16), GetType(UInt32), GetType(UInt64)}.
+                         Select(Function(tp) clsDataSQLTools.GetDataColumnDataTypeMaxStringLength(New DataColumn("N", tp))).ToArray)
     End Sub
 
     ' T9: copies of a table: distinct values, filtered and sorted rows, a row copy, Boolean defaults.

@@ -274,6 +274,7 @@ Partial Public Class clsDataSQLTools
 		Dim icount As Int32
 		Dim sb As New StringBuilder
 		Dim listOfChildFldValueLists As New List(Of String)
+		Dim intCnnWasOpenedBeforeCallingThisProc As CnnOpenRetEnum
 
 		Try
 			Dim iFieldTypeCode As TypeCode
@@ -295,13 +296,14 @@ Partial Public Class clsDataSQLTools
 			strSQL = "SELECT " & strTblFldNameSelect & _
 				" FROM " & strChildTblName
 
-			Dim intCnnWasOpenedBeforeCallingThisProc As CnnOpenRetEnum = OpenCnn(cnn)
+			intCnnWasOpenedBeforeCallingThisProc = OpenCnn(cnn)
 
 			dt_child = clsDataSQLTools.GetDataTable(cnn, strSQL, , , strChildTblName, blnGetShemaOnly:=True)
 
 			Try
 				icFieldOrdinal = dt_child.Columns(strChildFldName).Ordinal
 			Catch ex As Exception
+				clsDataSQLTools.CloseCnnIfOpenedBefore(cnn, intCnnWasOpenedBeforeCallingThisProc, False)
 				Return Nothing
 			End Try
 
@@ -378,6 +380,7 @@ Partial Public Class clsDataSQLTools
 			clsDataSQLTools.CloseCnnIfOpenedBefore(cnn, intCnnWasOpenedBeforeCallingThisProc, False)
 			Return dt_child
 		Catch ex As Exception
+			clsDataSQLTools.CloseCnnIfOpenedBefore(cnn, intCnnWasOpenedBeforeCallingThisProc, False)
 			clsErrHandler.DisplayError(ex)
 			Return Nothing
 		End Try
@@ -778,16 +781,19 @@ Partial Public Class clsDataSQLTools
 				Case TypeCode.Int64
 					' "-9223372036854775808" has 20 characters.
 					iChars = Int64.MinValue.ToString.Length 'Um negatives Vorzeichen
-				Case TypeCode.SByte, TypeCode.Byte
-					Dim myByte As Byte = 0
+				Case TypeCode.SByte
+					' "-128" has 4 characters.
+					iChars = SByte.MinValue.ToString.Length 'Um negatives Vorzeichen
+				Case TypeCode.Byte
+					Dim myByte As Byte = Byte.MaxValue
 					iChars = myByte.ToString.Length
 				Case TypeCode.UInt32
-					iChars = CType(0, UInt32).ToString.Length
+					iChars = UInt32.MaxValue.ToString.Length
 				Case TypeCode.UInt16
-					Dim myUShort As UInt16 = 0
+					Dim myUShort As UInt16 = UInt16.MaxValue
 					iChars = myUShort.ToString.Length
 				Case TypeCode.UInt64
-					iChars = CType(0, UInt64).ToString.Length
+					iChars = UInt64.MaxValue.ToString.Length
 				Case TypeCode.Boolean
 					iChars = 4
 				Case TypeCode.DateTime
