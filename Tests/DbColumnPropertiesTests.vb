@@ -20,6 +20,18 @@ Public Class DbColumnPropertiesTests
         Assert.Equal(5, clsDataSQLTools.EvalColumnDefaultVal(clsDataSQLTools.DBSysEnum.MSSQLServer, "((5))", colInt))
         Assert.Equal("it's", clsDataSQLTools.EvalColumnDefaultVal(clsDataSQLTools.DBSysEnum.MSSQLServer, "(N'it''s')", colText))
         Assert.Equal(Date.Today, clsDataSQLTools.EvalColumnDefaultVal(clsDataSQLTools.DBSysEnum.MSAccess, "=Date()", colDate))
+        ' A decimal default is read with its dot, also where the comma separates decimals.
+        Dim ciBefore As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Dim colDouble As New DataColumn("Preis", GetType(Double))
+        Try
+            For Each strCulture As String In {"de-DE", "fr-FR"}
+                Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo(strCulture)
+                Assert.Equal(CObj(1.5), clsDataSQLTools.EvalColumnDefaultVal(clsDataSQLTools.DBSysEnum.MSSQLServer, "((1.5))", colDouble))
+                Assert.Equal(CObj(1.5), clsDataSQLTools.EvalColumnDefaultVal(clsDataSQLTools.DBSysEnum.MSAccess, "1.5", colDouble))
+            Next
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = ciBefore
+        End Try
         Dim blnFailed As Boolean
         Assert.Same(DBNull.Value, clsDataSQLTools.EvalColumnDefaultVal(clsDataSQLTools.DBSysEnum.MSAccess, "=Now()", colText, blnRetInfo_ParseFailed:=blnFailed))
         Assert.True(blnFailed)

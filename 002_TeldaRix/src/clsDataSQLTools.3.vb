@@ -43,6 +43,7 @@ Partial Public Class clsDataSQLTools
         Dim enuOpenRet As CnnOpenRetEnum
         Dim enuDBSystemID As DBSysEnum = DBSysEnum.NotDefined
         Dim rowSrc As DataRow
+        Dim dr As SqlClient.SqlDataReader = Nothing
 
         i = 0
         Try
@@ -86,7 +87,6 @@ Partial Public Class clsDataSQLTools
 
                         Dim cmd As New SqlClient.SqlCommand(strSQLCmd, cnnSQLClient)
                         cmd.Parameters.AddWithValue("@TableName", strSrcTableName)
-                        Dim dr As SqlClient.SqlDataReader
                         dr = cmd.ExecuteReader
                         ' Load infers the column types from the reader: IS_NULLABLE becomes an
                         ' integer and COLUMN_HASDEFAULT a Boolean.
@@ -229,6 +229,9 @@ Partial Public Class clsDataSQLTools
             ' i is never changed, so 0 is returned whenever the loop finishes.
             SetDataTableColumPropertiesOnDB = i
         Catch ex As Exception
+            ' A reader left open by the error and the connection opened here are closed.
+            If Not dr Is Nothing Then dr.Close()
+            Call CloseCnnIfOpenedBefore(cnn, enuOpenRet, False)
             Call DisplayError(ex)
             ' On -1, the columns processed before the error keep their new settings.
             SetDataTableColumPropertiesOnDB = -1
@@ -341,11 +344,12 @@ Partial Public Class clsDataSQLTools
                                     objDftValExpr.ToString.EndsWith("))") Then
                                     objDftValExpr = objDftValExpr.ToString.Trim(New Char() {"("c, ")"c})
 
-                                    If IsNumeric(objDftValExpr) Then
+                                    If Double.TryParse(objDftValExpr.ToString, Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, Nothing) Then
                                         ' For example, "((1.5))" becomes "1.5" and is then
                                         ' converted to the column type, 1.5 for a Double column.
-                                        ' Both IsNumeric and ChangeType use the current culture.
-                                        objColDft = Convert.ChangeType(objDftValExpr, col.DataType)
+                                        ' The server writes the number with a decimal dot, so it
+                                        ' is read in the invariant culture, not the current one.
+                                        objColDft = Convert.ChangeType(objDftValExpr, col.DataType, Globalization.CultureInfo.InvariantCulture)
                                     Else
                                         blnRetInfo_ParseFailed = True
                                     End If
@@ -444,9 +448,9 @@ Partial Public Class clsDataSQLTools
                                 'MS-Access ==> Autowert ==> primärschlüssel
                                 'MS-Access ==> Zahl
 
-                                '==> Zahlenwert
-                                If IsNumeric(objDftValExpr) Then
-                                    objColDft = Convert.ChangeType(objDftValExpr, col.DataType)
+                                '==> Zahlenwert (mit Dezimalpunkt gespeichert, daher invariant gelesen)
+                                If Double.TryParse(objDftValExpr.ToString, Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, Nothing) Then
+                                    objColDft = Convert.ChangeType(objDftValExpr, col.DataType, Globalization.CultureInfo.InvariantCulture)
                                 Else
                                     blnRetInfo_ParseFailed = True
                                 End If
