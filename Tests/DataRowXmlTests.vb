@@ -5,13 +5,13 @@ Public Class DataRowXmlTests
     <Fact>
     Public Sub RowToXmlAndBackAndValueBlocks()
         Dim dt As DataTable = clsDataSQLTools.CreateDataTableDfn({"ID", GetType(Integer), "Name", GetType(String), "Preis", GetType(Double), "Datum", GetType(Date)}, "ID", "Art")
-        Dim dr As DataRow = dt.Rows.Add(7, "", 1.5, New Date(2024, 5, 6, 7, 8, 9))
+        Dim dr As DataRow = dt.Rows.Add(7, "", 1.5, New Date(2024, 5, 6, 7, 8, 9, 250))
         Dim el As XmlElement = clsDataSQLTools.DataRowToXmlElement(dr)
         Assert.Equal("Art", el.Name)
         Assert.Equal({"1.5", "System.Double"}, {el("Preis").InnerText, el("Preis").GetAttribute("DataType")})
         Dim drBack As DataRow = dt.NewRow
         Assert.True(clsDataSQLTools.XmlElementToDataRow(el, drBack))
-        Assert.Equal(New Object() {7, DBNull.Value, 1.5, New Date(2024, 5, 6, 7, 8, 9)}, drBack.ItemArray)
+        Assert.Equal(New Object() {7, DBNull.Value, 1.5, New Date(2024, 5, 6, 7, 8, 9, 250)}, drBack.ItemArray)
 
         For i As Integer = 10 To 14
             dt.Rows.Add(i, "N" & i, If(i Mod 2 = 0, 2.5, 1.5))

@@ -85,6 +85,10 @@ Partial Public Class clsDataSQLTools
                 ' "", and XmlElementToDataRow reads them back as DBNull.
                 If dr.IsNull(i) Then
                     strVal = strDBNullKeyStr
+                ElseIf tp Is GetType(Date) Then
+                    ' The general date text keeps whole seconds only. This form keeps the
+                    ' fraction of a second and reads back under any culture.
+                    strVal = CDate(dr.Item(i)).ToString("yyyy-MM-dd\THH\:mm\:ss.FFFFFFF", CultureInfo.InvariantCulture)
                 Else
                     strVal = CStr(System.Convert.ChangeType(dr.Item(i), GetType(String), ci))
 
@@ -335,19 +339,17 @@ Partial Public Class clsDataSQLTools
                 Else
                     'test if "FROM" is contained
                     intPos = strSELECT.IndexOf("FROM", 7, StringComparison.OrdinalIgnoreCase)
-                    If intPos = -1 Then
-                        Return False
-                    Else
-                        ' Only the first "FROM" after position 7 is checked, so "SELECT
-                        ' FROMDATE FROM T" returns False. A "FROM" at the very end makes
-                        ' Substring(intPos + 4, 1) throw, and the Catch turns that into False.
+                    ' Every "FROM" after position 7 is checked until one stands alone, so
+                    ' "SELECT FROMDATE FROM T" returns True. A "FROM" at the very end makes
+                    ' Substring(intPos + 4, 1) throw, and the Catch turns that into False.
+                    Do Until intPos = -1
                         If Char.IsWhiteSpace(CChar(strSELECT.Substring(intPos - 1, 1))) AndAlso _
                                 Char.IsWhiteSpace(CChar(strSELECT.Substring(intPos + 4, 1))) Then
                             Return True
-                        Else
-                            Return False
                         End If
-                    End If
+                        intPos = strSELECT.IndexOf("FROM", intPos + 1, StringComparison.OrdinalIgnoreCase)
+                    Loop
+                    Return False
                 End If
             Else
                 Return False
