@@ -409,6 +409,7 @@ Partial Public Class clsDataSQLTools
 
             Return intRecsUpdated
         Catch ex As Exception
+            CloseCnnIfOpenedBefore(cnn, objCnnOpenRet, False)
             clsErrHandler.DisplayError(ex)
             ' -1 is returned for every failure. The error has already been shown, so callers
             ' only need to test the value.
@@ -468,7 +469,8 @@ Partial Public Class clsDataSQLTools
         Dim strFldNamesAndValuesToSetList As New List(Of Object)
         Dim dc As DataColumn = Nothing
         Dim dt As DataTable = Nothing
-        Dim objPrimKeyVal As Object
+        Dim objPrimKeyVal As Object = Nothing
+        Dim lstKeyCrit As New List(Of Object)
         Dim intRecsUpdated As Integer
 
         Try
@@ -486,18 +488,21 @@ Partial Public Class clsDataSQLTools
 
             ' Key columns are joined with commas, for example "OrderID,LineNo". With no
             ' primary key and no name passed, Substring gets length -1 and raises, so the call
-            ' returns -1.
+            ' returns -1. A key of two or more columns is passed as name/value crits instead,
+            ' for example {"OrderID", 5, "LineNo", 2}, and the joined name is dropped.
             If String.IsNullOrEmpty(strPrimKeyFldName) Then
                 '== try to use the tables PRIMARY-KEY to get the key fields.
                 For Each dc In dt.PrimaryKey
                     strPrimKeyFldName &= dc.ColumnName & ","
+                    If dt.PrimaryKey.Length > 1 Then lstKeyCrit.AddRange({dc.ColumnName, dr.Item(dc, DataRowVersion.Original)})
                 Next
                 strPrimKeyFldName = strPrimKeyFldName.Substring(0, strPrimKeyFldName.Length - 1) '== remove the last , from the string.
+                If lstKeyCrit.Count > 0 Then strPrimKeyFldName = ""
             End If
             ' The key value comes from the Original version, so a row whose key was edited in
             ' memory still finds its database record. A row in Added state has no Original
             ' version, and this line raises.
-            objPrimKeyVal = dr.Item(strPrimKeyFldName, DataRowVersion.Original)
+            If lstKeyCrit.Count = 0 Then objPrimKeyVal = dr.Item(strPrimKeyFldName, DataRowVersion.Original)
 
             '== get the current values and fill them to the params for the update
             strFldNamesAndValuesToSetList = GetDataRowChangedColumNamesAndValues(dr, DataRowChangedColumnValuesRetModeEnum.ColNameCurrentValue, SkipColumnNameList)
@@ -507,10 +512,10 @@ Partial Public Class clsDataSQLTools
             objFldNamesAndValuesToSet = strFldNamesAndValuesToSetList.ToArray
 
 
-            ' Only the key crit is passed. If no column changed, the array is empty and the
-            ' overload returns 0 without touching the database.
+            ' Only the key crit, or the key columns' crits, is passed. If no column changed, the
+            ' array is empty and the overload returns 0 without touching the database.
             intRecsUpdated = UpdateRecordToDB(cnn, objFldNamesAndValuesToSet, strTblName, strPrimKeyFldName, objPrimKeyVal,
-                                              ta:=ta)
+                                              lstKeyCrit.ToArray, ta:=ta)
 
             ' The sync reads the key from the Current version, so after a key change it finds
             ' the row under its new key.
@@ -668,6 +673,7 @@ Partial Public Class clsDataSQLTools
 
             Return intRecsDeleted
         Catch ex As Exception
+            CloseCnnIfOpenedBefore(cnn, objCnnOpenRet, False)
             clsErrHandler.DisplayError(ex)
             Return -1
         End Try
@@ -693,7 +699,8 @@ Partial Public Class clsDataSQLTools
                                             Optional ByVal strTblName As String = "",
                                             Optional ByVal strPrimKeyFldName As String = "",
                                             Optional ByVal ta As System.Data.Common.DbTransaction = Nothing) As Integer
-        Dim objPrimKeyVal As Object
+        Dim objPrimKeyVal As Object = Nothing
+        Dim lstKeyCrit As New List(Of Object)
         Dim intRetVal As Integer
         Dim dt As DataTable = Nothing       '== the datatable from the dataRow, if data have to be determined.
         Try
@@ -709,19 +716,23 @@ Partial Public Class clsDataSQLTools
                 strTblName = dt.TableName
             End If
 
+            ' A key of two or more columns is passed as name/value crits, each column with its
+            ' original value, and the joined name is dropped.
             If String.IsNullOrEmpty(strPrimKeyFldName) Then
                 If dt Is Nothing Then dt = dr.Table
                 For Each dcPrimKey As DataColumn In dt.PrimaryKey
                     strPrimKeyFldName &= dcPrimKey.ColumnName & ","
+                    If dt.PrimaryKey.Length > 1 Then lstKeyCrit.AddRange({dcPrimKey.ColumnName, dr.Item(dcPrimKey, DataRowVersion.Original)})
                 Next
                 strPrimKeyFldName = strPrimKeyFldName.Substring(0, strPrimKeyFldName.Length - 1) '== remove the last , from the string.
+                If lstKeyCrit.Count > 0 Then strPrimKeyFldName = ""
             End If
             ' A row marked Deleted only exposes its Original version, so reading the key from
             ' Original lets this work for deleted rows. An Added row has no Original version,
             ' and this line raises.
-            objPrimKeyVal = dr.Item(strPrimKeyFldName, DataRowVersion.Original)
+            If lstKeyCrit.Count = 0 Then objPrimKeyVal = dr.Item(strPrimKeyFldName, DataRowVersion.Original)
 
-            intRetVal = DeleteRecordInDB(cnn, strTblName, strPrimKeyFldName, objPrimKeyVal, ta:=ta)
+            intRetVal = DeleteRecordInDB(cnn, strTblName, strPrimKeyFldName, objPrimKeyVal, lstKeyCrit.ToArray, ta:=ta)
 
             Return intRetVal
         Catch ex As Exception
@@ -769,7 +780,7 @@ Partial Public Class clsDataSQLTools
                                                 Optional ByVal blnDoAcceptChanges As Boolean = False,
                                                 Optional ByVal intDataRowVersionToUseForPrimKeyVal As DataRowVersion = DataRowVersion.Current) As Integer
 
-        Dim datReader As System.Data.Common.DbDataReader
+        Dim datReader As System.Data.Common.DbDataReader = Nothing
         Dim cmd As DbCommand
         Dim objCnnOpenRet As CnnOpenRetEnum
         Dim objAddP As DbParameter
@@ -851,8 +862,11 @@ Partial Public Class clsDataSQLTools
 
             Return intValuesUpdated
         Catch ex As Exception
-            ' Values written before the error stay in the row even though -1 is returned.
+            ' Values written before the error stay in the row even though -1 is returned. The
+            ' reader and the connection this call opened are closed here as well.
             intValuesUpdated = -1
+            If Not datReader Is Nothing Then datReader.Close()
+            CloseCnnIfOpenedBefore(cnn, objCnnOpenRet, False)
             clsErrHandler.DisplayError(ex)
             Return intValuesUpdated
         End Try
@@ -893,10 +907,10 @@ Partial Public Class clsDataSQLTools
                         ' value.
                         strIdentitySelect = "SELECT @@IDENTITY"
                     Case DBSysEnum.MSSQLServer
-                        ' SCOPE_IDENTITY returns the last identity made in the current scope,
-                        ' so identities created by triggers on the target table are not
-                        ' returned.
-                        strIdentitySelect = "SELECT SCOPE_IDENTITY()"
+                        ' This select runs as a batch of its own, where SCOPE_IDENTITY is NULL;
+                        ' @@IDENTITY holds the session's last identity, which after a trigger
+                        ' that inserts is the trigger's.
+                        strIdentitySelect = "SELECT @@IDENTITY"
                     Case Else
                         strIdentitySelect = ""
                         Throw New Exception("Bitte übergeben Sie für die Function 'GetDBLastIdentity' den Identity-Select." & vbNewLine &
@@ -958,10 +972,11 @@ Partial Public Class clsDataSQLTools
     Public Shared Function RemoveTableFromDataSet(ByVal ds As System.Data.DataSet, ByVal strTableName As String) As Boolean
         Try
             ' The collection raises ArgumentException for a name it does not hold, which
-            ' counts as success here.
+            ' counts as success here. It raises the same for a table it holds but may not
+            ' remove, one in a relation or constraint; that table stays and False is returned.
             ds.Tables.Remove(strTableName)
             Return True
-        Catch argEx As ArgumentException
+        Catch argEx As ArgumentException When Not ds.Tables.Contains(strTableName)
             '== tablename was not in dataset ==
             Return True
         Catch ex As Exception
