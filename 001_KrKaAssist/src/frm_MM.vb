@@ -65,7 +65,7 @@ Public Class frm_MM
     End Sub
 
     Private Sub btnInsertGPKrKa_Click(sender As Object, e As EventArgs) Handles btnInsertGPKrKa.Click
-        Dim lAusID As String = ""
+        Dim sAusID As String = ""
         Dim sAusName As String = ""
         Dim sGPGrName As String = ""
         Dim dr() As DataRow
@@ -92,18 +92,18 @@ Public Class frm_MM
                                             "'GP ist eine Krankenkasse und es besteht eine Sonder-Abrechnung (z.B. Ausschreibung', " & _
                                             "TRUE" & _
                                             ")"
-                    Dim cmd2 As DbCommand = _cnn.CreateCommand
-                    cmd2.CommandText = sSQL
-                    cmd2.ExecuteNonQuery()
+                    Dim cmd As DbCommand = _cnn.CreateCommand
+                    cmd.CommandText = sSQL
+                    cmd.ExecuteNonQuery()
                 End If
             End If
 
             ' Each checked item is a row of _dtAus; drv(0) and drv(1) rely on AusschreibungID and
             ' AusschreibungName being the first two columns in the Aus resource.
             For Each drv As DataRowView In clbAus.CheckedItems
-                lAusID = CStr(drv(0))
+                sAusID = CStr(drv(0))
                 sAusName = CStr(drv(1))
-                Debug.Print(lAusID.ToString & ", " & sAusName)
+                Debug.Print(sAusID & ", " & sAusName)
                 ' Example: tender "Nord" gives group "Nord-Kasse"; the lookup below matches this
                 ' exact name.
                 sGPGrName = sAusName & "-Kasse" 'Name erstmal hart vergeben - ohne Nachfrage
@@ -155,14 +155,14 @@ Public Class frm_MM
                 End If
 
                 'Alle IKs zur ausgewählten Ausschreibung auswählen
-                dr = _dtIK_Aus.Select("AusschreibungID=" & clsDataSQLTools.CreateSQLText(lAusID, "NULL"))
+                dr = _dtIK_Aus.Select("AusschreibungID=" & clsDataSQLTools.CreateSQLText(sAusID, "NULL"))
                 Debug.Print(CStr(dr.Length))
                 Dim iRecordCount As Integer = dr.Length
                 Dim iCurRecNum As Integer = 0
-                For Each _dr As DataRow In dr
+                For Each drIK As DataRow In dr
                     iCurRecNum += 1
                     'GP Krankenkasse gemäß der Recordinhalte anlegen bzw. ggf. updaten
-                    Dim lIK_Aus As Integer = CInt(_dr.Item("IK_Aus"))
+                    Dim lIK_Aus As Integer = CInt(drIK.Item("IK_Aus"))
 
                     Me.CurIKProgressInfo = sAusName & " " & iCurRecNum.ToString & "/" & iRecordCount.ToString & " IK:" & lIK_Aus.ToString
                     ' Lets the bound progress label repaint while the loop keeps the UI thread
@@ -171,10 +171,10 @@ Public Class frm_MM
 
                     ' With bUpdateKrKa set, existing insurer partners found by IK get name and
                     ' address updated from the resource row.
-                    lGPID = clsGP.InsertGPKrKa(_cnn, lIK_Aus, CStr(_dr.Item("GPName")), _
-                                            CStr(clsNullAndNothing.Nz(_dr.Item("PLZ"), "")), _
-                                            CStr(clsNullAndNothing.Nz(_dr.Item("Ort"), "")), _
-                                            CStr(clsNullAndNothing.Nz(_dr.Item("Strasse"), "")), _
+                    lGPID = clsGP.InsertGPKrKa(_cnn, lIK_Aus, CStr(drIK.Item("GPName")), _
+                                            CStr(clsNullAndNothing.Nz(drIK.Item("PLZ"), "")), _
+                                            CStr(clsNullAndNothing.Nz(drIK.Item("Ort"), "")), _
+                                            CStr(clsNullAndNothing.Nz(drIK.Item("Strasse"), "")), _
                                             "", clsGlobals.KrKaTypEnum.GKV, clsGlobals.KrKaSubTypEnum.None, _
                                             bUpdateKrKa, True, True _
                                             )
@@ -189,7 +189,7 @@ Public Class frm_MM
                     End If
 
 
-                Next _dr
+                Next drIK
 
             Next drv
             Me.CurIKProgressInfo = "fertig..."
