@@ -221,7 +221,7 @@ Public Class frm_MM
         Dim sInvalidList As String = ""
         Dim iCount As Integer = 0
         ' Only partners with an IK above 0 are checked, so missing or zero codes are never listed.
-        Dim dt As DataTable = clsDataSQLTools.GetDataTableByReader(_cnn, "SELECT GP.GPID, GPFaName, KrKaIK FROM GP INNER JOIN GPKrKa ON GP.GPID = GPKrKa.GPID WHERE KrKaIK>0", "", "", "", Nothing, CType(-1, LoadOption), False, "")
+        Dim dt As DataTable = clsDataSQLTools.GetDataTableByReader(_cnn, "SELECT GP.GPID, GPFaName, KrKaIK FROM GP INNER JOIN GPKrKa ON GP.GPID = GPKrKa.GPID WHERE KrKaIK>0")
 
         For Each dr As DataRow In dt.Rows
             Dim iIK As Integer = CInt(dr.Item("KrKaIK"))
@@ -251,7 +251,7 @@ Public Class frm_MM
             ' Only rows whose first name is NULL are picked, so a rerun leaves already filled
             ' fields alone; an empty string counts as filled.
             sSQL = "SELECT GP.GPID, GPName, GPVorname, GPFaName, KrKaIK FROM GP INNER JOIN GPKrKa ON GP.GPID=GPKrKa.GPID WHERE GPVorname IS NULL"
-            Dim dt As DataTable = clsDataSQLTools.GetDataTableByReader(_cnn, sSQL, "", "", "", Nothing, CType(-1, LoadOption), False, "")
+            Dim dt As DataTable = clsDataSQLTools.GetDataTableByReader(_cnn, sSQL)
             Dim cmd As DbCommand = _cnn.CreateCommand
 
             For Each dr As DataRow In dt.Rows
