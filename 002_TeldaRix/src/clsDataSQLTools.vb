@@ -271,7 +271,7 @@ Partial Public Class clsDataSQLTools
             End Select
 
         Catch ex As Exception
-            clsErrHandler.DisplayError(ex, "", 1)
+            clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.DisplayMsg)
             Return DBSysEnum.NotDefined
         End Try
 
@@ -384,7 +384,7 @@ Partial Public Class clsDataSQLTools
             End Select
 
         Catch ex As Exception
-            clsErrHandler.DisplayError(ex, "", 1)
+            clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.DisplayMsg)
             Return "$ERROR$"
         End Try
 
@@ -697,7 +697,7 @@ Partial Public Class clsDataSQLTools
 
         Catch ex As Exception
             clsDataSQLTools.CloseCnnIfOpenedBefore(cnn, IsOpen)
-            clsErrHandler.DisplayError(ex, "", 1)
+            clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.DisplayMsg)
             SQLAction = -1
         End Try
 
@@ -731,7 +731,7 @@ Partial Public Class clsDataSQLTools
 
         Catch ex As Exception
             clsDataSQLTools.CloseCnnIfOpenedBefore(cnn, IsOpen)
-            clsErrHandler.DisplayError(ex, "", 1)
+            clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.DisplayMsg)
             SQLAction = -1
         End Try
 
@@ -784,7 +784,7 @@ Partial Public Class clsDataSQLTools
 
 
         Catch ex As Exception
-            clsErrHandler.DisplayError(ex, "", 1)
+            clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.DisplayMsg)
             CreateSQLWhereForm = "$ERROR$"
         End Try
 
