@@ -242,7 +242,7 @@ Partial Public Class clsDataSQLTools
                     Return DBSysEnum.MSSQLServer
                 Case GetType(OleDbConnection)
                     With DirectCast(cnn, OleDbConnection)
-                        Dim strProvider As String = .Provider.ToString.ToUpper()
+                        Dim strProvider As String = .Provider.ToUpper()
                         If strProvider.Contains("MICROSOFT.JET.") OrElse _
                             strProvider.Contains("MICROSOFT.ACE.") Then
 
