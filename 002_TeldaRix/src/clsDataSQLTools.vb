@@ -147,11 +147,9 @@ Partial Public Class clsDataSQLTools
     Public Shared Function GetPvdrFactOnDBSysID(intDBSysID As DBSysEnum) As DbProviderFactory
 
         Dim strPvdrFactName As String
-        Dim PvdrFact As DbProviderFactory
 
         strPvdrFactName = GetPvdrFactNameOnDBSysID(intDBSysID)
-        PvdrFact = DbProviderFactories.GetFactory(strPvdrFactName)
-        GetPvdrFactOnDBSysID = PvdrFact
+        GetPvdrFactOnDBSysID = DbProviderFactories.GetFactory(strPvdrFactName)
     End Function
 
     <ComVisible(False)>
