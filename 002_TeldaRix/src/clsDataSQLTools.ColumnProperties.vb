@@ -572,27 +572,27 @@ Partial Public Class clsDataSQLTools
     ''' <para>return type: object | object(0,..,n-1) (n - DataTable.PrimKey.Length)  ==> depending on Tbl.PrimKey.Length 1 | >1 - if PrimKey Defined - NOTHING - if PrimKey is not defined</para></remarks>
     <System.Runtime.InteropServices.ComVisible(False)> _
     Public Shared Function GetDataRowPrimKeyVal(ByRef dr As DataRow) As Object
-        Dim prikt() As DataColumn
+        Dim colPrimKeyArr() As DataColumn
         Dim i As Int32
         Try
             ' Reading a deleted row throws, so a deleted row gives Nothing.
-            prikt = dr.Table.PrimaryKey
+            colPrimKeyArr = dr.Table.PrimaryKey
 
             ' One key column returns a scalar. Several return an array in PrimaryKey order, the
             ' order DataRowCollection.Find expects.
-            Select Case prikt.Length
+            Select Case colPrimKeyArr.Length
                 Case 1
-                    Return dr.Item(prikt(0).ColumnName)
+                    Return dr.Item(colPrimKeyArr(0).ColumnName)
                 Case 0
                     ' Nothing is returned both when there is no key and on error, so callers can't
                     ' tell the two apart.
                     Return Nothing
                 Case Else
                     Dim objRet() As Object
-                    ReDim objRet(prikt.Length - 1)
+                    ReDim objRet(colPrimKeyArr.Length - 1)
 
-                    For i = 0 To prikt.Length - 1
-                        objRet(i) = dr.Item(prikt(i).ColumnName)
+                    For i = 0 To colPrimKeyArr.Length - 1
+                        objRet(i) = dr.Item(colPrimKeyArr(i).ColumnName)
                     Next
 
                     Return objRet
