@@ -277,7 +277,6 @@ Partial Public Class clsDataSQLTools
                                                        Optional ci As System.Globalization.CultureInfo = Nothing) As Object
       Dim lstFldNames As List(Of String) = Nothing
       Dim lstSqlParams As New List(Of Object)
-      Dim ArgArr() As String = Nothing
       Dim ret As Object = Nothing
       Dim blnConvDataTypes As Boolean = False
       Dim i As Integer
@@ -440,7 +439,6 @@ Partial Public Class clsDataSQLTools
 
       Dim blnQueryOnTableOnly As Boolean
       Dim dbOrgCnnState As CnnOpenRetEnum
-      Dim blnDoCnnClose As Boolean = False
       Dim blnGetColInfoAflFill As Boolean = False
       Dim tblRet As DataTable = Nothing
       Dim ExistDT As DataTable = Nothing

@@ -314,7 +314,6 @@ Partial Public Class clsDataSQLTools
                                                 Optional blnTrustedConnection As Boolean = False, _
                                                 Optional strProviderName As String = "", _
                                                 Optional intPort As Integer = 0) As String
-        Dim strCnn As New DbConnectionStringBuilder
         Dim strRet As String = ""
 
         Try
