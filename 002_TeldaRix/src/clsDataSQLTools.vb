@@ -147,11 +147,9 @@ Partial Public Class clsDataSQLTools
     Public Shared Function GetPvdrFactOnDBSysID(intDBSysID As DBSysEnum) As DbProviderFactory
 
         Dim strPvdrFactName As String
-        Dim PvdrFact As DbProviderFactory
 
         strPvdrFactName = GetPvdrFactNameOnDBSysID(intDBSysID)
-        PvdrFact = DbProviderFactories.GetFactory(strPvdrFactName)
-        GetPvdrFactOnDBSysID = PvdrFact
+        GetPvdrFactOnDBSysID = DbProviderFactories.GetFactory(strPvdrFactName)
     End Function
 
     <ComVisible(False)>
@@ -242,7 +240,7 @@ Partial Public Class clsDataSQLTools
                     Return DBSysEnum.MSSQLServer
                 Case GetType(OleDbConnection)
                     With DirectCast(cnn, OleDbConnection)
-                        Dim strProvider As String = .Provider.ToString.ToUpper()
+                        Dim strProvider As String = .Provider.ToUpper()
                         If strProvider.Contains("MICROSOFT.JET.") OrElse _
                             strProvider.Contains("MICROSOFT.ACE.") Then
 
@@ -271,7 +269,7 @@ Partial Public Class clsDataSQLTools
             End Select
 
         Catch ex As Exception
-            clsErrHandler.DisplayError(ex, "", 1)
+            clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.DisplayMsg)
             Return DBSysEnum.NotDefined
         End Try
 
@@ -316,7 +314,6 @@ Partial Public Class clsDataSQLTools
                                                 Optional blnTrustedConnection As Boolean = False, _
                                                 Optional strProviderName As String = "", _
                                                 Optional intPort As Integer = 0) As String
-        Dim strCnn As New DbConnectionStringBuilder
         Dim strRet As String = ""
 
         Try
@@ -384,7 +381,7 @@ Partial Public Class clsDataSQLTools
             End Select
 
         Catch ex As Exception
-            clsErrHandler.DisplayError(ex, "", 1)
+            clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.DisplayMsg)
             Return "$ERROR$"
         End Try
 
@@ -697,7 +694,7 @@ Partial Public Class clsDataSQLTools
 
         Catch ex As Exception
             clsDataSQLTools.CloseCnnIfOpenedBefore(cnn, IsOpen)
-            clsErrHandler.DisplayError(ex, "", 1)
+            clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.DisplayMsg)
             SQLAction = -1
         End Try
 
@@ -731,7 +728,7 @@ Partial Public Class clsDataSQLTools
 
         Catch ex As Exception
             clsDataSQLTools.CloseCnnIfOpenedBefore(cnn, IsOpen)
-            clsErrHandler.DisplayError(ex, "", 1)
+            clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.DisplayMsg)
             SQLAction = -1
         End Try
 
@@ -784,7 +781,7 @@ Partial Public Class clsDataSQLTools
 
 
         Catch ex As Exception
-            clsErrHandler.DisplayError(ex, "", 1)
+            clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.DisplayMsg)
             CreateSQLWhereForm = "$ERROR$"
         End Try
 
