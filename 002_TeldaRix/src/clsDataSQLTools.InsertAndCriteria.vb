@@ -23,7 +23,7 @@ Partial Public Class clsDataSQLTools
                                           Optional ByRef ex As Exception = Nothing, _
                                           Optional ByVal ta As DbTransaction = Nothing) As Object
     Dim sb As New System.Text.StringBuilder
-    Dim objTmpFldValue As Object, objTmpFldName As String
+    Dim objTmpFldValue As Object, strTmpFldName As String
     Dim i As Integer, intParamsCount As Integer, strFldNamesArr() As String
     Dim blnPrimKeyFldIsSet As Boolean = False
     Dim intPrimKeyFldPos As Integer = -1
@@ -44,14 +44,14 @@ Partial Public Class clsDataSQLTools
 
       ReDim strFldNamesArr(intParamsCount - 1)
       For i = 0 To objFldNamesAndValues.Length - 1 Step 2
-        objTmpFldName = "" : objTmpFldName = objFldNamesAndValues(i).ToString.Trim
+        strTmpFldName = "" : strTmpFldName = objFldNamesAndValues(i).ToString.Trim
         ' For even i, i - i/2 equals i/2, e.g. i=4 gives name slot 2.
-        strFldNamesArr(CInt(i - (i / 2))) = objTmpFldName
+        strFldNamesArr(CInt(i - (i / 2))) = strTmpFldName
         'Um das insert robust zu machen wird geprüft, ob der Primkey in der Liste ist.
         'Dies gilt natürlich nur im Falle, dass der Primkey überhaupt original in der Tabelle existiert!
         If Not blnPrimKeyFldIsSet Then
           ' The match ignores case, and only the first matching name is recorded.
-          If objTmpFldName.Equals(strPrimKeyFldName, StringComparison.OrdinalIgnoreCase) Then
+          If strTmpFldName.Equals(strPrimKeyFldName, StringComparison.OrdinalIgnoreCase) Then
             blnPrimKeyFldIsSet = True
             intPrimKeyFldPos = CInt(i - (i / 2)) 'durch 2 teilen (da auch Feldnamen als values dabei sind)
           End If
@@ -365,7 +365,7 @@ Partial Public Class clsDataSQLTools
                                             ByVal strTblNameOrSelect As String, _
                                             ByVal strPrimKeyFldName As String, _
                                             ByVal objFldNamesAndValuesCritArr() As Object) As DbCommand
-    Dim sbCmdSQLText As String = ""
+    Dim strCmdSQLText As String = ""
     Dim cmdSelect As DbCommand = Nothing
     Dim objPrimKeyVal As Object = Nothing
     Try
@@ -378,7 +378,7 @@ Partial Public Class clsDataSQLTools
       Else
       End If
       'Default-Select-Command-String ist dann auch wieder:
-      sbCmdSQLText = strTblNameOrSelect
+      strCmdSQLText = strTblNameOrSelect
 
       Dim i As Integer
       objPrimKeyVal = Nothing
@@ -405,9 +405,9 @@ Partial Public Class clsDataSQLTools
       Dim strWhere As String = BuildCritString(strPrimKeyFldName, objPrimKeyVal, strPrimKeyValParamName, objFldNamesAndValuesCritArr, strMoreCrit, objMoreCritParamNamesAndValues, blnMoreCritOperatorsGiven, blnRet_UsePrimKeyCrit, intRet_FldNamesAndValuesCritCount, blnRet_UseMoreCrit, blnError, strRetOnError, False)
       ' WHERE is always appended, so at least one criterion must be given; the criteria array must
       ' not be Nothing either, since its Length is read above.
-      sbCmdSQLText &= " WHERE " & strWhere
+      strCmdSQLText &= " WHERE " & strWhere
 
-      cmdSelect.CommandText = sbCmdSQLText.ToString
+      cmdSelect.CommandText = strCmdSQLText.ToString
 
       'Parameter generieren:
       Dim blnHasPrimKey As Boolean = (Not String.IsNullOrEmpty(strPrimKeyFldName) AndAlso Not objPrimKeyVal Is Nothing)
@@ -490,11 +490,11 @@ Partial Public Class clsDataSQLTools
           intCurColRowNr += 1
           Dim strColName As String = CType(objFldNamesAndValuesCrit(i), String)
           ' Nothing is treated like DBNull, so it also produces IS NULL.
-          Dim strColVal As Object = clsNullAndNothing.Nothing2DBNull(objFldNamesAndValuesCrit(i + 1))
+          Dim objColVal As Object = clsNullAndNothing.Nothing2DBNull(objFldNamesAndValuesCrit(i + 1))
           'Prüfen, ob Operator vorhanden:
           Dim strColCritOperator As String = "="
           If blnMoreCritOperatorsGiven Then strColCritOperator = Trim(CStr(objFldNamesAndValuesCrit(i + 2)))
-          If strColVal IsNot DBNull.Value Then
+          If objColVal IsNot DBNull.Value Then
             ' The number counts every pair from 1, including those written as IS NULL, e.g.
             ' (A,1),(B,DBNull),(C,2) give @A_CritVal_1 and @C_CritVal_3.
             sbWhere.Append(strColName & " " & strColCritOperator & " @" & strColName & "_CritVal_" & intCurColRowNr.ToString)
