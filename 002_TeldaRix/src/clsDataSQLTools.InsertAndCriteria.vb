@@ -251,7 +251,7 @@ Partial Public Class clsDataSQLTools
                                           Optional ByVal ta As DbTransaction = Nothing) As Object
     Dim objFldNamesAndValues() As Object = Nothing
     Dim lstCols As New List(Of Object)
-    Dim curPrimKeyCol As DataColumn = Nothing
+    Dim dc As DataColumn = Nothing
 
     Try
       Dim CurDt As DataTable = dr.Table
@@ -261,8 +261,8 @@ Partial Public Class clsDataSQLTools
       If String.IsNullOrEmpty(strTblName) Then strTblName = CurDt.TableName
       If String.IsNullOrEmpty(strPrimKeyFldName) Then
         'Primärschlüsselnamen ermitteln, wenn noch nicht vorhanden:
-        For Each curPrimKeyCol In CurDt.PrimaryKey
-          strPrimKeyFldName &= curPrimKeyCol.ColumnName & ","
+        For Each dc In CurDt.PrimaryKey
+          strPrimKeyFldName &= dc.ColumnName & ","
         Next
         ' Composite keys become "A,B"; an empty PrimaryKey leaves an empty string, which stays so.
         If strPrimKeyFldName.Length > 0 Then strPrimKeyFldName = strPrimKeyFldName.Substring(0, strPrimKeyFldName.Length - 1)
@@ -270,10 +270,10 @@ Partial Public Class clsDataSQLTools
 
       'Pflicht-Parameter, also ggf. einen suchen, gemäß der aktellen Priorität (Reihenfolge) im DataRow-Objekt
       If intInsertRecPrimKeyMode = PrimKeyFldValueGenModeEnum.NotDefined Then
-        For Each curPrimKeyCol In CurDt.Columns
-          If curPrimKeyCol.AutoIncrement Then
+        For Each dc In CurDt.Columns
+          If dc.AutoIncrement Then
             ' DBAutoVal is chosen only when the first primary-key column is AutoIncrement.
-            If CurDt.PrimaryKey.Length > 0 AndAlso curPrimKeyCol Is CurDt.PrimaryKey(0) Then
+            If CurDt.PrimaryKey.Length > 0 AndAlso dc Is CurDt.PrimaryKey(0) Then
               intInsertRecPrimKeyMode = PrimKeyFldValueGenModeEnum.DBAutoVal
               Exit For
             End If
@@ -288,25 +288,25 @@ Partial Public Class clsDataSQLTools
       ' NewGuid is not in this list, so the row's key value is passed along and the inner call
       ' uses it instead of creating a GUID.
       Dim blnSkipPrimKeyCol As Boolean = clsToolsDiv.IsAnyValueFromList(intInsertRecPrimKeyMode, PrimKeyFldValueGenModeEnum.DBAutoVal, PrimKeyFldValueGenModeEnum.MaxPlusX, PrimKeyFldValueGenModeEnum.MinMinusX)
-      For Each curPrimKeyCol In CurDt.Columns
+      For Each dc In CurDt.Columns
         Dim objVal As Object = Nothing
 
-        If blnSkipColumnListExists AndAlso SkipColumnNameList.Contains(curPrimKeyCol.ColumnName) Then
+        If blnSkipColumnListExists AndAlso SkipColumnNameList.Contains(dc.ColumnName) Then
           'Skip
         Else
           If blnSkipPrimKeyCol Then
-            If curPrimKeyCol.ColumnName.Equals(strPrimKeyFldName, StringComparison.OrdinalIgnoreCase) Then Continue For
+            If dc.ColumnName.Equals(strPrimKeyFldName, StringComparison.OrdinalIgnoreCase) Then Continue For
           End If
-          objVal = dr(curPrimKeyCol.Ordinal)
+          objVal = dr(dc.Ordinal)
           ' Only columns whose ExtendedProperties hold HasDefault = True are dropped on DBNull, so
           ' the database default applies to them.
           If blnSkipDBNullValIfColumnHasDefault AndAlso _
              objVal Is DBNull.Value AndAlso _
-             curPrimKeyCol.ExtendedProperties("HasDefault") = True Then
+             dc.ExtendedProperties("HasDefault") = True Then
             Continue For
           Else
             ' Name and value are added one after the other, the layout the pair overload expects.
-            lstCols.Add(curPrimKeyCol.ColumnName)
+            lstCols.Add(dc.ColumnName)
             lstCols.Add(objVal)
           End If
         End If
