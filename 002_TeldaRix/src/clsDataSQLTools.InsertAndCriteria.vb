@@ -193,7 +193,7 @@ Partial Public Class clsDataSQLTools
           objRet = Nothing
         End If
       ElseIf intDBSystemID = DBSysEnum.MSAccess Then
-        Dim intRetVal As Integer = CInt(ObjDBCmd.ExecuteNonQuery)
+        Dim intRetVal As Integer = ObjDBCmd.ExecuteNonQuery
         ' Only exactly one affected row counts as a successful Access insert.
         If intRetVal = 1 Then
           Select Case intInsertRecPrimKeyMode
@@ -407,7 +407,7 @@ Partial Public Class clsDataSQLTools
       ' not be Nothing either, since its Length is read above.
       strCmdSQLText &= " WHERE " & strWhere
 
-      cmdSelect.CommandText = strCmdSQLText.ToString
+      cmdSelect.CommandText = strCmdSQLText
 
       'Parameter generieren:
       Dim blnHasPrimKey As Boolean = (Not String.IsNullOrEmpty(strPrimKeyFldName) AndAlso Not objPrimKeyVal Is Nothing)
