@@ -87,7 +87,7 @@ Partial Public Class clsDataSQLTools
     <System.Runtime.InteropServices.ComVisible(False)>
     Public Shared Function GetRecAsHashTableByReader(ByVal cnn As System.Data.Common.DbConnection, ByVal strTblNameOrSELECT As String,
                                               ByVal strCrit As String) As System.Collections.Hashtable
-        Dim enurDataReader As System.Data.Common.DbDataReader = Nothing
+        Dim rdr As System.Data.Common.DbDataReader = Nothing
         Dim enumConnOpenedBefore As clsDataSQLTools.CnnOpenRetEnum
 
         Try
@@ -108,29 +108,29 @@ Partial Public Class clsDataSQLTools
             cmd.CommandText = strTblNameOrSELECT
             enumConnOpenedBefore = clsDataSQLTools.OpenCnn(cnn)
 
-            enurDataReader = cmd.ExecuteReader()
+            rdr = cmd.ExecuteReader()
 
-            ht = New System.Collections.Hashtable(enurDataReader.FieldCount)
+            ht = New System.Collections.Hashtable(rdr.FieldCount)
 
             'Ersten Datensatz auslesen
-            If enurDataReader.HasRows = True Then
-                enurDataReader.Read()
+            If rdr.HasRows = True Then
+                rdr.Read()
 
-                For intFldIndex = 0 To enurDataReader.FieldCount - 1
-                    ht.Add(enurDataReader.GetName(intFldIndex), enurDataReader.GetValue(intFldIndex))
+                For intFldIndex = 0 To rdr.FieldCount - 1
+                    ht.Add(rdr.GetName(intFldIndex), rdr.GetValue(intFldIndex))
                 Next
             Else
                 ht = Nothing
             End If
 
-            enurDataReader.Close()
+            rdr.Close()
             GetRecAsHashTableByReader = ht
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & ex.Source)
             GetRecAsHashTableByReader = Nothing
 
         Finally
-            If enurDataReader IsNot Nothing AndAlso enurDataReader.IsClosed = False Then enurDataReader.Close()
+            If rdr IsNot Nothing AndAlso rdr.IsClosed = False Then rdr.Close()
             clsDataSQLTools.CloseCnnIfOpenedBefore(cnn, enumConnOpenedBefore, False)
         End Try
     End Function
@@ -153,7 +153,7 @@ Partial Public Class clsDataSQLTools
 
         Dim enumConnOpenedBefore As clsDataSQLTools.CnnOpenRetEnum
         Dim cmd As System.Data.Common.DbCommand
-        Dim enurDataReader As System.Data.Common.DbDataReader = Nothing
+        Dim rdr As System.Data.Common.DbDataReader = Nothing
         Dim dt As New System.Data.DataTable(strTblName)
         Dim strSQL As String = ""
 
@@ -173,11 +173,11 @@ Partial Public Class clsDataSQLTools
             cmd.Parameters.Add(prmPrimKeyFldParam)
             enumConnOpenedBefore = clsDataSQLTools.OpenCnn(cnn)
 
-            enurDataReader = cmd.ExecuteReader()
+            rdr = cmd.ExecuteReader()
 
-            dt.Load(enurDataReader)
+            dt.Load(rdr)
 
-            enurDataReader.Close()
+            rdr.Close()
 
             'Return
             GetRecAsDataTableByReader = dt
@@ -186,7 +186,7 @@ Partial Public Class clsDataSQLTools
             clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.StdExecDisplayOnly, clsEnums.OkProtectionLevelEnum.None, "")
             GetRecAsDataTableByReader = Nothing
         Finally
-            If enurDataReader IsNot Nothing AndAlso enurDataReader.IsClosed = False Then enurDataReader.Close()
+            If rdr IsNot Nothing AndAlso rdr.IsClosed = False Then rdr.Close()
             CloseCnnIfOpenedBefore(cnn, enumConnOpenedBefore, False)
         End Try
     End Function
