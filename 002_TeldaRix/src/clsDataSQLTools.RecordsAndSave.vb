@@ -397,7 +397,7 @@ Partial Public Class clsDataSQLTools
                             Exit Select
                         End If
 
-                        Const blnAcceptExceptions As Boolean = False
+                        Const blnDoAcceptChanges As Boolean = False
                         Dim objLastID As Object
 
                         For Each drInsertSingleRow As DataRow In drarryInsertRows
@@ -407,7 +407,7 @@ Partial Public Class clsDataSQLTools
                                 objLastID = InsertRecordToDB(cnn, drInsertSingleRow, strTblName,
                                                              intPrimKeyInsMode, strPrimKeyFldName,
                                                              blnSkipDBNullValIfColumnHasDefault, SkipColumnNameList, blnSetInsertedIdValues, blnSyncDataRowToDBValuesAfterIns,
-                                                             blnAcceptExceptions, clsErrHandler.ExHandlingModeEnum.StdExecRaiseOnly, Nothing, Nothing)
+                                                             blnDoAcceptChanges, clsErrHandler.ExHandlingModeEnum.StdExecRaiseOnly, Nothing, Nothing)
 
                                 If objLastID IsNot Nothing Then
                                     intCntIns += 1
