@@ -27,7 +27,7 @@ Partial Public Class clsDataSQLTools
 
         Dim lst As New List(Of Object)
         Dim dt As System.Data.DataTable
-        Dim blnCurCmbVal_Changed As Boolean
+        Dim blnColVal_Changed As Boolean
         Dim coldr As DataColumn
         Dim objOriginalValue, objNewValue As Object
         Dim blnHasSkipColumns As Boolean
@@ -48,9 +48,9 @@ Partial Public Class clsDataSQLTools
                     objOriginalValue = dr(coldr.Ordinal, DataRowVersion.Original)
                     objNewValue = dr(coldr.Ordinal, DataRowVersion.Current)
 
-                    blnCurCmbVal_Changed = (Not objNewValue.Equals(objOriginalValue))
+                    blnColVal_Changed = (Not objNewValue.Equals(objOriginalValue))
 
-                    If blnCurCmbVal_Changed Then
+                    If blnColVal_Changed Then
                         lst.Add(coldr.ColumnName)
 
                         If (intDataRowChangedColumnValuesRetMode And DataRowChangedColumnValuesRetModeEnum.ColNameOriginalValue) = DataRowChangedColumnValuesRetModeEnum.ColNameOriginalValue Then
