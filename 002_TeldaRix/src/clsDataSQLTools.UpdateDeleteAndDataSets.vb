@@ -466,7 +466,7 @@ Partial Public Class clsDataSQLTools
                                             Optional ByVal ta As System.Data.Common.DbTransaction = Nothing) As Integer
 
         Dim objFldNamesAndValuesToSet() As Object = Nothing
-        Dim strFldNamesAndValuesToSetList As New List(Of Object)
+        Dim lstFldNamesAndValuesToSet As New List(Of Object)
         Dim dc As DataColumn = Nothing
         Dim dt As DataTable = Nothing
         Dim objPrimKeyVal As Object = Nothing
@@ -505,11 +505,11 @@ Partial Public Class clsDataSQLTools
             If lstKeyCrit.Count = 0 Then objPrimKeyVal = dr.Item(strPrimKeyFldName, DataRowVersion.Original)
 
             '== get the current values and fill them to the params for the update
-            strFldNamesAndValuesToSetList = GetDataRowChangedColumNamesAndValues(dr, DataRowChangedColumnValuesRetModeEnum.ColNameCurrentValue, SkipColumnNameList)
+            lstFldNamesAndValuesToSet = GetDataRowChangedColumNamesAndValues(dr, DataRowChangedColumnValuesRetModeEnum.ColNameCurrentValue, SkipColumnNameList)
 
             ' The list is a flat name, value, name, value sequence, which is the layout the
             ' array overload expects.
-            objFldNamesAndValuesToSet = strFldNamesAndValuesToSetList.ToArray
+            objFldNamesAndValuesToSet = lstFldNamesAndValuesToSet.ToArray
 
 
             ' Only the key crit, or the key columns' crits, is passed. If no column changed, the
@@ -1043,36 +1043,36 @@ Partial Public Class clsDataSQLTools
                                                ByVal strChildFldName As String,
                                                Optional ByVal strRelName As String = "") As System.Data.DataRelation
 
-        Dim drTmp As DataRelation = Nothing
+        Dim relTmp As DataRelation = Nothing
         Dim blnFound As Boolean = False
 
         Try
-            drTmp = Nothing
+            relTmp = Nothing
 
             ' strRelName must not be Nothing, or Length raises and Nothing is returned.
             If strRelName.Length > 0 Then
                 ' The name indexer returns Nothing for an unknown name, so the search below
                 ' still runs.
-                drTmp = ds.Relations(strRelName)
+                relTmp = ds.Relations(strRelName)
             End If
 
-            If Not drTmp Is Nothing Then
-                Return drTmp
+            If Not relTmp Is Nothing Then
+                Return relTmp
             Else
             End If
 
-            For Each drTmp In ds.Relations
+            For Each relTmp In ds.Relations
 
-                System.Diagnostics.Debug.Print(drTmp.RelationName)
+                System.Diagnostics.Debug.Print(relTmp.RelationName)
 
                 ' Table and column names are compared ignoring case via ToUpper.
-                If drTmp.ParentTable.TableName.ToUpper = strTblName.ToUpper Then
-                    If drTmp.ChildTable.TableName.ToUpper = strChildTblName.ToUpper Then
+                If relTmp.ParentTable.TableName.ToUpper = strTblName.ToUpper Then
+                    If relTmp.ChildTable.TableName.ToUpper = strChildTblName.ToUpper Then
 
                         ' Only the first parent and child column are compared, so a
                         ' multi-column relation matches on its first columns alone.
-                        If drTmp.ParentColumns(0).ColumnName.ToUpper = strFldName.ToUpper Then
-                            If drTmp.ChildColumns(0).ColumnName.ToUpper = strChildFldName.ToUpper Then
+                        If relTmp.ParentColumns(0).ColumnName.ToUpper = strFldName.ToUpper Then
+                            If relTmp.ChildColumns(0).ColumnName.ToUpper = strChildFldName.ToUpper Then
                                 blnFound = True
                                 Exit For
                             End If
@@ -1081,10 +1081,10 @@ Partial Public Class clsDataSQLTools
                 End If
             Next
 
-            ' blnFound is needed because a For Each that runs to the end leaves drTmp on the
+            ' blnFound is needed because a For Each that runs to the end leaves relTmp on the
             ' last relation, which would otherwise be returned even though it does not match.
             If blnFound Then
-                Return drTmp
+                Return relTmp
             End If
 
             Return Nothing      '== nicht gefunden
