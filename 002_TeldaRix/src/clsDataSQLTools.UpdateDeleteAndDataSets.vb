@@ -315,9 +315,7 @@ Partial Public Class clsDataSQLTools
             ' slot 2. Each name must be non-Nothing, or ToString raises and the call returns
             ' -1.
             For i As Integer = 0 To objFldNamesAndValuesToSet.Length - 1 Step 2
-                Dim strTMP As String = ""
-                strTMP = objFldNamesAndValuesToSet(i).ToString.Trim
-                strFldNamesToSet(i - i / 2) = strTMP
+                strFldNamesToSet(i - i / 2) = objFldNamesAndValuesToSet(i).ToString.Trim
             Next
 
             ReDim objOutValues(intValCount - 1)
@@ -701,7 +699,6 @@ Partial Public Class clsDataSQLTools
                                             Optional ByVal ta As System.Data.Common.DbTransaction = Nothing) As Integer
         Dim objPrimKeyVal As Object = Nothing
         Dim lstKeyCrit As New List(Of Object)
-        Dim intRetVal As Integer
         Dim dt As DataTable = Nothing       '== the datatable from the dataRow, if data have to be determined.
         Try
 
@@ -732,9 +729,7 @@ Partial Public Class clsDataSQLTools
             ' and this line raises.
             If lstKeyCrit.Count = 0 Then objPrimKeyVal = dr.Item(strPrimKeyFldName, DataRowVersion.Original)
 
-            intRetVal = DeleteRecordInDB(cnn, strTblName, strPrimKeyFldName, objPrimKeyVal, lstKeyCrit.ToArray, ta:=ta)
-
-            Return intRetVal
+            Return DeleteRecordInDB(cnn, strTblName, strPrimKeyFldName, objPrimKeyVal, lstKeyCrit.ToArray, ta:=ta)
         Catch ex As Exception
             clsErrHandler.DisplayError(ex)
             Return -1
