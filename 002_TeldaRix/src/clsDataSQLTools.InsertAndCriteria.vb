@@ -23,7 +23,7 @@ Partial Public Class clsDataSQLTools
                                           Optional ByRef ex As Exception = Nothing, _
                                           Optional ByVal ta As DbTransaction = Nothing) As Object
     Dim sb As New System.Text.StringBuilder
-    Dim objTmpFldValue As Object, objTmpFldName As String
+    Dim objTmpFldValue As Object, strTmpFldName As String
     Dim i As Integer, intParamsCount As Integer, strFldNamesArr() As String
     Dim blnPrimKeyFldIsSet As Boolean = False
     Dim intPrimKeyFldPos As Integer = -1
@@ -44,14 +44,14 @@ Partial Public Class clsDataSQLTools
 
       ReDim strFldNamesArr(intParamsCount - 1)
       For i = 0 To objFldNamesAndValues.Length - 1 Step 2
-        objTmpFldName = "" : objTmpFldName = objFldNamesAndValues(i).ToString.Trim
+        strTmpFldName = "" : strTmpFldName = objFldNamesAndValues(i).ToString.Trim
         ' For even i, i - i/2 equals i/2, e.g. i=4 gives name slot 2.
-        strFldNamesArr(CInt(i - (i / 2))) = objTmpFldName
+        strFldNamesArr(CInt(i - (i / 2))) = strTmpFldName
         'Um das insert robust zu machen wird geprüft, ob der Primkey in der Liste ist.
         'Dies gilt natürlich nur im Falle, dass der Primkey überhaupt original in der Tabelle existiert!
         If Not blnPrimKeyFldIsSet Then
           ' The match ignores case, and only the first matching name is recorded.
-          If objTmpFldName.Equals(strPrimKeyFldName, StringComparison.OrdinalIgnoreCase) Then
+          If strTmpFldName.Equals(strPrimKeyFldName, StringComparison.OrdinalIgnoreCase) Then
             blnPrimKeyFldIsSet = True
             intPrimKeyFldPos = CInt(i - (i / 2)) 'durch 2 teilen (da auch Feldnamen als values dabei sind)
           End If
@@ -193,7 +193,7 @@ Partial Public Class clsDataSQLTools
           objRet = Nothing
         End If
       ElseIf intDBSystemID = DBSysEnum.MSAccess Then
-        Dim intRetVal As Integer = CInt(ObjDBCmd.ExecuteNonQuery)
+        Dim intRetVal As Integer = ObjDBCmd.ExecuteNonQuery
         ' Only exactly one affected row counts as a successful Access insert.
         If intRetVal = 1 Then
           Select Case intInsertRecPrimKeyMode
@@ -251,7 +251,7 @@ Partial Public Class clsDataSQLTools
                                           Optional ByVal ta As DbTransaction = Nothing) As Object
     Dim objFldNamesAndValues() As Object = Nothing
     Dim lstCols As New List(Of Object)
-    Dim curPrimKeyCol As DataColumn = Nothing
+    Dim dc As DataColumn = Nothing
 
     Try
       Dim CurDt As DataTable = dr.Table
@@ -261,8 +261,8 @@ Partial Public Class clsDataSQLTools
       If String.IsNullOrEmpty(strTblName) Then strTblName = CurDt.TableName
       If String.IsNullOrEmpty(strPrimKeyFldName) Then
         'Primärschlüsselnamen ermitteln, wenn noch nicht vorhanden:
-        For Each curPrimKeyCol In CurDt.PrimaryKey
-          strPrimKeyFldName &= curPrimKeyCol.ColumnName & ","
+        For Each dc In CurDt.PrimaryKey
+          strPrimKeyFldName &= dc.ColumnName & ","
         Next
         ' Composite keys become "A,B"; an empty PrimaryKey leaves an empty string, which stays so.
         If strPrimKeyFldName.Length > 0 Then strPrimKeyFldName = strPrimKeyFldName.Substring(0, strPrimKeyFldName.Length - 1)
@@ -270,10 +270,10 @@ Partial Public Class clsDataSQLTools
 
       'Pflicht-Parameter, also ggf. einen suchen, gemäß der aktellen Priorität (Reihenfolge) im DataRow-Objekt
       If intInsertRecPrimKeyMode = PrimKeyFldValueGenModeEnum.NotDefined Then
-        For Each curPrimKeyCol In CurDt.Columns
-          If curPrimKeyCol.AutoIncrement Then
+        For Each dc In CurDt.Columns
+          If dc.AutoIncrement Then
             ' DBAutoVal is chosen only when the first primary-key column is AutoIncrement.
-            If CurDt.PrimaryKey.Length > 0 AndAlso curPrimKeyCol Is CurDt.PrimaryKey(0) Then
+            If CurDt.PrimaryKey.Length > 0 AndAlso dc Is CurDt.PrimaryKey(0) Then
               intInsertRecPrimKeyMode = PrimKeyFldValueGenModeEnum.DBAutoVal
               Exit For
             End If
@@ -288,25 +288,25 @@ Partial Public Class clsDataSQLTools
       ' NewGuid is not in this list, so the row's key value is passed along and the inner call
       ' uses it instead of creating a GUID.
       Dim blnSkipPrimKeyCol As Boolean = clsToolsDiv.IsAnyValueFromList(intInsertRecPrimKeyMode, PrimKeyFldValueGenModeEnum.DBAutoVal, PrimKeyFldValueGenModeEnum.MaxPlusX, PrimKeyFldValueGenModeEnum.MinMinusX)
-      For Each curPrimKeyCol In CurDt.Columns
+      For Each dc In CurDt.Columns
         Dim objVal As Object = Nothing
 
-        If blnSkipColumnListExists AndAlso SkipColumnNameList.Contains(curPrimKeyCol.ColumnName) Then
+        If blnSkipColumnListExists AndAlso SkipColumnNameList.Contains(dc.ColumnName) Then
           'Skip
         Else
           If blnSkipPrimKeyCol Then
-            If curPrimKeyCol.ColumnName.Equals(strPrimKeyFldName, StringComparison.OrdinalIgnoreCase) Then Continue For
+            If dc.ColumnName.Equals(strPrimKeyFldName, StringComparison.OrdinalIgnoreCase) Then Continue For
           End If
-          objVal = dr(curPrimKeyCol.Ordinal)
+          objVal = dr(dc.Ordinal)
           ' Only columns whose ExtendedProperties hold HasDefault = True are dropped on DBNull, so
           ' the database default applies to them.
           If blnSkipDBNullValIfColumnHasDefault AndAlso _
              objVal Is DBNull.Value AndAlso _
-             curPrimKeyCol.ExtendedProperties("HasDefault") = True Then
+             dc.ExtendedProperties("HasDefault") = True Then
             Continue For
           Else
             ' Name and value are added one after the other, the layout the pair overload expects.
-            lstCols.Add(curPrimKeyCol.ColumnName)
+            lstCols.Add(dc.ColumnName)
             lstCols.Add(objVal)
           End If
         End If
@@ -365,7 +365,7 @@ Partial Public Class clsDataSQLTools
                                             ByVal strTblNameOrSelect As String, _
                                             ByVal strPrimKeyFldName As String, _
                                             ByVal objFldNamesAndValuesCritArr() As Object) As DbCommand
-    Dim sbCmdSQLText As String = ""
+    Dim strCmdSQLText As String = ""
     Dim cmdSelect As DbCommand = Nothing
     Dim objPrimKeyVal As Object = Nothing
     Try
@@ -378,7 +378,7 @@ Partial Public Class clsDataSQLTools
       Else
       End If
       'Default-Select-Command-String ist dann auch wieder:
-      sbCmdSQLText = strTblNameOrSelect
+      strCmdSQLText = strTblNameOrSelect
 
       Dim i As Integer
       objPrimKeyVal = Nothing
@@ -405,9 +405,9 @@ Partial Public Class clsDataSQLTools
       Dim strWhere As String = BuildCritString(strPrimKeyFldName, objPrimKeyVal, strPrimKeyValParamName, objFldNamesAndValuesCritArr, strMoreCrit, objMoreCritParamNamesAndValues, blnMoreCritOperatorsGiven, blnRet_UsePrimKeyCrit, intRet_FldNamesAndValuesCritCount, blnRet_UseMoreCrit, blnError, strRetOnError, False)
       ' WHERE is always appended, so at least one criterion must be given; the criteria array must
       ' not be Nothing either, since its Length is read above.
-      sbCmdSQLText &= " WHERE " & strWhere
+      strCmdSQLText &= " WHERE " & strWhere
 
-      cmdSelect.CommandText = sbCmdSQLText.ToString
+      cmdSelect.CommandText = strCmdSQLText
 
       'Parameter generieren:
       Dim blnHasPrimKey As Boolean = (Not String.IsNullOrEmpty(strPrimKeyFldName) AndAlso Not objPrimKeyVal Is Nothing)
@@ -490,11 +490,11 @@ Partial Public Class clsDataSQLTools
           intCurColRowNr += 1
           Dim strColName As String = CType(objFldNamesAndValuesCrit(i), String)
           ' Nothing is treated like DBNull, so it also produces IS NULL.
-          Dim strColVal As Object = clsNullAndNothing.Nothing2DBNull(objFldNamesAndValuesCrit(i + 1))
+          Dim objColVal As Object = clsNullAndNothing.Nothing2DBNull(objFldNamesAndValuesCrit(i + 1))
           'Prüfen, ob Operator vorhanden:
           Dim strColCritOperator As String = "="
           If blnMoreCritOperatorsGiven Then strColCritOperator = Trim(CStr(objFldNamesAndValuesCrit(i + 2)))
-          If strColVal IsNot DBNull.Value Then
+          If objColVal IsNot DBNull.Value Then
             ' The number counts every pair from 1, including those written as IS NULL, e.g.
             ' (A,1),(B,DBNull),(C,2) give @A_CritVal_1 and @C_CritVal_3.
             sbWhere.Append(strColName & " " & strColCritOperator & " @" & strColName & "_CritVal_" & intCurColRowNr.ToString)
