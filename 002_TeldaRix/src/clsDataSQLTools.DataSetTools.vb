@@ -504,13 +504,11 @@ Partial Public Class clsDataSQLTools
 						' whatever the user's locale. DBNull becomes an empty string.
 						strTempFieldText = Convert.ToString(dr.Item(dc.Ordinal), ci)
 					Case ValueToTextConvertModeEnum.ToSqlWhereExpr_Access, ValueToTextConvertModeEnum.ToSqlWhereExpr_SqlServer
-						' The system is built from the literals 2 for SQL Server and 1 for
-						' Access, so this depends on DBSysEnum keeping those values. Any other
-						' mode leaves the text empty, and the marker is removed.
+						' Any other mode leaves the text empty, and the marker is removed.
 						strTempFieldText = _
 							CreateSQLWhereForm( _
 							dr.Item(dc.Ordinal), _
-							CType(CInt(If(intValueToTextConvertModeEnum = ValueToTextConvertModeEnum.ToSqlWhereExpr_SqlServer, 2, 1)), clsDataSQLTools.DBSysEnum), _
+							If(intValueToTextConvertModeEnum = ValueToTextConvertModeEnum.ToSqlWhereExpr_SqlServer, DBSysEnum.MSSQLServer, DBSysEnum.MSAccess), _
 							Type.GetTypeCode(dc.DataType))
 				End Select
 
