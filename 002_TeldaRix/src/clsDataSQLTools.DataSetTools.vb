@@ -773,9 +773,8 @@ Partial Public Class clsDataSQLTools
 					' has 11 characters.
 					iChars = Int32.MinValue.ToString.Length 'Um negatives Vorzeichen
 				Case TypeCode.Int16
-					Dim myShort As Int16 = -32768
 					' "-32768" has 6 characters.
-					iChars = myShort.ToString.Length 'Um negatives Vorzeichen
+					iChars = Int16.MinValue.ToString.Length 'Um negatives Vorzeichen
 				Case TypeCode.Int64
 					' "-9223372036854775808" has 20 characters.
 					iChars = Int64.MinValue.ToString.Length 'Um negatives Vorzeichen
@@ -783,13 +782,11 @@ Partial Public Class clsDataSQLTools
 					' "-128" has 4 characters.
 					iChars = SByte.MinValue.ToString.Length 'Um negatives Vorzeichen
 				Case TypeCode.Byte
-					Dim myByte As Byte = Byte.MaxValue
-					iChars = myByte.ToString.Length
+					iChars = Byte.MaxValue.ToString.Length
 				Case TypeCode.UInt32
 					iChars = UInt32.MaxValue.ToString.Length
 				Case TypeCode.UInt16
-					Dim myUShort As UInt16 = UInt16.MaxValue
-					iChars = myUShort.ToString.Length
+					iChars = UInt16.MaxValue.ToString.Length
 				Case TypeCode.UInt64
 					iChars = UInt64.MaxValue.ToString.Length
 				Case TypeCode.Boolean
