@@ -215,7 +215,7 @@ Partial Public Class clsDataSQLTools
 							Else
 								With CType(c, UniqueConstraint)
 									strAllText &= vbCrLf _
-										& "IsPrimKey:" & CType(c, UniqueConstraint).IsPrimaryKey.ToString & "; " _
+										& "IsPrimKey:" & .IsPrimaryKey.ToString & "; " _
 										& "Columns:" & clsString.ListToValueListString(DataColumnArrToColumnNamesList(.Columns), ";") _
 										& ""
 								End With
