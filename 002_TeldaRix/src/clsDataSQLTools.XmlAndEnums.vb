@@ -153,11 +153,11 @@ Partial Public Class clsDataSQLTools
 
                     'convert InnerText to value
                     If strVal.Equals(strDBNullKeyStr, StringComparison.OrdinalIgnoreCase) Then
-                        valObj = CType(DBNull.Value, Object)
+                        valObj = DBNull.Value
                     Else
                         If blnNullStrToDBNull Then
                             If strVal.Length = 0 Then
-                                valObj = CType(DBNull.Value, Object)
+                                valObj = DBNull.Value
                             Else
                                 ' Type.GetType with a bare full name resolves core library
                                 ' types such as System.Int32 or System.DateTime. For a column
@@ -174,7 +174,7 @@ Partial Public Class clsDataSQLTools
                     ' By default a missing field element leaves the destination value
                     ' unchanged.
                     If blnMissingFldToDBNull Then
-                        valObj = CType(DBNull.Value, Object)
+                        valObj = DBNull.Value
                         dr_dest.Item(i) = valObj
                     Else
                         'nothing
