@@ -720,10 +720,10 @@ Partial Public Class clsDataSQLTools
 		Dim dc As DataColumn = Nothing
 
 		Try
-			Dim ctpPK() As DataColumn = dt.PrimaryKey
+			Dim dcPKArr() As DataColumn = dt.PrimaryKey
 			' Only a single-column primary key is handled; with no key or a composite key,
 			' Nothing is returned.
-			If ctpPK.Length = 1 Then
+			If dcPKArr.Length = 1 Then
 				strPKFieldName = dt.PrimaryKey(0).ColumnName
 				dc = dt.Columns(strPKFieldName)
 
