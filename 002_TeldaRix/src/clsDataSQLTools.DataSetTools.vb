@@ -335,17 +335,17 @@ Partial Public Class clsDataSQLTools
 				' one, which is cut off before the batch is stored.
 				sb.Append(strTempParentFldValueAsSQLListItem).Append(",")
 
-				Dim iMaxNumParentFldValuesInSQLStatement As Integer = 0
+				Dim iParentFldValueListMaxLen As Integer = 0
 				Select Case dbSys
 					Case DBSysEnum.MSSQLServer
-						iMaxNumParentFldValuesInSQLStatement = 1000
+						iParentFldValueListMaxLen = 1000
 					Case Else
-						iMaxNumParentFldValuesInSQLStatement = 500
+						iParentFldValueListMaxLen = 500
 				End Select
 
 				If _
 						i = icount - 1 OrElse _
-						sb.Length >= iMaxNumParentFldValuesInSQLStatement _
+						sb.Length >= iParentFldValueListMaxLen _
 						Then
 
 					sb.Remove(sb.Length - ",".Length, ",".Length)
