@@ -215,7 +215,7 @@ Partial Public Class clsDataSQLTools
 							Else
 								With CType(c, UniqueConstraint)
 									strAllText &= vbCrLf _
-										& "IsPrimKey:" & CType(c, UniqueConstraint).IsPrimaryKey.ToString & "; " _
+										& "IsPrimKey:" & .IsPrimaryKey.ToString & "; " _
 										& "Columns:" & clsString.ListToValueListString(DataColumnArrToColumnNamesList(.Columns), ";") _
 										& ""
 								End With
@@ -335,17 +335,17 @@ Partial Public Class clsDataSQLTools
 				' one, which is cut off before the batch is stored.
 				sb.Append(strTempParentFldValueAsSQLListItem).Append(",")
 
-				Dim iMaxNumParentFldValuesInSQLStatement As Integer = 0
+				Dim iParentFldValueListMaxLen As Integer = 0
 				Select Case dbSys
 					Case DBSysEnum.MSSQLServer
-						iMaxNumParentFldValuesInSQLStatement = 1000
+						iParentFldValueListMaxLen = 1000
 					Case Else
-						iMaxNumParentFldValuesInSQLStatement = 500
+						iParentFldValueListMaxLen = 500
 				End Select
 
 				If _
 						i = icount - 1 OrElse _
-						sb.Length >= iMaxNumParentFldValuesInSQLStatement _
+						sb.Length >= iParentFldValueListMaxLen _
 						Then
 
 					sb.Remove(sb.Length - ",".Length, ",".Length)
@@ -504,13 +504,11 @@ Partial Public Class clsDataSQLTools
 						' whatever the user's locale. DBNull becomes an empty string.
 						strTempFieldText = Convert.ToString(dr.Item(dc.Ordinal), ci)
 					Case ValueToTextConvertModeEnum.ToSqlWhereExpr_Access, ValueToTextConvertModeEnum.ToSqlWhereExpr_SqlServer
-						' The system is built from the literals 2 for SQL Server and 1 for
-						' Access, so this depends on DBSysEnum keeping those values. Any other
-						' mode leaves the text empty, and the marker is removed.
+						' Any other mode leaves the text empty, and the marker is removed.
 						strTempFieldText = _
 							CreateSQLWhereForm( _
 							dr.Item(dc.Ordinal), _
-							CType(CInt(If(intValueToTextConvertModeEnum = ValueToTextConvertModeEnum.ToSqlWhereExpr_SqlServer, 2, 1)), clsDataSQLTools.DBSysEnum), _
+							If(intValueToTextConvertModeEnum = ValueToTextConvertModeEnum.ToSqlWhereExpr_SqlServer, DBSysEnum.MSSQLServer, DBSysEnum.MSAccess), _
 							Type.GetTypeCode(dc.DataType))
 				End Select
 
@@ -722,10 +720,10 @@ Partial Public Class clsDataSQLTools
 		Dim dc As DataColumn = Nothing
 
 		Try
-			Dim ctpPK() As DataColumn = dt.PrimaryKey
+			Dim dcPKArr() As DataColumn = dt.PrimaryKey
 			' Only a single-column primary key is handled; with no key or a composite key,
 			' Nothing is returned.
-			If ctpPK.Length = 1 Then
+			If dcPKArr.Length = 1 Then
 				strPKFieldName = dt.PrimaryKey(0).ColumnName
 				dc = dt.Columns(strPKFieldName)
 
@@ -775,9 +773,8 @@ Partial Public Class clsDataSQLTools
 					' has 11 characters.
 					iChars = Int32.MinValue.ToString.Length 'Um negatives Vorzeichen
 				Case TypeCode.Int16
-					Dim myShort As Int16 = -32768
 					' "-32768" has 6 characters.
-					iChars = myShort.ToString.Length 'Um negatives Vorzeichen
+					iChars = Int16.MinValue.ToString.Length 'Um negatives Vorzeichen
 				Case TypeCode.Int64
 					' "-9223372036854775808" has 20 characters.
 					iChars = Int64.MinValue.ToString.Length 'Um negatives Vorzeichen
@@ -785,13 +782,11 @@ Partial Public Class clsDataSQLTools
 					' "-128" has 4 characters.
 					iChars = SByte.MinValue.ToString.Length 'Um negatives Vorzeichen
 				Case TypeCode.Byte
-					Dim myByte As Byte = Byte.MaxValue
-					iChars = myByte.ToString.Length
+					iChars = Byte.MaxValue.ToString.Length
 				Case TypeCode.UInt32
 					iChars = UInt32.MaxValue.ToString.Length
 				Case TypeCode.UInt16
-					Dim myUShort As UInt16 = UInt16.MaxValue
-					iChars = myUShort.ToString.Length
+					iChars = UInt16.MaxValue.ToString.Length
 				Case TypeCode.UInt64
 					iChars = UInt64.MaxValue.ToString.Length
 				Case TypeCode.Boolean
