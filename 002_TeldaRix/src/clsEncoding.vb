@@ -37,18 +37,18 @@ Public Class clsEncoding
 
         Try
 
-            Dim iso_8859_2 As Encoding = GetEncodingFromEncodingNoOrName(strEncodingNoOrNameIN)
-            Dim utf_7 As Encoding = GetEncodingFromEncodingNoOrName(strEncodingNoOrNameOUT)
+            Dim objEncodingIn As Encoding = GetEncodingFromEncodingNoOrName(strEncodingNoOrNameIN)
+            Dim objEncodingOut As Encoding = GetEncodingFromEncodingNoOrName(strEncodingNoOrNameOUT)
 
-            Dim iso_8859_2Bytes As Byte() = iso_8859_2.GetBytes(strTextIN)
-            Dim utf_7Bytes As Byte() = [Encoding].Convert(iso_8859_2, utf_7, iso_8859_2Bytes)
+            Dim bytIn As Byte() = objEncodingIn.GetBytes(strTextIN)
+            Dim bytOut As Byte() = [Encoding].Convert(objEncodingIn, objEncodingOut, bytIn)
 
-            Dim utf_7String As String
-            Dim x As Char() = New Char(utf_7.GetCharCount(utf_7Bytes, 0, utf_7Bytes.Length) - 1) {}
-            x = utf_7.GetChars(utf_7Bytes)
-            utf_7String = New String(x)
+            Dim strOut As String
+            Dim chrOut As Char() = New Char(objEncodingOut.GetCharCount(bytOut, 0, bytOut.Length) - 1) {}
+            chrOut = objEncodingOut.GetChars(bytOut)
+            strOut = New String(chrOut)
 
-            Return utf_7String
+            Return strOut
 
         Catch exE As Exception
             MsgBox(exE.Message & vbNewLine & exE.StackTrace)
