@@ -52,8 +52,8 @@ Public Class clsMD5
           Case 1, 2, 4, 8, 16
             Dim intRuns As Integer = CInt(32 / intFormatBlockSize)
 
-            For i1 As Integer = 1 To intRuns
-              strRet = strRet & strMD5HashString.Substring(((i1 - 1) * intFormatBlockSize), intFormatBlockSize) & strFormatChr
+            For intBlock As Integer = 1 To intRuns
+              strRet = strRet & strMD5HashString.Substring(((intBlock - 1) * intFormatBlockSize), intFormatBlockSize) & strFormatChr
             Next
 
             ' Drops the separator added after the last block.
@@ -99,8 +99,8 @@ Public Class clsMD5
 
     bytcheck = oMD5.Hash()
 
-    For lngCurrentByte As Integer = 0 To bytcheck.Length - 1
-      sTemp = Hex(bytcheck(lngCurrentByte))
+    For intCurrentByte As Integer = 0 To bytcheck.Length - 1
+      sTemp = Hex(bytcheck(intCurrentByte))
 
       ' Hex gives a single digit for bytes below 16, so padding keeps the result at 32
       ' characters.
