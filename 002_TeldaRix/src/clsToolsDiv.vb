@@ -1339,14 +1339,14 @@ Public Class clsToolsDiv
             End Try
 
             ' Übergabe-Parameter Filename berücksichtigen und ggf als Kombi anbinden:
-            Dim lngSearchPos As Integer = strOpenCommand.IndexOf(" %1")
+            Dim intSearchPos As Integer = strOpenCommand.IndexOf(" %1")
             ' Only the first " %1" with a leading space is matched. Everything from there on,
             ' including any further arguments, is dropped before the quoted path is appended.
             ' Example: app.exe %1 with path D:\a.txt gives AppName app.exe and command app.exe
             ' "D:\a.txt". A command written as app.exe "%1" contains no " %1", so it takes the
             ' other branch unchanged and its AppName still holds "%1".
-            If lngSearchPos > 0 Then
-                strOpenCommand = strOpenCommand.Substring(0, lngSearchPos)
+            If intSearchPos > 0 Then
+                strOpenCommand = strOpenCommand.Substring(0, intSearchPos)
                 strRet_AppName = strOpenCommand
                 ' Filename per "" eingerahmt dranhängen
                 strOpenCommand = strOpenCommand & " " & Convert.ToChar(34) & strFileFullPathForShell & Convert.ToChar(34)
