@@ -6,7 +6,7 @@ Public Class clsRandom
 
   ' One generator for all calls: a new Random seeded from the clock in every call gives the same
   ' numbers to calls within one clock tick.
-  Private Shared ReadOnly m_hyRnd As New Random
+  Private Shared ReadOnly m_objRnd As New Random
 
   <ComVisible(False)>
   Public Shared Function GetRandomNo(ByVal intLowerBoundInc As Integer,
@@ -14,8 +14,8 @@ Public Class clsRandom
 
     ' Random.Next excludes its upper bound, so the +1 makes it inclusive. For example, (1, 6)
     ' calls Next(1, 7) and returns 1 to 6. Random is not thread-safe, hence the lock.
-    SyncLock m_hyRnd
-      Return m_hyRnd.Next(intLowerBoundInc, intUpperBoundIncl + 1)
+    SyncLock m_objRnd
+      Return m_objRnd.Next(intLowerBoundInc, intUpperBoundIncl + 1)
     End SyncLock
 
   End Function
