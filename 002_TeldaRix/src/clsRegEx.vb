@@ -26,21 +26,21 @@ Public Class clsRegEx
                                     Optional ByVal strRetOnError As String = "$ERROR$") As String
 
     Try
-      Dim strSep As String = ""
+      Dim strRet As String = ""
       Dim strSearchFor As String = ""
 
       ' Every non-digit becomes the separator, and runs of separators are then collapsed. For
       ' example, "a12bc3" becomes ",12,,3" and then ",12,3". Leading and trailing separators
       ' remain.
-      strSep = Regex.Replace(strInput.Trim(), "[^\d]", strFinalListSepChar)
+      strRet = Regex.Replace(strInput.Trim(), "[^\d]", strFinalListSepChar)
       ' An empty separator makes String.Replace throw, so the result is strRetOnError.
       strSearchFor = strFinalListSepChar & strFinalListSepChar
 
-      Do While strSep.Contains(strSearchFor)
-        strSep = strSep.Replace(strSearchFor, strFinalListSepChar)
+      Do While strRet.Contains(strSearchFor)
+        strRet = strRet.Replace(strSearchFor, strFinalListSepChar)
       Loop
 
-      Return strSep
+      Return strRet
 
     Catch ex As Exception
       Return strRetOnError
