@@ -310,10 +310,9 @@ Public Class clsToolsDiv
             Dim strRet As String = ""
             If blnRet_DialogCancelled = False AndAlso lstRet IsNot Nothing Then
                 For Each objItem As Object In lstRet
-                    Dim objIt As Object = objItem
                     ' Example: values 3, 7 and 12 give "3;7;12;" before CutString trims the right
                     ' end. A value that itself contains ";" cannot be told apart after joining.
-                    strRet &= objIt.ToString & ";"
+                    strRet &= objItem.ToString & ";"
                 Next
                 strRet = clsString.CutString(strRet, ";", clsEnums.CutStringLeftRightEnum.cutRight, True)
                 Return strRet
@@ -368,9 +367,7 @@ Public Class clsToolsDiv
 
             ' The ID column is always the return column. "0" is passed as the invisible list, the
             ' same default the other overloads use.
-            Dim objRet As Object = GetValueFromDialog(mydt, strDialogInfoText, strWindowTitle, "ID", objDftVal, "0", blnMultiSelect, objRetValOnCancel, strDftSort, intShowFormMode, blnRet_DialogCancelled, intExHandlingMode)
-
-            Return objRet
+            Return GetValueFromDialog(mydt, strDialogInfoText, strWindowTitle, "ID", objDftVal, "0", blnMultiSelect, objRetValOnCancel, strDftSort, intShowFormMode, blnRet_DialogCancelled, intExHandlingMode)
 
         Catch ex As Exception
             ' Error Handling
