@@ -101,9 +101,8 @@ Public Class clsRegEx
       strRgx = strToFindAndReplace & "(?=(?:(?:[^" & strBetweenChr & "]*" & strBetweenChr & "){2})*[^" & strBetweenChr & "]*$)"
 
       Dim rgx As New Regex(strRgx)
-      Dim strNew As String = rgx.Replace(strSrc, strReplaceBy)
 
-      ReplaceStringPartNotBetweenChr = strNew
+      ReplaceStringPartNotBetweenChr = rgx.Replace(strSrc, strReplaceBy)
 
     Catch ex As Exception
       clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.DisplayMessage, clsEnums.OkProtectionLevelEnum.NoProtection, "")
