@@ -43,12 +43,10 @@ Public Class clsEncoding
             Dim bytIn As Byte() = objEncodingIn.GetBytes(strTextIN)
             Dim bytOut As Byte() = [Encoding].Convert(objEncodingIn, objEncodingOut, bytIn)
 
-            Dim strOut As String
             Dim chrOut As Char() = New Char(objEncodingOut.GetCharCount(bytOut, 0, bytOut.Length) - 1) {}
             chrOut = objEncodingOut.GetChars(bytOut)
-            strOut = New String(chrOut)
 
-            Return strOut
+            Return New String(chrOut)
 
         Catch exE As Exception
             MsgBox(exE.Message & vbNewLine & exE.StackTrace)
