@@ -174,7 +174,6 @@ Public Class clsEnums
 
         Dim dtb As System.Data.DataTable = New DataTable("MyEnum")
 
-        Dim intI As Integer = 0
         Dim itemName As String = ""
 
         Try
@@ -297,7 +296,7 @@ Public Class clsEnums
     End Function
 
     Public Shared Function ValToInt(ByVal intEnumItem As Integer) As Integer
-        Return CInt(intEnumItem)
+        Return intEnumItem
     End Function
 
     ''' <summary>
