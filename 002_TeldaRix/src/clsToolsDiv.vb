@@ -310,10 +310,9 @@ Public Class clsToolsDiv
             Dim strRet As String = ""
             If blnRet_DialogCancelled = False AndAlso lstRet IsNot Nothing Then
                 For Each objItem As Object In lstRet
-                    Dim objIt As Object = objItem
                     ' Example: values 3, 7 and 12 give "3;7;12;" before CutString trims the right
                     ' end. A value that itself contains ";" cannot be told apart after joining.
-                    strRet &= objIt.ToString & ";"
+                    strRet &= objItem.ToString & ";"
                 Next
                 strRet = clsString.CutString(strRet, ";", clsEnums.CutStringLeftRightEnum.cutRight, True)
                 Return strRet
@@ -368,9 +367,7 @@ Public Class clsToolsDiv
 
             ' The ID column is always the return column. "0" is passed as the invisible list, the
             ' same default the other overloads use.
-            Dim objRet As Object = GetValueFromDialog(mydt, strDialogInfoText, strWindowTitle, "ID", objDftVal, "0", blnMultiSelect, objRetValOnCancel, strDftSort, intShowFormMode, blnRet_DialogCancelled, intExHandlingMode)
-
-            Return objRet
+            Return GetValueFromDialog(mydt, strDialogInfoText, strWindowTitle, "ID", objDftVal, "0", blnMultiSelect, objRetValOnCancel, strDftSort, intShowFormMode, blnRet_DialogCancelled, intExHandlingMode)
 
         Catch ex As Exception
             ' Error Handling
@@ -1339,14 +1336,14 @@ Public Class clsToolsDiv
             End Try
 
             ' Übergabe-Parameter Filename berücksichtigen und ggf als Kombi anbinden:
-            Dim lngSearchPos As Integer = strOpenCommand.IndexOf(" %1")
+            Dim intSearchPos As Integer = strOpenCommand.IndexOf(" %1")
             ' Only the first " %1" with a leading space is matched. Everything from there on,
             ' including any further arguments, is dropped before the quoted path is appended.
             ' Example: app.exe %1 with path D:\a.txt gives AppName app.exe and command app.exe
             ' "D:\a.txt". A command written as app.exe "%1" contains no " %1", so it takes the
             ' other branch unchanged and its AppName still holds "%1".
-            If lngSearchPos > 0 Then
-                strOpenCommand = strOpenCommand.Substring(0, lngSearchPos)
+            If intSearchPos > 0 Then
+                strOpenCommand = strOpenCommand.Substring(0, intSearchPos)
                 strRet_AppName = strOpenCommand
                 ' Filename per "" eingerahmt dranhängen
                 strOpenCommand = strOpenCommand & " " & Convert.ToChar(34) & strFileFullPathForShell & Convert.ToChar(34)
