@@ -161,12 +161,12 @@ Public Class clsWebClient
 
     <ComVisible(True)> _
     Public Sub DownloadFileAsync(ByVal strURL As String, ByVal strLocalFileName As String, Optional ByVal blnShowProgressBar As Boolean = False)
-        Dim strURI As Uri
+        Dim objURI As Uri
         Try
             _DownLoadError = False
             _DownloadCompleted = False
             _DownloadCancelled = False
-            strURI = New Uri(strURL)
+            objURI = New Uri(strURL)
 
             If (blnShowProgressBar = True) Then
                 InitProgresseBar()
@@ -174,7 +174,7 @@ Public Class clsWebClient
             ' Returns at once; the result arrives through the completion events. WebClient refuses
             ' a second operation while one is running, and that exception ends up in the Catch
             ' below.
-            _wc.DownloadFileAsync(strURI, strLocalFileName)
+            _wc.DownloadFileAsync(objURI, strLocalFileName)
         Catch ex As Exception
             _DownLoadError = True
             clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.ShowMsgOnly, clsEnums.OkProtectionLevelEnum.noProtection, "")
@@ -183,7 +183,7 @@ Public Class clsWebClient
 
     <ComVisible(True)> _
     Public Function DownloadString(ByVal strURL As String, Optional ByVal strEncodingNoOrName As String = "", Optional ByVal strRetOnError As String = "$ERROR$", Optional ByVal blnShowProgressBarAnim As Boolean = False) As String
-        Dim strURI As Uri
+        Dim objURI As Uri
         Dim ProgressBarForm As frmProgressBar = Nothing
 
         Try
@@ -199,9 +199,9 @@ Public Class clsWebClient
             ' keeps the encoding set by an earlier call.
             SetWebClientEncoding(strEncodingNoOrName)
 
-            strURI = New Uri(strURL)
+            objURI = New Uri(strURL)
 
-            _DownloadedString = _wc.DownloadString(strURI)
+            _DownloadedString = _wc.DownloadString(objURI)
 
             If (blnShowProgressBarAnim) Then
                 ProgressBarForm.CloseForm()
@@ -222,7 +222,7 @@ Public Class clsWebClient
 
     <ComVisible(True)> _
     Public Sub DownloadStringAsync(ByVal strURL As String, Optional ByVal strEncodingNoOrName As String = "", Optional ByVal blnShowProgressBar As Boolean = False)
-        Dim strURI As Uri
+        Dim objURI As Uri
         Try
             _DownLoadError = False
             _DownloadCompleted = False
@@ -233,9 +233,9 @@ Public Class clsWebClient
                 InitProgresseBar()
             End If
 
-            strURI = New Uri(strURL)
+            objURI = New Uri(strURL)
 
-            _wc.DownloadStringAsync(strURI)
+            _wc.DownloadStringAsync(objURI)
         Catch ex As Exception
             _DownLoadError = True
             clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.ShowMsgOnly, clsEnums.OkProtectionLevelEnum.noProtection, "")
