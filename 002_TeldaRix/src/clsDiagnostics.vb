@@ -69,7 +69,7 @@ Public Class clsDiagnostics
 
         Catch ex As Exception
 
-            ClsErrHandler.DisplayError(ex)
+            clsErrHandler.DisplayError(ex)
             Return -1
 
         Finally

@@ -150,7 +150,7 @@ Public Class clsEmail
                         objMailClient.Send(objEmail)
                         Return True
                     Catch exSend As Exception
-                        If blnShowSendExceptions Then ClsErrHandler.DisplayError(exSend)
+                        If blnShowSendExceptions Then clsErrHandler.DisplayError(exSend)
                         Return False
                     Finally
                         If objMailClient IsNot Nothing Then objMailClient.Dispose()
@@ -196,7 +196,7 @@ Public Class clsEmail
 
         Catch ex As Exception
 
-            ClsErrHandler.DisplayError(ex)
+            clsErrHandler.DisplayError(ex)
             Return False
 
         Finally
@@ -233,7 +233,7 @@ Public Class clsEmail
 
         Catch ex As Exception
 
-            ClsErrHandler.DisplayError(ex)
+            clsErrHandler.DisplayError(ex)
             Return Nothing
 
         End Try

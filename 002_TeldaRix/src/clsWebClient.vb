@@ -122,7 +122,7 @@ Public Class clsWebClient
 
             Return True
         Catch ex As Exception
-            clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.ShowMsgOnly, clsEnums.OkProtectionLevelEnum.noProtection, "")
+            clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.ShowMsgOnly, clsEnums.OkProtectionLevelEnum.NoProtection, "")
             Return False
         End Try
     End Function
@@ -154,7 +154,7 @@ Public Class clsWebClient
             If Not (ProgressBarForm Is Nothing) Then
                 ProgressBarForm.CloseForm()
             End If
-            clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.ShowMsgOnly, clsEnums.OkProtectionLevelEnum.noProtection, "")
+            clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.ShowMsgOnly, clsEnums.OkProtectionLevelEnum.NoProtection, "")
             Return False
         End Try
     End Function
@@ -177,7 +177,7 @@ Public Class clsWebClient
             _wc.DownloadFileAsync(objURI, strLocalFileName)
         Catch ex As Exception
             _DownLoadError = True
-            clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.ShowMsgOnly, clsEnums.OkProtectionLevelEnum.noProtection, "")
+            clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.ShowMsgOnly, clsEnums.OkProtectionLevelEnum.NoProtection, "")
         End Try
     End Sub
 
@@ -213,7 +213,7 @@ Public Class clsWebClient
             If Not (ProgressBarForm Is Nothing) Then
                 ProgressBarForm.CloseForm()
             End If
-            clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.ShowMsgOnly, clsEnums.OkProtectionLevelEnum.noProtection, "")
+            clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.ShowMsgOnly, clsEnums.OkProtectionLevelEnum.NoProtection, "")
             ' The default "$ERROR$" lets callers tell a failure apart from a page that is really
             ' empty.
             Return strRetOnError
@@ -238,7 +238,7 @@ Public Class clsWebClient
             _wc.DownloadStringAsync(objURI)
         Catch ex As Exception
             _DownLoadError = True
-            clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.ShowMsgOnly, clsEnums.OkProtectionLevelEnum.noProtection, "")
+            clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.ShowMsgOnly, clsEnums.OkProtectionLevelEnum.NoProtection, "")
         End Try
     End Sub
 
@@ -259,7 +259,7 @@ Public Class clsWebClient
 
             Return True
         Catch ex As Exception
-            clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.ShowMsgOnly, clsEnums.OkProtectionLevelEnum.noProtection, "")
+            clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.ShowMsgOnly, clsEnums.OkProtectionLevelEnum.NoProtection, "")
             Return False
         End Try
     End Function
@@ -274,7 +274,7 @@ Public Class clsWebClient
             _ProgressBarForm.Init1(0, 100, 1, "Downloader", "Download läuft...", True, clsEnums.ShowFormMode.show)
 
         Catch ex As Exception
-            clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.ShowMsgOnly, clsEnums.OkProtectionLevelEnum.noProtection, "")
+            clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.ShowMsgOnly, clsEnums.OkProtectionLevelEnum.NoProtection, "")
         End Try
     End Sub
 
@@ -286,7 +286,7 @@ Public Class clsWebClient
             End If
 
         Catch ex As Exception
-            clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.ShowMsgOnly, clsEnums.OkProtectionLevelEnum.noProtection, "")
+            clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.ShowMsgOnly, clsEnums.OkProtectionLevelEnum.NoProtection, "")
         End Try
     End Sub
 
@@ -334,7 +334,7 @@ Public Class clsWebClient
 
         If Not e.Cancelled AndAlso Not (e.Error Is Nothing) Then
             _DownLoadError = True
-            clsErrHandler.DisplayError(e.Error, "", clsErrHandler.ExHandlingModeEnum.ShowMsgOnly, clsEnums.OkProtectionLevelEnum.noProtection, "")
+            clsErrHandler.DisplayError(e.Error, "", clsErrHandler.ExHandlingModeEnum.ShowMsgOnly, clsEnums.OkProtectionLevelEnum.NoProtection, "")
         End If
 
         RaiseEvent AsyncDownloadFileCompleted(e.Cancelled)
@@ -352,7 +352,7 @@ Public Class clsWebClient
             strResult = e.Result
         ElseIf Not e.Cancelled Then
             _DownLoadError = True
-            clsErrHandler.DisplayError(e.Error, "", clsErrHandler.ExHandlingModeEnum.ShowMsgOnly, clsEnums.OkProtectionLevelEnum.noProtection, "")
+            clsErrHandler.DisplayError(e.Error, "", clsErrHandler.ExHandlingModeEnum.ShowMsgOnly, clsEnums.OkProtectionLevelEnum.NoProtection, "")
         End If
 
         _DownloadedString = strResult

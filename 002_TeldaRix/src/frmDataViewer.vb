@@ -113,7 +113,7 @@ Public Class frmDataViewer
     End Sub
 
     <ComVisible(True)> _
-    Public Sub AutoSizeDataGridColums(Optional ByVal intSizeMode As clsEnums.AutoSizeDataGridColumsEnum = clsEnums.AutoSizeDataGridColumsEnum.allcells)
+    Public Sub AutoSizeDataGridColums(Optional ByVal intSizeMode As clsEnums.AutoSizeDataGridColumsEnum = clsEnums.AutoSizeDataGridColumsEnum.AllCells)
         ' The enum value is cast directly, so its numbers must match
         ' DataGridViewAutoSizeColumnsMode.
         dgv1.AutoSizeColumnsMode = CType(intSizeMode, DataGridViewAutoSizeColumnsMode)
