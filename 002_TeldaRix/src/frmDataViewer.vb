@@ -35,7 +35,7 @@ Public Class frmDataViewer
         Set(ByVal value As String)
             ' Strips spaces, CR, LF and tabs from both ends. A leading keyword in any casing
             ' becomes "SELECT", so " select * from t" + CrLf turns into "SELECT * from t".
-            value = value.Trim({" "c, Chr(13), Chr(10), ControlChars.Tab})
+            value = value.Trim({" "c, ControlChars.Cr, ControlChars.Lf, ControlChars.Tab})
             If value.StartsWith("SELECT", StringComparison.OrdinalIgnoreCase) Then
                 value = "SELECT" & value.Substring(6)
             End If
