@@ -71,7 +71,7 @@ Public Class frmDataViewer
                 ' _dt as an empty new table.
                 If TypeOf objDataSource Is DataTable Then
                     _dt = CType(objDataSource, DataTable)
-                ElseIf objDataSource.GetType Is New DataView().GetType Then
+                ElseIf objDataSource.GetType Is GetType(DataView) Then
                     Dim dv As DataView = CType(objDataSource, DataView)
                     _dt = dv.Table
                 End If
