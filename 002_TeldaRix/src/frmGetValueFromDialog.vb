@@ -581,7 +581,6 @@ Public Class frmGetValueFromDialog
     End Sub
 
     Private Function CreateFilterCrit(strSearchValInput As String) As String
-        Dim sRet As String = ""
         Dim strFilterCrit As String = ""
 
         Try
