@@ -122,7 +122,7 @@ Public Class clsWebClient
 
             Return True
         Catch ex As Exception
-            clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.ShowMsgOnly, clsEnums.OkProtectionLevelEnum.noProtection, "")
+            clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.ShowMsgOnly, clsEnums.OkProtectionLevelEnum.NoProtection, "")
             Return False
         End Try
     End Function
@@ -154,19 +154,19 @@ Public Class clsWebClient
             If Not (ProgressBarForm Is Nothing) Then
                 ProgressBarForm.CloseForm()
             End If
-            clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.ShowMsgOnly, clsEnums.OkProtectionLevelEnum.noProtection, "")
+            clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.ShowMsgOnly, clsEnums.OkProtectionLevelEnum.NoProtection, "")
             Return False
         End Try
     End Function
 
     <ComVisible(True)> _
     Public Sub DownloadFileAsync(ByVal strURL As String, ByVal strLocalFileName As String, Optional ByVal blnShowProgressBar As Boolean = False)
-        Dim strURI As Uri
+        Dim objURI As Uri
         Try
             _DownLoadError = False
             _DownloadCompleted = False
             _DownloadCancelled = False
-            strURI = New Uri(strURL)
+            objURI = New Uri(strURL)
 
             If (blnShowProgressBar = True) Then
                 InitProgresseBar()
@@ -174,16 +174,16 @@ Public Class clsWebClient
             ' Returns at once; the result arrives through the completion events. WebClient refuses
             ' a second operation while one is running, and that exception ends up in the Catch
             ' below.
-            _wc.DownloadFileAsync(strURI, strLocalFileName)
+            _wc.DownloadFileAsync(objURI, strLocalFileName)
         Catch ex As Exception
             _DownLoadError = True
-            clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.ShowMsgOnly, clsEnums.OkProtectionLevelEnum.noProtection, "")
+            clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.ShowMsgOnly, clsEnums.OkProtectionLevelEnum.NoProtection, "")
         End Try
     End Sub
 
     <ComVisible(True)> _
     Public Function DownloadString(ByVal strURL As String, Optional ByVal strEncodingNoOrName As String = "", Optional ByVal strRetOnError As String = "$ERROR$", Optional ByVal blnShowProgressBarAnim As Boolean = False) As String
-        Dim strURI As Uri
+        Dim objURI As Uri
         Dim ProgressBarForm As frmProgressBar = Nothing
 
         Try
@@ -199,9 +199,9 @@ Public Class clsWebClient
             ' keeps the encoding set by an earlier call.
             SetWebClientEncoding(strEncodingNoOrName)
 
-            strURI = New Uri(strURL)
+            objURI = New Uri(strURL)
 
-            _DownloadedString = _wc.DownloadString(strURI)
+            _DownloadedString = _wc.DownloadString(objURI)
 
             If (blnShowProgressBarAnim) Then
                 ProgressBarForm.CloseForm()
@@ -213,7 +213,7 @@ Public Class clsWebClient
             If Not (ProgressBarForm Is Nothing) Then
                 ProgressBarForm.CloseForm()
             End If
-            clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.ShowMsgOnly, clsEnums.OkProtectionLevelEnum.noProtection, "")
+            clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.ShowMsgOnly, clsEnums.OkProtectionLevelEnum.NoProtection, "")
             ' The default "$ERROR$" lets callers tell a failure apart from a page that is really
             ' empty.
             Return strRetOnError
@@ -222,7 +222,7 @@ Public Class clsWebClient
 
     <ComVisible(True)> _
     Public Sub DownloadStringAsync(ByVal strURL As String, Optional ByVal strEncodingNoOrName As String = "", Optional ByVal blnShowProgressBar As Boolean = False)
-        Dim strURI As Uri
+        Dim objURI As Uri
         Try
             _DownLoadError = False
             _DownloadCompleted = False
@@ -233,12 +233,12 @@ Public Class clsWebClient
                 InitProgresseBar()
             End If
 
-            strURI = New Uri(strURL)
+            objURI = New Uri(strURL)
 
-            _wc.DownloadStringAsync(strURI)
+            _wc.DownloadStringAsync(objURI)
         Catch ex As Exception
             _DownLoadError = True
-            clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.ShowMsgOnly, clsEnums.OkProtectionLevelEnum.noProtection, "")
+            clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.ShowMsgOnly, clsEnums.OkProtectionLevelEnum.NoProtection, "")
         End Try
     End Sub
 
@@ -259,7 +259,7 @@ Public Class clsWebClient
 
             Return True
         Catch ex As Exception
-            clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.ShowMsgOnly, clsEnums.OkProtectionLevelEnum.noProtection, "")
+            clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.ShowMsgOnly, clsEnums.OkProtectionLevelEnum.NoProtection, "")
             Return False
         End Try
     End Function
@@ -274,7 +274,7 @@ Public Class clsWebClient
             _ProgressBarForm.Init1(0, 100, 1, "Downloader", "Download läuft...", True, clsEnums.ShowFormMode.show)
 
         Catch ex As Exception
-            clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.ShowMsgOnly, clsEnums.OkProtectionLevelEnum.noProtection, "")
+            clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.ShowMsgOnly, clsEnums.OkProtectionLevelEnum.NoProtection, "")
         End Try
     End Sub
 
@@ -286,7 +286,7 @@ Public Class clsWebClient
             End If
 
         Catch ex As Exception
-            clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.ShowMsgOnly, clsEnums.OkProtectionLevelEnum.noProtection, "")
+            clsErrHandler.DisplayError(ex, "", clsErrHandler.ExHandlingModeEnum.ShowMsgOnly, clsEnums.OkProtectionLevelEnum.NoProtection, "")
         End Try
     End Sub
 
@@ -334,7 +334,7 @@ Public Class clsWebClient
 
         If Not e.Cancelled AndAlso Not (e.Error Is Nothing) Then
             _DownLoadError = True
-            clsErrHandler.DisplayError(e.Error, "", clsErrHandler.ExHandlingModeEnum.ShowMsgOnly, clsEnums.OkProtectionLevelEnum.noProtection, "")
+            clsErrHandler.DisplayError(e.Error, "", clsErrHandler.ExHandlingModeEnum.ShowMsgOnly, clsEnums.OkProtectionLevelEnum.NoProtection, "")
         End If
 
         RaiseEvent AsyncDownloadFileCompleted(e.Cancelled)
@@ -352,7 +352,7 @@ Public Class clsWebClient
             strResult = e.Result
         ElseIf Not e.Cancelled Then
             _DownLoadError = True
-            clsErrHandler.DisplayError(e.Error, "", clsErrHandler.ExHandlingModeEnum.ShowMsgOnly, clsEnums.OkProtectionLevelEnum.noProtection, "")
+            clsErrHandler.DisplayError(e.Error, "", clsErrHandler.ExHandlingModeEnum.ShowMsgOnly, clsEnums.OkProtectionLevelEnum.NoProtection, "")
         End If
 
         _DownloadedString = strResult

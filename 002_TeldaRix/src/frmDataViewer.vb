@@ -35,7 +35,7 @@ Public Class frmDataViewer
         Set(ByVal value As String)
             ' Strips spaces, CR, LF and tabs from both ends. A leading keyword in any casing
             ' becomes "SELECT", so " select * from t" + CrLf turns into "SELECT * from t".
-            value = value.Trim({" "c, Chr(13), Chr(10), ControlChars.Tab})
+            value = value.Trim({" "c, ControlChars.Cr, ControlChars.Lf, ControlChars.Tab})
             If value.StartsWith("SELECT", StringComparison.OrdinalIgnoreCase) Then
                 value = "SELECT" & value.Substring(6)
             End If
@@ -71,7 +71,7 @@ Public Class frmDataViewer
                 ' _dt as an empty new table.
                 If TypeOf objDataSource Is DataTable Then
                     _dt = CType(objDataSource, DataTable)
-                ElseIf objDataSource.GetType Is New DataView().GetType Then
+                ElseIf objDataSource.GetType Is GetType(DataView) Then
                     Dim dv As DataView = CType(objDataSource, DataView)
                     _dt = dv.Table
                 End If
@@ -113,7 +113,7 @@ Public Class frmDataViewer
     End Sub
 
     <ComVisible(True)> _
-    Public Sub AutoSizeDataGridColums(Optional ByVal intSizeMode As clsEnums.AutoSizeDataGridColumsEnum = clsEnums.AutoSizeDataGridColumsEnum.allcells)
+    Public Sub AutoSizeDataGridColums(Optional ByVal intSizeMode As clsEnums.AutoSizeDataGridColumsEnum = clsEnums.AutoSizeDataGridColumsEnum.AllCells)
         ' The enum value is cast directly, so its numbers must match
         ' DataGridViewAutoSizeColumnsMode.
         dgv1.AutoSizeColumnsMode = CType(intSizeMode, DataGridViewAutoSizeColumnsMode)
