@@ -222,7 +222,7 @@ Public Class clsEnums
 
         Catch ex As Exception
 
-            ClsErrHandler.DisplayError(ex)
+            clsErrHandler.DisplayError(ex)
             Return Nothing
 
         End Try
@@ -265,7 +265,7 @@ Public Class clsEnums
 
         Catch ex As Exception
 
-            ClsErrHandler.DisplayError(ex)
+            clsErrHandler.DisplayError(ex)
             Return Nothing
 
         End Try
