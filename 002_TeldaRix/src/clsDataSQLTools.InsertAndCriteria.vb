@@ -44,7 +44,7 @@ Partial Public Class clsDataSQLTools
 
       ReDim strFldNamesArr(intParamsCount - 1)
       For i = 0 To objFldNamesAndValues.Length - 1 Step 2
-        strTmpFldName = "" : strTmpFldName = objFldNamesAndValues(i).ToString.Trim
+        strTmpFldName = objFldNamesAndValues(i).ToString.Trim
         ' For even i, i - i/2 equals i/2, e.g. i=4 gives name slot 2.
         strFldNamesArr(CInt(i - (i / 2))) = strTmpFldName
         'Um das insert robust zu machen wird geprüft, ob der Primkey in der Liste ist.

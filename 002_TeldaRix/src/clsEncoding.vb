@@ -43,8 +43,7 @@ Public Class clsEncoding
             Dim bytIn As Byte() = objEncodingIn.GetBytes(strTextIN)
             Dim bytOut As Byte() = [Encoding].Convert(objEncodingIn, objEncodingOut, bytIn)
 
-            Dim chrOut As Char() = New Char(objEncodingOut.GetCharCount(bytOut, 0, bytOut.Length) - 1) {}
-            chrOut = objEncodingOut.GetChars(bytOut)
+            Dim chrOut As Char() = objEncodingOut.GetChars(bytOut)
 
             Return New String(chrOut)
 
